@@ -1,0 +1,9 @@
+namespace VELVATEC.EVVALIN.FlowlineUtilities
+{
+    public class SnapToGrid
+    {
+        public SnapToGrid()
+        {
+        }
+    }
+}

@@ -1,0 +1,6 @@
+''' <summary>
+''' Holds no logic; the layout and title come from the designer partial.
+''' </summary>
+Public Class Progress
+
+End Class
