@@ -189,6 +189,8 @@ Public Class IOHelper
             bReturnValue = True
         Catch pEx As UnauthorizedAccessException
             bReturnValue = False
+        Catch pEx As PlatformNotSupportedException
+            bReturnValue = Directory.Exists(sDirectoryPath)
         Catch ex As Exception
             Throw New ApplicationException($"Unable to determine whether the application has write access to the system folder '{sDirectoryPath}'", ex)
         End Try

@@ -56,6 +56,8 @@ Public Class SessionHandler
   Public Shared Sub CloseSession(pLog As ILog)
     'get the underlying ILogger instance on our ILog instance
     Dim hLogger As Logger = DirectCast(pLog.Logger, Logger)
+    ' GetLogger puts a new logger's appenders on Root: close those then.
+    If hLogger.Appenders.Count = 0 Then hLogger = hLogger.Hierarchy.Root
 
     'get all Appenders attached to this ILogger/Logger
     Dim enumAppender As log4net.Appender.AppenderCollection.IAppenderCollectionEnumerator = hLogger.Appenders.GetEnumerator()

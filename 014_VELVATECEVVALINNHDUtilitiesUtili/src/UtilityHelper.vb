@@ -64,7 +64,7 @@ Public Class UtilityHelper
         pName_Gdb = Nothing
         pWorkspaceFactory = Nothing
         'create the workspace
-        pFileGdbObj = Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory"))
+        pFileGdbObj = CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory")
         pWorkspaceFactory = CType(pFileGdbObj, IWorkspaceFactory)
         ' A file geodatabase needs no connection properties, and 0 passes no parent window
         ' handle.
@@ -1071,7 +1071,7 @@ Public Class UtilityHelper
                 ' The path is judged by actually opening it, and the opened workspace is
                 ' discarded. A failed TryCast or any open failure ends in the bare Catch and
                 ' returns False.
-                pFileGdbWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")), IWorkspaceFactory2)
+                pFileGdbWorkspaceFactory = TryCast(CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory"), IWorkspaceFactory2)
                 pFileGdbWorkspaceFactory.OpenFromFile(sPath, 0)
                 bSuccess = True
             Catch
@@ -1099,7 +1099,7 @@ Public Class UtilityHelper
             Try
                 ' This uses the same approach as ValidateFileGDB with the personal geodatabase
                 ' factory; any failure returns False.
-                pPersonalGdbWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")), IWorkspaceFactory2)
+                pPersonalGdbWorkspaceFactory = TryCast(CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory"), IWorkspaceFactory2)
                 pPersonalGdbWorkspaceFactory.OpenFromFile(sPath, 0)
                 bSuccess = True
             Catch ex As Exception
@@ -1125,7 +1125,7 @@ Public Class UtilityHelper
             Try
                 ' This uses the same approach as ValidateFileGDB with the shapefile factory;
                 ' any failure returns False.
-                pShpWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesFile.ShapefileWorkspaceFactory")), IWorkspaceFactory2)
+                pShpWorkspaceFactory = TryCast(CreateObject("esriDataSourcesFile.ShapefileWorkspaceFactory"), IWorkspaceFactory2)
                 pShpWorkspaceFactory.OpenFromFile(sPath, 0)
                 bSuccess = True
             Catch
