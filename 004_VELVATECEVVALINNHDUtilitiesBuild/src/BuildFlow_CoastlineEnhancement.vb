@@ -299,8 +299,7 @@ Public NotInheritable Class BuildFlow_CoastlineEnhancement
             ' Validation actually opens the workspace, and any exception counts as "not this
             ' type".
             Try
-                t = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
-                obj = Activator.CreateInstance(t)
+                obj = CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory")
 
                 pWorkspaceFactory2 = TryCast(obj, IWorkspaceFactory2)
                 pWorkspaceFactory2.OpenFromFile(sPath, 0)  'IWorkspace
@@ -319,8 +318,7 @@ Public NotInheritable Class BuildFlow_CoastlineEnhancement
             Dim t As Type
             Dim obj As Object
             Try
-                t = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
-                obj = Activator.CreateInstance(t)
+                obj = CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory")
 
                 pWorkspaceFactory2 = TryCast(obj, IWorkspaceFactory2)
                 pWorkspaceFactory2.OpenFromFile(sPath, 0)  'IWorkspace

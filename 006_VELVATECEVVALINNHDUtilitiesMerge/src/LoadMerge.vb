@@ -26,7 +26,7 @@ Partial Public Class LoadMerge
     Private _sCurrentSubFuncName As String
     Private _sName_GdbOut As String  'output gdb name
     Private _sPath_Template As String 'xml template path
-    Private ReadOnly _pList_HydroDatasets As New List(Of String)
+    Private ReadOnly _pList_HydroDatasets As New List(Of String) From {_sDATASET_HYDROGRAPHY, _sDATASET_WBD}
     Private ReadOnly _pList_InvalidDbLoads As New List(Of String)
     Private ReadOnly _pList_InvalidLoad As New List(Of String)
     Private ReadOnly _pList_InvalidTemplateDb As New List(Of String)
@@ -121,7 +121,7 @@ Partial Public Class LoadMerge
         If _pList_InvalidTemplateDb.Count > 0 Then
             SessionHandler.Log("Invalid File Geodatabase Template", LogLevel.Warning, Log_Parent, Nothing)
             For index = 0 To _pList_InvalidTemplateDb.Count - 1
-                SessionHandler.Log(String.Format("  - {0}", _pList_InvalidTemplateDb.Item(index)), LogLevel.InfoNotice, Log_Parent, Nothing)
+                SessionHandler.Log(String.Format("  - {0}", _pList_InvalidTemplateDb.Item(index)), LogLevel.Information, Log_Parent, Nothing)
             Next
         End If
 
@@ -129,7 +129,7 @@ Partial Public Class LoadMerge
             SessionHandler.Log(String.Format("{0}Error Load Objects - Unable to Fully Load Datasets", vbCrLf),
                                LogLevel.Warning, Log_Parent, Nothing)
             For index = 0 To _pList_InvalidLoad.Count - 1
-                SessionHandler.Log(String.Format("  - {0}", _pList_InvalidLoad.Item(index)), LogLevel.InfoNotice, Log_Parent, Nothing)
+                SessionHandler.Log(String.Format("  - {0}", _pList_InvalidLoad.Item(index)), LogLevel.Information, Log_Parent, Nothing)
             Next
         End If
     End Sub
@@ -218,6 +218,7 @@ Partial Public Class LoadMerge
         ' Cancelling the dialog leaves any earlier connection in place.
         If pGxDialog.DoModalOpen(0, pGxObjects) Then
             _pGxObject_Out = pGxObjects.Next
+            frmSdeLoader.tbxSDEConnection.Text = _pGxObject_Out.FullName
         End If
     End Sub
 
@@ -280,9 +281,9 @@ Partial Public Class LoadMerge
                 Try
                     _sInputFlag_Src = "FORM"
                     Application.EnableVisualStyles()
-                    Application.Run(frmMerge)
+                    Application.Run(FrmStartUp)
                 Catch ex As Exception
-                    SessionHandler.Log("Load Merge Session Error", LogLevel.Errors, Log_Parent, ex)
+                    SessionHandler.Log("Load Merge Session Error", LogLevel.Error, Log_Parent, ex)
                     .ShowErrMessages(ex.Message)
                 End Try
             Else
@@ -295,7 +296,7 @@ Partial Public Class LoadMerge
                         Exit Sub
                     End If
                 Catch ex As Exception
-                    SessionHandler.Log("Load Merge Session Failure", LogLevel.Errors, Log_Parent, ex)
+                    SessionHandler.Log("Load Merge Session Failure", LogLevel.Error, Log_Parent, ex)
                 End Try
             End If
         End With
@@ -371,9 +372,6 @@ Partial Public Class LoadMerge
 
             _sCurrentSubFuncName = "Data Merge"
 
-            _pList_HydroDatasets.Add(_sDATASET_HYDROGRAPHY)
-            _pList_HydroDatasets.Add(_sDATASET_WBD)
-
             InitializeLogger()
             SetGlobals()
             GetOutputFeatWorkspace()
@@ -399,8 +397,8 @@ Partial Public Class LoadMerge
     ''' on the geodatabases. DoEvents lets the form repaint afterwards.
     ''' </summary>
     Private Sub FinalCleanUp()
-        If Not _pFeatureWorkspace_Source Is Nothing Then Marshal.ReleaseComObject(_pFeatureWorkspace_Source)
-        If Not _pFeatureWorkspace_Out Is Nothing Then Marshal.ReleaseComObject(_pFeatureWorkspace_Out)
+        If Not _pFeatureWorkspace_Source Is Nothing Then COMHelper.ReleaseObject(_pFeatureWorkspace_Source)
+        If Not _pFeatureWorkspace_Out Is Nothing Then COMHelper.ReleaseObject(_pFeatureWorkspace_Out)
         GC.Collect()
         Application.DoEvents()
     End Sub
@@ -782,6 +780,31 @@ Partial Public Class LoadMerge
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Runs after GetRelationshipInfo has captured the output's relationship classes, so
+    ''' AddRelationships can create them again once the loads and duplicate removal are done.
+    ''' </summary>
+    Private Sub DeleteRelationshipsOutGdb()
+        Dim pEnumDatasetName_RC As IEnumDatasetName
+        Dim pDatasetName_RC As IDatasetName
+        Dim pDataset_RC As IDataset
+
+        _sCurrentSubFuncName = "DeleteRelationshipsOutGdb"
+
+        pEnumDatasetName_RC = DirectCast(_pFeatureWorkspace_Out, IWorkspace).DatasetNames(esriDatasetType.esriDTRelationshipClass)
+        Using pComReleaser As New ComReleaser
+            pComReleaser.ManageLifetime(pEnumDatasetName_RC)
+            pDatasetName_RC = pEnumDatasetName_RC.Next()
+            Do Until pDatasetName_RC Is Nothing
+                pDataset_RC = DirectCast(_pFeatureWorkspace_Out.OpenRelationshipClass(pDatasetName_RC.Name), IDataset)
+                pDataset_RC.Delete()
+                COMHelper.ReleaseObject(pDataset_RC)
+                COMHelper.ReleaseObject(pDatasetName_RC)
+                pDatasetName_RC = pEnumDatasetName_RC.Next()
+            Loop
+        End Using
+    End Sub
+
     Private Sub LoadFeatureClass(ByVal sLayerName As String, ByVal sLoadType As String, ByVal sUtilityId As String)
         Dim pFeatClass_In As IFeatureClass = Nothing
         Dim pFeatClass_Out As IFeatureClass = Nothing
@@ -809,6 +832,7 @@ Partial Public Class LoadMerge
                 pFeatClass_In = GetOutputFeatureClass(sLayerName)
             Else
                 pFeatClass_In = GetSourceFeatureClass(sLayerName)
+                pFeatClass_Out = GetSdeFeatureWorkspace().OpenFeatureClass(frmSdeLoader.tbxSchemaOwner.Text + "." + sLayerName)
             End If
         End If
 
@@ -928,6 +952,7 @@ Partial Public Class LoadMerge
                 pTable_In = GetSourceTable(sTableName)
                 Dim sOwner As String
                 sOwner = frmSdeLoader.tbxSchemaOwner.Text
+                pTable_Out = pFeatWorkspace_Out_Sde.OpenTable(sOwner + "." + sTableName)
             End If
         End If
 
@@ -987,7 +1012,7 @@ Partial Public Class LoadMerge
         Dim iTotalRecordCount As Integer
         Dim bProgressBarOpen As Boolean = False
 
-        ' The progress maximum is the number of feature classes in the output datasets plus
+        ' The progress maximum is the number of feature classes in the loaded datasets plus
         ' the fixed table list from GetTables.
         Try
             _sCurrentSubFuncName = "LoadSde"
@@ -996,7 +1021,7 @@ Partial Public Class LoadMerge
             ' Hydro network count
             For Each sLayerName In _pList_HydroDatasets
                 Using pComReleaser As New ComReleaser
-                    pEnumDataset_FDS = _pFeatureWorkspace_Out.OpenFeatureDataset(sLayerName).Subsets
+                    pEnumDataset_FDS = If(sUtilityId = "Merge", _pFeatureWorkspace_Out, _pFeatureWorkspace_Source).OpenFeatureDataset(sLayerName).Subsets
                     pComReleaser.ManageLifetime(pEnumDataset_FDS)
                     pDataset_FDS = pEnumDataset_FDS.Next()
                     Do Until pDataset_FDS Is Nothing
@@ -1017,13 +1042,13 @@ Partial Public Class LoadMerge
 
             For Each sLayerName In _pList_HydroDatasets
                 Using pComReleaser As New ComReleaser
-                    pEnumDataset_FDS = _pFeatureWorkspace_Out.OpenFeatureDataset(sLayerName).Subsets
+                    pEnumDataset_FDS = If(sUtilityId = "Merge", _pFeatureWorkspace_Out, _pFeatureWorkspace_Source).OpenFeatureDataset(sLayerName).Subsets
                     pComReleaser.ManageLifetime(pEnumDataset_FDS)
                     _pProgressBar = ESRIProgressBar.Instance()
                     pDataset_FDS = pEnumDataset_FDS.Next()
                     Do Until pDataset_FDS Is Nothing
                         LoadFeatureClass(pDataset_FDS.Name, "SDE", sUtilityId)
-                        Marshal.ReleaseComObject(pDataset_FDS)
+                        COMHelper.ReleaseObject(pDataset_FDS)
                         pDataset_FDS = pEnumDataset_FDS.Next()
                     Loop
                 End Using
@@ -1137,7 +1162,7 @@ Partial Public Class LoadMerge
                         Throw New ApplicationException($"Unsupported data set {pDatasetName.Name}")
                 End Select
                 RemoveFeatureClassDuplicates(pDatasetName.Name, sKey)
-                Marshal.ReleaseComObject(pDatasetName)
+                COMHelper.ReleaseObject(pDatasetName)
                 pDatasetName = pDatasetNames.Next
             Loop
         End Using
@@ -1187,7 +1212,7 @@ Partial Public Class LoadMerge
                         sKeyHuc = String.Format("{0}{1}", sKey, sHucName)
                     End If
                     RemoveFeatureClassDuplicates(pDataset_FDS.Name, sKeyHuc)
-                    Marshal.ReleaseComObject(pDataset_FDS)
+                    COMHelper.ReleaseObject(pDataset_FDS)
                     pDataset_FDS = pEnumDataset_FDS.Next()
                 Loop
             End Using
@@ -1243,7 +1268,7 @@ Partial Public Class LoadMerge
                             sKey_Current = CStr(pFeat.Value(iFieldIndex_Key))
                         ' The same adjacency rule as for tables, but with a single key field
                         ' compared as a string. The first feature of each key run survives.
-                        If (sKey_Current = sKey_Previous) Then _
+                        If (sKey_Current = sKey_Previous) AndAlso Not pFeat.Value(iFieldIndex_Key) Is DBNull.Value Then _
                             pFeat.Delete()
 
                         If iFeatureCount Mod iInc_Update = 0 Then _pProgressBar.Status =
@@ -1327,7 +1352,7 @@ Partial Public Class LoadMerge
                     _pProgressBar.Increment("", True)
                 End If
 
-                Marshal.ReleaseComObject(pDataset_TB)
+                COMHelper.ReleaseObject(pDataset_TB)
                 pDataset_TB = pEnumDataset_TB.Next()
             Loop
         End Using

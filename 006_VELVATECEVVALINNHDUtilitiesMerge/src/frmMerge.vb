@@ -25,6 +25,7 @@ Public Class frmMerge
     Private Sub btnBrowseGDBS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseGDBS.Click
         Try
             _pLoadMerge.GetInputDBs("Merge")
+            lstboxDataset_SizeChanged(lstboxDataset, EventArgs.Empty)
         Catch ex As Exception
             MessageBox.Show("Unable to Open Select Database Dialog Box: " & ex.Message, "System Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
@@ -248,7 +249,7 @@ Public Class frmMerge
 
     Private Sub btnShowHelp_Click(sender As Object, e As EventArgs) Handles btnShowHelp.Click
         Dim strAssemblyName = Reflection.Assembly.GetExecutingAssembly().GetName().Name
-        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.MergeDatasets, False, strAssemblyName, Nothing)
+        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.FormatConfiguration_DatasetMerge, False, strAssemblyName, Nothing)
     End Sub
 
     ''' <summary>

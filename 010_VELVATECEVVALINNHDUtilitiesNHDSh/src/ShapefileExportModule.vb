@@ -82,7 +82,7 @@ Module ShapefileExportModule
         If findex = -1 Then
             SessionHandler.Log("   Add index failed for field " _
                            & String.Format("{0}", strFieldName) & ": field does not exist",
-                           LogLevel.INFO, Log, Nothing)
+                           LogLevel.Information, Log, Nothing)
             Return
         End If
 
@@ -198,7 +198,7 @@ Module ShapefileExportModule
             Dim sInputGDBName() As String
             ' The base name is the last path part up to its first dot: C:\data\Area1.gdb gives
             ' Area1.
-            sInputGDBName = Split(sPath_InputGdb, "\", , CompareMethod.Binary)
+            sInputGDBName = Split(sPath_InputGdb.Replace("/", "\"), "\", , CompareMethod.Binary)
             sInputGDBName = Split(sInputGDBName(UBound(sInputGDBName)), ".", , CompareMethod.Binary)
 
             ' The output root is the NHD_SHPEXPORT_OUTPUT environment variable plus that base
@@ -321,7 +321,7 @@ Module ShapefileExportModule
 
             _bErrorsEncountered = True
 
-            SessionHandler.Log("Shapefile Export Error", LogLevel.ERRORS, Log, ex)
+            SessionHandler.Log("Shapefile Export Error", LogLevel.Error, Log, ex)
 
             Return False
 
@@ -492,10 +492,7 @@ Module ShapefileExportModule
                 Dim pField_Old As IField
                 pField_Old = pFeatureClass_Source.Fields.Field(lIndex_Fields_Source)
                 Dim sFieldName_New As String
-                sFieldName_New = pField_Old.Name
-                If IsNothing(pField_Old.Domain) Then
-                    sFieldName_New = Left(sFieldName_New, 10)
-                End If
+                sFieldName_New = Left(pField_Old.Name, 10)
                 Dim lIndex_New As Integer
                 lIndex_New = pFeatureClass_Out.Fields.FindField(sFieldName_New)
                 nIndex_Out.Add(lIndex_Fields_Source, lIndex_New)
@@ -581,7 +578,7 @@ Module ShapefileExportModule
             _bErrorsEncountered = True
             ' The exception itself is not logged. sMessage names the class and, once copying has
             ' started, the OID of the feature being copied.
-            SessionHandler.Log($"Error exporting WBD Dataset ('{sMessage}')", LogLevel.ERRORS, Log, Nothing)
+            SessionHandler.Log($"Error exporting WBD Dataset ('{sMessage}')", LogLevel.Error, Log, Nothing)
 
         End Try
 
@@ -833,14 +830,14 @@ Module ShapefileExportModule
 
                         ' Rows are released right away so COM references do not pile up over a
                         ' long cursor.
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow_Citations)
+                        COMHelper.ReleaseObject(pRow_Citations)
                         pRow_Citations = pCursor_Citations.NextRow
 
                     Loop
 
                     pOutFileWriter.Close()
 
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow_Metadata)
+                    COMHelper.ReleaseObject(pRow_Metadata)
 
                     pRow_Metadata = pCursor_Metadata.NextRow
 
@@ -856,7 +853,7 @@ Module ShapefileExportModule
 
             _bErrorsEncountered = True
 
-            SessionHandler.Log("Error while creating 'Met' files...", LogLevel.ERRORS, Log, Nothing)
+            SessionHandler.Log("Error while creating 'Met' files...", LogLevel.Error, Log, Nothing)
 
         End Try
 
@@ -1166,7 +1163,7 @@ Module ShapefileExportModule
 
             _bErrorsEncountered = True
 
-            SessionHandler.Log("Hydro Featureclass Export Error", LogLevel.ERRORS, Log, ex)
+            SessionHandler.Log("Hydro Featureclass Export Error", LogLevel.Error, Log, ex)
 
         End Try
 
@@ -1231,7 +1228,7 @@ Module ShapefileExportModule
             _bErrorsEncountered = True
 
             SessionHandler.Log($"problem while exporting Hydro Units Featureclass {sFeatureClassName}",
-                LogLevel.ERRORS, Log, Nothing)
+                LogLevel.Error, Log, Nothing)
 
         End Try
 
@@ -1405,7 +1402,7 @@ Module ShapefileExportModule
             _bErrorsEncountered = True
 
             ' This is logged as a warning, but the run is still marked failed.
-            SessionHandler.Log($"Error while exporting table '{sTableName}'", LogLevel.WARNINGS, Log, Nothing)
+            SessionHandler.Log($"Error while exporting table '{sTableName}'", LogLevel.Warning, Log, Nothing)
 
         Finally
 
@@ -1521,7 +1518,7 @@ Module ShapefileExportModule
                                         $"for source record (Table:{sTableName_Source}|ObjectID:{iOid_Source}) " &
                                         $"and non-null source value '{pValue_Source.ToString}'.  " &
                                         "Source value transferred directly to output table.",
-                                        LogLevel.INFO, Log, Nothing)
+                                        LogLevel.Information, Log, Nothing)
                 Else
                     GetOutputValue = sName_CodeValue
                 End If

@@ -174,7 +174,7 @@ End Sub
        txtGdbFilePath.Text = FolderPath
        ' The database name is the last path segment plus ".gdb". "C:\Data\Basin12" gives
        ' "Basin12.gdb"; an empty path gives ".gdb".
-       txtGdbFileName.Text = Mid(FolderPath, InStrRev(FolderPath, "\", , CompareMethod.Binary) + 1) + ".gdb"
+       txtGdbFileName.Text = Mid(FolderPath, InStrRev(FolderPath, IO.Path.DirectorySeparatorChar, , CompareMethod.Binary) + 1) + ".gdb"
 
    End Sub
 
@@ -280,7 +280,7 @@ End Sub
 
    Private Sub btnShowHelp_Click(sender As Object, e As EventArgs) Handles btnShowHelp.Click
        Dim sUtilityName As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name
-       WebHelp.ShowHelp(Me, enhdUtility_HelpTopic.SHAPE_TO_GEODATABASE, False, sUtilityName, Nothing)
+       WebHelp.ShowHelp(Me, enhdUtility_HelpTopic.FormatConfiguration_SHP2GDB, False, sUtilityName, Nothing)
    End Sub
 
    Private Sub chkUpdateDomains_CheckedChanged(sender As Object, e As EventArgs) Handles chkUpdateDomains.CheckedChanged
@@ -494,16 +494,16 @@ End Sub
            txtUpdateTemplateName.Text = Path.GetFileName(FilePath_UpdateTemplate)
        Else
            sUniqueName = GetUniqueFileName(txtUpdateTemplateDir.Text, txtUpdateTemplateName.Text)
-           ' Names are compared ignoring case. FilePath_UpdateTemplate is rebuilt only when the
-           ' typed name had to change to avoid an existing file.
+           ' Names are compared ignoring case. The typed name is changed only to avoid an
+           ' existing file.
            If Not String.Equals(sUniqueName, txtUpdateTemplateName.Text, StringComparison.OrdinalIgnoreCase) Then
                '-- set update template file name value
                txtUpdateTemplateName.Text = sUniqueName
-               '-- re-define schema XML template file system path
-               FilePath_UpdateTemplate = Path.Combine(txtUpdateTemplateDir.Text, txtUpdateTemplateName.Text)
                '-- validate and set control states
                ValidateControls(True)
            End If
+           '-- re-define schema XML template file system path
+           FilePath_UpdateTemplate = Path.Combine(txtUpdateTemplateDir.Text, txtUpdateTemplateName.Text)
        End If
        Return
    End Sub
@@ -649,7 +649,8 @@ End Sub
 
    ''' <summary>
    ''' The only test is reading the folder's access control list. False comes only from
-   ''' UnauthorizedAccessException; any other failure is rethrown as ApplicationException.
+   ''' UnauthorizedAccessException; where the platform keeps no such list, an existing folder
+   ''' counts as writable; any other failure is rethrown as ApplicationException.
    ''' </summary>
    Private Function HasDirectoryWriteAccess(sDirectoryPath As String) As Boolean
        Try
@@ -659,12 +660,15 @@ End Sub
            HasDirectoryWriteAccess = True
        Catch ex As UnauthorizedAccessException
            HasDirectoryWriteAccess = False
+       Catch ex As PlatformNotSupportedException
+           HasDirectoryWriteAccess = Directory.Exists(sDirectoryPath)
        Catch ex As Exception
            Throw New ApplicationException($"Unable to determine whether the application has write access to the system folder '{sDirectoryPath}'", ex)
        End Try
    End Function
    ''' <summary>
-   ''' Arguments are: 0 input shapefile folder, 1 resolution, 2 workspace type, 3 passed to Shp2Gdb
+   ''' Arguments are: 0 input shapefile folder, 1 resolution, 2 workspace type (left out when only
+   ''' three are given, the template then being 2), 3 passed to Shp2Gdb
    ''' as the template argument, 4 update-domains flag, 5 update-template path, 6
    ''' unsupported-version flag. Any exception, including a missing argument, ends in an error box
    ''' and leaves the form open.
@@ -685,18 +689,18 @@ End Sub
 
            '-- legal values are: HIGH, MEDIUM, LOCAL
            sResolution = My.Application.CommandLineArgs.Item(1)
-           If My.Application.CommandLineArgs.Count = 3 Then
+           If My.Application.CommandLineArgs.Count > 3 Then
                sWorkSpaceEntry = UCase(My.Application.CommandLineArgs.Item(2))
            Else
-               sWorkSpaceEntry = "PGDB"
+               sWorkSpaceEntry = "FGDB"
            End If
 
-           sOutputGeodatabaseVersion = My.Application.CommandLineArgs.Item(3)
+           sOutputGeodatabaseVersion = My.Application.CommandLineArgs.Item(If(My.Application.CommandLineArgs.Count > 3, 3, 2))
 
            ' The last path segment names the database. "C:\NHD\Basin12" with PGDB gives
            ' "Basin12.mdb". A trailing backslash leaves an empty segment and a name of just the
            ' extension. The type is upper-cased above, so "pgdb" also matches.
-           Dim asNewGDB() As String = Split(sInShapes, "\")
+           Dim asNewGDB() As String = Split(sInShapes, IO.Path.DirectorySeparatorChar)
            'create name of new database based on input shape path
            If sWorkSpaceEntry = "PGDB" Then
                sGdbFileName = asNewGDB(UBound(asNewGDB)) & ".mdb"
@@ -774,7 +778,7 @@ End Sub
            Dim myEncoding As Text.Encoding
            Dim byteInvalidChars() As Byte
            '-- Conversion: Char to Byte
-           myEncoding = Text.Encoding.Unicode
+           myEncoding = System.Text.Encoding.Unicode
            ' The Unicode byte round trip gives back the same characters, which are then placed
            ' between square brackets to form the class.
            byteInvalidChars = myEncoding.GetBytes(InValidChars)

@@ -13,8 +13,8 @@ Imports VELVATEC.EVVALIN.NHDUtilities.XmlUtilities
 Friend Module modShp2Gdb
     ''' <summary>
     ''' Shared across calls. Shp2Gdb reuses a non-Nothing value without checking its path, while
-    ''' GetShapeFileWorkspaceVersion compares PathName and reopens on a difference. After a
-    ''' conversion it points at the last dataset subfolder opened.
+    ''' GetShapeFileWorkspaceVersion compares PathName and reopens on a difference. A conversion
+    ''' points it at each dataset subfolder in turn and clears it when it ends.
     ''' </summary>
     Public _pFeatureWorkspace_In As IFeatureWorkspace = Nothing
     Public _pFeatureWorkspace_Out As IFeatureWorkspace
@@ -174,17 +174,17 @@ Friend Module modShp2Gdb
                                                       $"{sSchemaVersion} - unsupported", False) Then
                     If bUnsupportedSchema Then
                         sAlertMessage = $"ALERT! - Data schema flagged as '{sSchemaVersion} - unsupported'!"
-                        SessionHandler.Log(sAlertMessage, LogLevel.Warn, Log, Nothing)
+                        SessionHandler.Log(sAlertMessage, LogLevel.Warning, Log, Nothing)
                     Else
                         sAlertMessage =
                             "ALERT! - database domain(s) updated to account for unsupported value(s).  " &
                             $"Data schema flagged as '{sSchemaVersion} - unsupported'!"
-                        SessionHandler.Log(sAlertMessage, LogLevel.Warn, Log, Nothing)
+                        SessionHandler.Log(sAlertMessage, LogLevel.Warning, Log, Nothing)
                     End If
                 ElseIf sSchemaVersion.Contains("unsupported") Then
                     sAlertMessage =
                         "ALERT! - database domain(s) updated to account for unsupported value(s)."
-                    SessionHandler.Log(sAlertMessage, LogLevel.Warn, Log, Nothing)
+                    SessionHandler.Log(sAlertMessage, LogLevel.Warning, Log, Nothing)
                 End If
             End If
 
@@ -218,6 +218,7 @@ Friend Module modShp2Gdb
         Finally
             ' The log session is closed on success and on failure.
             SessionHandler.CloseSession(Log)
+            _pFeatureWorkspace_In = Nothing
         End Try
         Return bSuccess
     End Function
@@ -378,7 +379,7 @@ Friend Module modShp2Gdb
                                                                 $"WARNING: No Matching Domain Value in output field: {pField.Name} " &
                                                                 $"for source record (ObjectID:{pFeatureIn.OID}) " &
                                                                 $"and non-null source value '{oShapeValue_In}'",
-                                                                LogLevel.Warn, Log, Nothing)
+                                                                LogLevel.Warning, Log, Nothing)
                                                             iCount_Problem += 1
                                                         End If
                                                     End If
@@ -416,7 +417,7 @@ Friend Module modShp2Gdb
                     Catch ex As Exception
                         iCount_Problem += 1
                         SessionHandler.Log($"WARNING: Failure at Source record with objectid = {pFeatureIn.OID}",
-                                           LogLevel.Warn, Log, ex)
+                                           LogLevel.Warning, Log, ex)
                     End Try
 
                     pFeatureCursorOut.Flush()
@@ -545,7 +546,7 @@ Friend Module modShp2Gdb
                                                         $"WARNING: No Matching Domain Value in output field '{pField.Name}' " &
                                                                 $"for source record (ObjectID:{pRowIn.OID}) " &
                                                                 $"and non-null source value '{oShapeValue_In}'",
-                                                                LogLevel.Warn, Log, Nothing)
+                                                                LogLevel.Warning, Log, Nothing)
                                                     iCount_Problem += 1
                                                 End If
                                             End If
@@ -581,7 +582,7 @@ Friend Module modShp2Gdb
                             iCount_Problem += 1
                             SessionHandler.Log(
                                 $"WARNING: Failed on record with objectid = {pRowIn.OID}.",
-                                LogLevel.Warn, Log, Nothing)
+                                LogLevel.Warning, Log, Nothing)
                             ' Advance the cursor here as well, or the loop would retry the same
                             ' row forever.
                             pRowIn = pCursorIn.NextRow
@@ -1175,7 +1176,7 @@ Friend Module modShp2Gdb
                                         pName_Workspace As IName)
         Try
             SessionHandler.Log("Conflicts identified generating export schema template mapping (attempting to resolve)...",
-                               LogLevel.Warn, Log, Nothing)
+                               LogLevel.Warning, Log, Nothing)
 
             pEnumNameMapping.Reset()
 
@@ -1473,10 +1474,7 @@ Friend Module modShp2Gdb
                         Dim pRand As New Random
                         For Each sName_New As String In NewNames
                             Dim sCode_New As String = String.Empty
-                            Do While (String.IsNullOrEmpty(sCode_New) OrElse
-                                      (Not String.IsNullOrEmpty(sCode_New)) AndAlso
-                                      (Not lstValues.Contains(sCode_New)) AndAlso
-                                      (Not lstCodes_New.Contains(sCode_New)))
+                            Do While String.IsNullOrEmpty(sCode_New) OrElse lstValues.Contains(sCode_New) OrElse lstCodes_New.Contains(sCode_New)
                                 'generate a random code
                                 Dim pStringBuilder As New System.Text.StringBuilder
                                 For index As Integer = 0 To iMaxLength - 1
@@ -1487,8 +1485,8 @@ Friend Module modShp2Gdb
                                 Next
 
                                 sCode_New = pStringBuilder.ToString
-                                If Not lstCodes_New.Contains(sCode_New) Then lstCodes_New.Add(sCode_New)
                             Loop
+                            lstCodes_New.Add(sCode_New)
 
                             'Add the code and new name to the domain
                             CodedValueDomain.AddCode(sCode_New, sName_New)

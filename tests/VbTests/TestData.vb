@@ -40,13 +40,14 @@ Public Module TestData
         Return DirectCast(pLine, IPolyline)
     End Function
 
-    ''' <summary>Runs pAction while a timer answers the first modal form of type T with pAnswer.</summary>
+    ''' <summary>Runs pAction while a timer answers the modal form of type T it opens with pAnswer.</summary>
     Public Function Answering(Of T As Form)(pAnswer As Action(Of T), pAction As Action) As Boolean
         Dim bSeen As Boolean = False
         Dim pTimer As New Timer With {.Interval = 100}
         AddHandler pTimer.Tick, Sub()
-                                    Dim pForm = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                    If pForm Is Nothing OrElse Not pForm.Visible Then Exit Sub
+                                    ' The newest visible form is the modal one.
+                                    Dim pForm = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(x) x.Visible)
+                                    If pForm Is Nothing Then Exit Sub
                                     pTimer.Stop()
                                     bSeen = True
                                     pAnswer(pForm)

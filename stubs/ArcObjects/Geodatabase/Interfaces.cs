@@ -31,7 +31,7 @@ namespace ESRI.ArcGIS.Geodatabase
         bool Exists();
     }
     public interface IWorkspace2 { bool NameExists(esriDatasetType type, string name); bool get_NameExists(esriDatasetType type, string name); }
-    public interface IFeatureWorkspace
+    public partial interface IFeatureWorkspace
     {
         ITable OpenTable(string name);
         IFeatureClass OpenFeatureClass(string name);
@@ -67,14 +67,14 @@ namespace ESRI.ArcGIS.Geodatabase
     public interface IGeoDataset { ISpatialReference SpatialReference { get; } IEnvelope Extent { get; } }
     public interface IEnumDataset { IDataset Next(); void Reset(); }
     public interface IEnumDatasetName { IDatasetName Next(); void Reset(); }
-    public interface IDatasetName
+    public partial interface IDatasetName
     {
         string Name { get; set; }
         esriDatasetType Type { get; }
         string Category { get; }
         IWorkspaceName WorkspaceName { get; set; }
     }
-    public interface IFeatureClassName { IDatasetName FeatureDatasetName { get; set; } esriFeatureType FeatureType { get; } esriGeometryType ShapeType { get; } string ShapeFieldName { get; } }
+    public interface IFeatureClassName { IDatasetName FeatureDatasetName { get; set; } esriFeatureType FeatureType { get; set; } esriGeometryType ShapeType { get; set; } string ShapeFieldName { get; set; } }
     public interface ITableName { }
     public interface IFeatureDatasetName { }
     public interface IWorkspaceName
@@ -105,7 +105,7 @@ namespace ESRI.ArcGIS.Geodatabase
         void DeleteField(IField field);
     }
     public interface IObjectClass : IClass { int ObjectClassID { get; } string AliasName { get; } }
-    public interface ITable : IClass
+    public partial interface ITable : IClass
     {
         int RowCount(IQueryFilter filter);
         ICursor Search(IQueryFilter filter, bool recycling);
@@ -118,7 +118,7 @@ namespace ESRI.ArcGIS.Geodatabase
         void UpdateSearchedRows(IQueryFilter filter, IRowBuffer buffer);
         ISelectionSet Select(IQueryFilter filter, esriSelectionType type, esriSelectionOption option, IWorkspace selectionContainer);
     }
-    public interface IFeatureClass : IObjectClass
+    public partial interface IFeatureClass : IObjectClass
     {
         esriGeometryType ShapeType { get; }
         string ShapeFieldName { get; }
@@ -145,7 +145,7 @@ namespace ESRI.ArcGIS.Geodatabase
     public interface IFeatureCursor { IFields Fields { get; } int FindField(string name); IFeature NextFeature(); object InsertFeature(IFeatureBuffer buffer); void UpdateFeature(IFeature feature); void DeleteFeature(); void Flush(); }
 
     public interface IFields { int FieldCount { get; } Indexed<int, IField> Field { get; } IField get_Field(int index); int FindField(string name); int FindFieldByAliasName(string name); }
-    public interface IFieldsEdit : IFields { int FieldCount_2 { set; } Indexed<int, IField> Field_2 { get; } void set_Field(int index, IField field); void AddField(IField field); void DeleteField(IField field); void DeleteAllFields(); }
+    public interface IFieldsEdit : IFields { new int FieldCount { get; set; } int FieldCount_2 { set; } Indexed<int, IField> Field_2 { get; } void set_Field(int index, IField field); void AddField(IField field); void DeleteField(IField field); void DeleteAllFields(); }
     public interface IField
     {
         string Name { get; }
@@ -177,6 +177,8 @@ namespace ESRI.ArcGIS.Geodatabase
         object DefaultValue_2 { set; }
         IDomain Domain_2 { set; }
         IGeometryDef GeometryDef_2 { set; }
+        // VB sets these by their plain names (pFieldEdit.Name = ...)
+        new string Name { get; set; } new string AliasName { get; set; } new esriFieldType Type { get; set; } new int Length { get; set; } new int Precision { get; set; } new int Scale { get; set; } new bool IsNullable { get; set; } new IGeometryDef GeometryDef { get; set; }
     }
     public interface IGeometryDef { esriGeometryType GeometryType { get; } bool HasZ { get; } bool HasM { get; } ISpatialReference SpatialReference { get; } int GridCount { get; } }
     public interface IGeometryDefEdit : IGeometryDef
@@ -187,6 +189,7 @@ namespace ESRI.ArcGIS.Geodatabase
         ISpatialReference SpatialReference_2 { set; }
         int GridCount_2 { set; }
         int AvgNumPoints_2 { set; }
+        new esriGeometryType GeometryType { get; set; } new bool HasZ { get; set; } new bool HasM { get; set; } new ISpatialReference SpatialReference { get; set; }
     }
 
     public interface IQueryFilter { string WhereClause { get; set; } string SubFields { get; set; } void AddField(string name); }

@@ -25,6 +25,7 @@ namespace ESRI.ArcGIS.Geodatabase
         public string Name_2 { set { Name = value; } }
         public string AliasName_2 { set { _alias = value; } }
         public esriFieldType Type_2 { set { Type = value; if (value == esriFieldType.esriFieldTypeOID || value == esriFieldType.esriFieldTypeGeometry) { Required = true; } if (value == esriFieldType.esriFieldTypeOID) { Editable = false; IsNullable = false; } } }
+        esriFieldType IFieldEdit.Type { get { return Type; } set { Type_2 = value; } }
         public int Length_2 { set { Length = value; } }
         public int Precision_2 { set { Precision = value; } }
         public int Scale_2 { set { Scale = value; } }
@@ -50,8 +51,8 @@ namespace ESRI.ArcGIS.Geodatabase
         internal readonly List<IField> List = new List<IField>();
         public Fields() { }
         internal Fields(IEnumerable<IField> fields) { List.AddRange(fields); }
-        public int FieldCount { get { return List.Count; } }
-        public Indexed<int, IField> Field { get { return new Indexed<int, IField>(get_Field); } }
+        public int FieldCount { get { return List.Count; } set { FieldCount_2 = value; } }
+        public Indexed<int, IField> Field { get { return new Indexed<int, IField>(get_Field, set_Field); } }
         public IField get_Field(int index) { return List[index]; }
         public int FindField(string name)
         {
@@ -89,7 +90,7 @@ namespace ESRI.ArcGIS.Geodatabase
     }
     public class GeometryDefClass : GeometryDef { }
 
-    public class CodedValueDomain : IDomain, ICodedValueDomain2
+    public partial class CodedValueDomain : IDomain, ICodedValueDomain2
     {
         internal readonly List<KeyValuePair<object, string>> Codes = new List<KeyValuePair<object, string>>();
         public string Name { get; set; }
@@ -105,7 +106,12 @@ namespace ESRI.ArcGIS.Geodatabase
         public object get_Value(int index) { return Codes[index].Key; }
         Indexed<int, string> ICodedValueDomain.Name { get { return new Indexed<int, string>(get_Name); } }
         public string get_Name(int index) { return Codes[index].Value; }
-        public void AddCode(object value, string name) { Codes.Add(new KeyValuePair<object, string>(GdbValue.ToFieldType(value, FieldType), name)); }
+        public void AddCode(object value, string name)
+        {
+            var v = GdbValue.ToFieldType(value, FieldType);
+            if (Codes.Exists(c => object.Equals(c.Key, v))) throw new ArgumentException("Code " + v + " is already in domain " + Name);
+            Codes.Add(new KeyValuePair<object, string>(v, name));
+        }
         public void DeleteCode(object value) { Codes.RemoveAll(c => object.Equals(c.Key, GdbValue.ToFieldType(value, FieldType))); }
     }
     public class CodedValueDomainClass : CodedValueDomain { }

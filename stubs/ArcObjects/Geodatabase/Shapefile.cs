@@ -175,15 +175,22 @@ namespace ESRI.ArcGIS.Geodatabase
         }
         public IWorkspace OpenFromFile(string fileName, int hWnd)
         {
-            string path = GdbWorkspace.Norm(fileName);
+            string path = Resolve(GdbWorkspace.Norm(fileName));
             if (!IsWorkspace(path)) throw new IOException("Not a shapefile workspace: " + fileName);
             return new ShapefileWorkspace(path, this);
         }
         public IWorkspace Open(IPropertySet connectionProperties, int hWnd) { return OpenFromFile(Convert.ToString(connectionProperties.GetProperty("DATABASE")), hWnd); }
         public bool IsWorkspace(string fileName)
         {
-            string path = GdbWorkspace.Norm(fileName);
+            string path = Resolve(GdbWorkspace.Norm(fileName));
             return Directory.Exists(path) && !File.Exists(Path.Combine(path, "gdb.sqlite"));
+        }
+        // Folder names match in any case, as on Windows: the code opens "Hydrography" where an export wrote "hydrography".
+        static string Resolve(string path)
+        {
+            string parent = Path.GetDirectoryName(path);
+            if (Directory.Exists(path) || parent == null || !Directory.Exists(parent = Resolve(parent))) return path;
+            return Directory.GetDirectories(parent).FirstOrDefault(d => string.Equals(Path.GetFileName(d), Path.GetFileName(path), StringComparison.OrdinalIgnoreCase)) ?? path;
         }
         public esriWorkspaceType WorkspaceType { get { return esriWorkspaceType.esriFileSystemWorkspace; } }
     }

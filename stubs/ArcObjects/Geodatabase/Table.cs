@@ -247,7 +247,7 @@ namespace ESRI.ArcGIS.Geodatabase
         public void ChangeSchemaLock(esriSchemaLock schemaLock) { }
     }
 
-    public class GdbRow : IFeature, IFeatureBuffer
+    public partial class GdbRow : IFeature, IFeatureBuffer
     {
         internal readonly GdbTable T;
         internal object[] Vals;

@@ -97,6 +97,7 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         public object OpenItem(string name)
         {
             object o;
+            name = Local(name);
             if (Opened.TryGetValue(name, out o)) return o;
             var it = Item(name);
             if (it == null && LoadItem(name)) it = Item(name);
@@ -223,7 +224,7 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         public virtual string Category { get { return PathName.EndsWith(".mdb", StringComparison.OrdinalIgnoreCase) ? "Personal Geodatabase" : "File Geodatabase"; } }
         esriDatasetType IDataset.Type { get { return esriDatasetType.esriDTContainer; } }
         public IWorkspace Workspace { get { return this; } }
-        public IName FullName { get { return new WorkspaceName { PathName = PathName, Factory = WorkspaceFactory }; } }
+        public IName FullName { get { return new WorkspaceName { PathName = PathName, Factory = WorkspaceFactory, WorkspaceFactoryProgID = System.Runtime.InteropServices.Marshal.GenerateProgIdForType(WorkspaceFactory.GetType()) }; } }
         public string BrowseName { get { return Name; } set { } }
         public IEnumDataset Subsets { get { return get_Datasets(esriDatasetType.esriDTAny); } }
         public bool CanDelete() { return false; }
@@ -261,7 +262,7 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         }
     }
 
-    public class GdbName : IName, IDatasetName, IFeatureClassName, ITableName, IFeatureDatasetName
+    public partial class GdbName : IName, IDatasetName, IFeatureClassName, ITableName, IFeatureDatasetName
     {
         readonly GdbWorkspace _ws;
         internal GdbName(GdbWorkspace ws, string name, esriDatasetType type) { _ws = ws; Name = name; Type = type; }

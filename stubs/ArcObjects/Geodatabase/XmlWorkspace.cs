@@ -12,16 +12,16 @@ using ESRI.ArcGIS.Geometry;
 
 namespace ESRI.ArcGIS.GeoDatabaseDistributed
 {
-    public interface INameMapping { string Name { get; } string TargetName { get; set; } bool NameConflicts { get; } esriDatasetType DatasetType { get; } }
+    public partial interface INameMapping { string Name { get; } string TargetName { get; set; } bool NameConflicts { get; } esriDatasetType DatasetType { get; } }
     public interface IEnumNameMapping { INameMapping Next(); void Reset(); }
     public interface IGdbXmlImport
     {
         bool GenerateNameMapping(string xmlPath, IWorkspace targetWorkspace, out IEnumNameMapping enumNameMapping);
         void ImportWorkspace(string xmlPath, IEnumNameMapping enumNameMapping, IWorkspace targetWorkspace, bool schemaOnly);
     }
-    public interface IGdbXmlExport { void ExportWorkspaceSchema(IWorkspace workspace, string xmlPath, bool binaryGeometry, bool compressed, bool retrieveMetadata = false); }
+    public partial interface IGdbXmlExport { void ExportWorkspaceSchema(IWorkspace workspace, string xmlPath, bool binaryGeometry, bool compressed, bool retrieveMetadata = false); }
 
-    public class NameMapping : INameMapping
+    public partial class NameMapping : INameMapping
     {
         public string Name { get; internal set; }
         public string TargetName { get; set; }
@@ -176,7 +176,7 @@ namespace ESRI.ArcGIS.GeoDatabaseDistributed
     }
     public class GdbImporterClass : GdbImporter { }
 
-    public class GdbExporter : IGdbXmlExport
+    public partial class GdbExporter : IGdbXmlExport
     {
         public void ExportWorkspaceSchema(IWorkspace workspace, string xmlPath, bool binaryGeometry, bool compressed, bool retrieveMetadata = false)
         {

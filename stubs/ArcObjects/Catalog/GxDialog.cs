@@ -1,0 +1,114 @@
+// Stand-in for ArcObjects' catalog dialog (GxDialog) with its objects and filters (not ESRI's
+// assemblies): a plain WinForms dialog where the user gives paths, one a line (several only when
+// AllowMultiSelect), each checked against the chosen filter; every chosen path is a GxObject.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using ESRI.ArcGIS.Catalog;
+using ESRI.ArcGIS.DataSourcesFile;
+using ESRI.ArcGIS.DataSourcesGDB;
+using ESRI.ArcGIS.Geodatabase;
+
+namespace ESRI.ArcGIS.Catalog
+{
+    public interface IGxObject { string Name { get; } string FullName { get; } string BaseName { get; } IGxObject Parent { get; } }
+    public interface IEnumGxObject { IGxObject Next(); void Reset(); }
+    public interface IGxDatabase2 { IWorkspace Workspace { get; } }
+    public interface IGxObjectFilter { string Name { get; } bool CanChooseObject(IGxObject gxObject); }
+
+    /// <summary>The catalog object at a path; as IGxDatabase2 it opens the workspace there.</summary>
+    public partial class GxObject : IGxObject, IGxDatabase2
+    {
+        public GxObject(string path) { FullName = GdbWorkspace.Norm(path); }
+        public string FullName { get; private set; }
+        public string Name { get { return Path.GetFileName(FullName); } }
+        public string BaseName { get { return Path.GetFileNameWithoutExtension(FullName); } }
+        public IGxObject Parent { get { var d = Path.GetDirectoryName(FullName); return d == null ? null : new GxObject(d); } }
+        public IWorkspace Workspace { get { return Factory(FullName).OpenFromFile(FullName, 0); } }
+        internal static IWorkspaceFactory Factory(string path)
+        {
+            if (path.EndsWith(".sde", StringComparison.OrdinalIgnoreCase)) return new SdeWorkspaceFactory();
+            if (path.EndsWith(".mdb", StringComparison.OrdinalIgnoreCase)) return new AccessWorkspaceFactory();
+            if (path.EndsWith(".gdb", StringComparison.OrdinalIgnoreCase)) return new FileGDBWorkspaceFactory();
+            return new ShapefileWorkspaceFactory();
+        }
+    }
+    internal class EnumGxObject : IEnumGxObject
+    {
+        readonly List<IGxObject> _l; int _i;
+        internal EnumGxObject(List<IGxObject> l) { _l = l; }
+        public IGxObject Next() { return _i < _l.Count ? _l[_i++] : null; }
+        public void Reset() { _i = 0; }
+    }
+
+    public class GxFilterFileGeodatabases : IGxObjectFilter
+    {
+        public string Name { get { return "File Geodatabases"; } }
+        public bool CanChooseObject(IGxObject gxObject) { return new FileGDBWorkspaceFactory().IsWorkspace(gxObject.FullName); }
+    }
+    /// <summary>Geodatabases, connection files and shapefile folders.</summary>
+    public class GxFilterWorkspaces : IGxObjectFilter
+    {
+        public string Name { get { return "Workspaces"; } }
+        public bool CanChooseObject(IGxObject gxObject) { return GxObject.Factory(gxObject.FullName).IsWorkspace(gxObject.FullName); }
+    }
+}
+
+namespace ESRI.ArcGIS.CatalogUI
+{
+    public interface IGxDialog
+    {
+        string Title { get; set; }
+        string ButtonCaption { get; set; }
+        bool AllowMultiSelect { get; set; }
+        IGxObjectFilter ObjectFilter { get; set; }
+        bool DoModalOpen(int parentWindow, ref IEnumGxObject selection);
+    }
+    public interface IGxObjectFilterCollection { void AddFilter(IGxObjectFilter filter, bool defaultFilter); }
+
+    public class GxDialog : Form, IGxDialog, IGxObjectFilterCollection
+    {
+        readonly TextBox _paths = new TextBox { Name = "txtPaths", Multiline = true, AcceptsReturn = true, ScrollBars = ScrollBars.Vertical, Location = new Point(10, 28), Size = new Size(460, 90) };
+        readonly ComboBox _filters = new ComboBox { Name = "cboFilter", DropDownStyle = ComboBoxStyle.DropDownList, DisplayMember = "Name", Location = new Point(10, 126), Size = new Size(300, 21) };
+        readonly Label _message = new Label { Name = "lblMessage", ForeColor = Color.DarkRed, Location = new Point(10, 154), Size = new Size(460, 30) };
+        readonly Button _ok = new Button { Name = "btnOK", Text = "Open", Location = new Point(314, 190), Size = new Size(75, 23) };
+        List<IGxObject> _chosen;
+
+        public GxDialog()
+        {
+            ClientSize = new Size(480, 222); FormBorderStyle = FormBorderStyle.FixedDialog; MinimizeBox = MaximizeBox = false; ShowInTaskbar = false; StartPosition = FormStartPosition.CenterScreen;
+            var cancel = new Button { Name = "btnCancel", Text = "Cancel", DialogResult = DialogResult.Cancel, Location = new Point(395, 190), Size = new Size(75, 23) };
+            _ok.Click += (s, e) => Choose();
+            CancelButton = cancel;
+            Controls.AddRange(new Control[] { new Label { Text = "Paths (one a line):", Location = new Point(10, 8), AutoSize = true }, _paths, _filters, _message, _ok, cancel });
+        }
+        public string Title { get { return Text; } set { Text = value; } }
+        public string ButtonCaption { get { return _ok.Text; } set { _ok.Text = value; } }
+        public bool AllowMultiSelect { get; set; }
+        public IGxObjectFilter ObjectFilter { get { return _filters.SelectedItem as IGxObjectFilter; } set { _filters.Items.Clear(); AddFilter(value, true); } }
+        public void AddFilter(IGxObjectFilter filter, bool defaultFilter) { _filters.Items.Add(filter); if (defaultFilter || _filters.SelectedIndex < 0) _filters.SelectedItem = filter; }
+
+        /// <summary>Shows the dialog; on OK selection holds the chosen objects, on Cancel it is left as it was.</summary>
+        public bool DoModalOpen(int parentWindow, ref IEnumGxObject selection)
+        {
+            if (ShowDialog() != DialogResult.OK) return false;
+            selection = new EnumGxObject(_chosen);
+            return true;
+        }
+
+        void Choose()
+        {
+            var objs = _paths.Lines.Select(l => l.Trim()).Where(l => l.Length > 0).Select(p => (IGxObject)new GxObject(p)).ToList();
+            var filter = ObjectFilter;
+            var bad = objs.FirstOrDefault(o => filter != null && !filter.CanChooseObject(o));
+            if (objs.Count == 0) _message.Text = "Give a path.";
+            else if (bad != null) _message.Text = "Not one of the " + filter.Name + ": " + bad.FullName;
+            else if (objs.Count > 1 && !AllowMultiSelect) _message.Text = "Give one path only.";
+            else { _chosen = objs; DialogResult = DialogResult.OK; }
+        }
+    }
+    public class GxDialogClass : GxDialog { }
+}
