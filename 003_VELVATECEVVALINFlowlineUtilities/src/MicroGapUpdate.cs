@@ -87,7 +87,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, toPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, toPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X.ToString() + "," + newPoint.Y.ToString()))
@@ -187,7 +187,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                             }
                         }
 
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
 
                     pt_str = fromPoint.X.ToString() + "," + fromPoint.Y.ToString();
@@ -196,7 +196,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, fromPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, fromPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X.ToString() + "," + newPoint.Y.ToString()))
@@ -296,7 +296,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                             }
                         }
 
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
                 }
 
@@ -430,7 +430,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     }
                 }
 
-                Marshal.ReleaseComObject(checkCursor);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                 string pt_str = fromPoint.X.ToString() + "," + fromPoint.Y.ToString();
 
@@ -529,7 +529,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                         }
                     }
 
-                    Marshal.ReleaseComObject(checkCursor);
+                    ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                 }
             }
             catch (Exception ex)
@@ -592,7 +592,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, toPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, toPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X.ToString() + "," + newPoint.Y.ToString()))
@@ -692,7 +692,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                             }
                         }
                         
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
 
                     pt_str = fromPoint.X.ToString() + "," + fromPoint.Y.ToString();
@@ -701,7 +701,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, fromPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, fromPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X.ToString() + "," + newPoint.Y.ToString()))
@@ -801,7 +801,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                             }
                         }
 
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
                 }
 
@@ -880,7 +880,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, toPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, toPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X + "," + newPoint.Y))
@@ -949,7 +949,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                                 }
                             }
                         }
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
 
                     pt_str = fromPoint.X + "," + fromPoint.Y;
@@ -958,7 +958,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     {
                         checkCursor = GeometryFunctions.GetUpdateFeatureCursor(fc, fromPoint);
                         pointArray = GeometryFunctions.GetPointArray(checkCursor);
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
 
                         newPoint = GeometryFunctions.FindMostCommonPoint(pointArray, fromPoint);
                         if (!featuresToIgnore.ContainsKey(newPoint.X + "," + newPoint.Y))
@@ -1027,7 +1027,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                                 }
                             }
                         }
-                        Marshal.ReleaseComObject(checkCursor);
+                        ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(checkCursor);
                     }
                 }
 

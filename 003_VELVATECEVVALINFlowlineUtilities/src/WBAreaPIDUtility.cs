@@ -83,7 +83,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                 testFeature = featureCursor.NextFeature();
             }
 
-            Marshal.ReleaseComObject(featureCursor);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
             featureCursor = _areaFeatureClass.Search(spatialFilter, false);
             testFeature = featureCursor.NextFeature();
             while (testFeature != null)
@@ -92,7 +92,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                 testFeature = featureCursor.NextFeature();
             }
 
-            Marshal.ReleaseComObject(featureCursor);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
 
             if (WBAreaPIDsFromDatabase.Count() == 0)
             {
@@ -175,7 +175,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     testFeature = searchResultsCursor.NextFeature();
                 }
 
-                Marshal.ReleaseComObject(searchResultsCursor);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(searchResultsCursor);
 
                 featureToMetaCursor.Flush();
 
@@ -279,7 +279,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                 testFeature = featureCursor.NextFeature();
             }
 
-            Marshal.ReleaseComObject(featureCursor);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
 
             foreach (string ftype in "460;436;336".Split(';'))
             {
@@ -303,7 +303,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                         testFeature = featureCursor.NextFeature();
                     }
 
-                    Marshal.ReleaseComObject(featureCursor);
+                    ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
                 }
             }
 
@@ -328,7 +328,7 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     testFeature = featureCursor.NextFeature();
                 }
 
-                Marshal.ReleaseComObject(featureCursor);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
             }
 
             if (bestWBAreaPID.Equals(string.Empty))
@@ -351,10 +351,10 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     testFeature = featureCursor.NextFeature();
                 }
 
-                Marshal.ReleaseComObject(featureCursor);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
             }
 
-            Marshal.ReleaseComObject(spatialFilter);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(spatialFilter);
             GC.Collect();
 
             return bestWBAreaPID;
@@ -377,8 +377,8 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
             IFeatureCursor featureCursor = _flowlineFeatureClass.Search(spatialFilter, false);
             IFeature testFeature = featureCursor.NextFeature();
 
-            Marshal.ReleaseComObject(spatialFilter);
-            Marshal.ReleaseComObject(featureCursor);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(spatialFilter);
+            ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
 
             if (testFeature == null)
             {
@@ -392,15 +392,15 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                     spatialFilter.SpatialRel = esriSpatialRelEnum.esriSpatialRelContains;
                     featureCursor = _flowlineFeatureClass.Search(spatialFilter, false);
                     testFeature = featureCursor.NextFeature();
-                    Marshal.ReleaseComObject(featureCursor);
+                    ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(featureCursor);
                 }
                 catch
                 {
                     testFeature = null;
                 }
                 
-                Marshal.ReleaseComObject(topologicalOperator);
-                Marshal.ReleaseComObject(spatialFilter);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(topologicalOperator);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(spatialFilter);
 
                 if (testFeature == null)
                 {
@@ -408,13 +408,13 @@ namespace VELVATEC.EVVALIN.FlowlineUtilities
                 }
                 else
                 {
-                    Marshal.ReleaseComObject(testFeature);
+                    ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(testFeature);
                     return true;
                 }
             }
             else
             {
-                Marshal.ReleaseComObject(testFeature);
+                ESRI.ArcGIS.ADF.ComReleaser.ReleaseCOMObject(testFeature);
                 return true;
             }
         }

@@ -65,7 +65,7 @@ Partial Public Class Form_MValues
     Private Sub btnShowHelp_Click(sender As System.Object, e As System.EventArgs) Handles btnShowHelp.Click
 
         Dim sAssemblyName As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name
-        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.MValues, False, sAssemblyName, Nothing)
+        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.NetwokManipulation_MValuesUtility, False, sAssemblyName, Nothing)
 
     End Sub
 
@@ -111,8 +111,8 @@ Partial Public Class Form_MValues
                     ' resolves one level higher, to the containing folder.
                     FileName_Log = String.Format("{0}_mvalues.log", pGxObject.Parent.Parent.BaseName)
 
-                    Me.txtLogFile.Text = SessionHandler.FilePath_Log
                     Log = SessionHandler.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType, Level.All, FileName_Log)
+                    Me.txtLogFile.Text = SessionHandler.FilePath_Log
                     ToolTip1.SetToolTip(txtLogFile, SessionHandler.FilePath_Log)
                 Else
                     ' When a non-dataset item is picked, any earlier valid selection is kept. Log
@@ -419,7 +419,7 @@ Partial Public Class Form_MValues
 
                 ' TryCast yields Nothing if the ProgID is unregistered. The resulting exception on
                 ' OpenFromFile is caught and reported as False.
-                pWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesFile.ArcInfoWorkspaceFactory")), IWorkspaceFactory2)
+                pWorkspaceFactory = TryCast(CreateObject("esriDataSourcesFile.ArcInfoWorkspaceFactory"), IWorkspaceFactory2)
                 pWorkspaceFactory.OpenFromFile(sPath, 0)
 
                 Return True
@@ -500,7 +500,7 @@ Partial Public Class Form_MValues
 
                 ' Opening the workspace is the test itself. Any failure, including a path that is
                 ' not a file GDB, returns False.
-                pWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")), IWorkspaceFactory2)
+                pWorkspaceFactory = TryCast(CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory"), IWorkspaceFactory2)
                 pWorkspaceFactory.OpenFromFile(sPath, 0)
 
                 Return True
@@ -534,7 +534,7 @@ Partial Public Class Form_MValues
 
                 ' Any failure to open, including the factory being unavailable, is reported as
                 ' False rather than thrown.
-                pWorkspaceFactory = TryCast(Activator.CreateInstance(Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")), IWorkspaceFactory2)
+                pWorkspaceFactory = TryCast(CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory"), IWorkspaceFactory2)
                 pWorkspaceFactory.OpenFromFile(sPath, 0)
 
                 Return True

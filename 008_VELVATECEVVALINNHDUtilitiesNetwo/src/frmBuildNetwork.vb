@@ -233,7 +233,7 @@ Public Class frmBuildNetwork
 
     Private Sub btnShowHelp_Click(sender As Object, e As EventArgs) Handles btnShowHelp.Click
         Dim sHelpFile As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
-        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.BuildNetwork, False, sHelpFile, Nothing)
+        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.NetwokManipulation_NetworkBuilder, False, sHelpFile, Nothing)
     End Sub
 
 End Class

@@ -19,8 +19,8 @@ Public Class GDBProcedures
     ''' <param name="gdbLocation">Personal GDB path</param>
     ''' <param name="name">GDB name</param>
     Public Shared Function CreateAccessGDB(ByVal gdbLocation As String, ByVal name As String) As IWorkspaceName
-        Dim factoryType As Type = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
-        Dim workspaceFactory As IWorkspaceFactory2 = CType(Activator.CreateInstance(factoryType), IWorkspaceFactory2)
+        Dim factoryType As String = "esriDataSourcesGDB.AccessWorkspaceFactory"
+        Dim workspaceFactory As IWorkspaceFactory2 = CType(CreateObject(factoryType), IWorkspaceFactory2)
         ' The connection properties are Nothing and the window handle is 0, so no extra options
         ' are passed and no parent window is given for any dialog.
         Return workspaceFactory.Create(gdbLocation, name, Nothing, 0)
@@ -31,8 +31,8 @@ Public Class GDBProcedures
     ''' <param name="gdbLocation">Geodatabase path</param>
     ''' <param name="name">GDB name</param>
     Public Shared Function CreateFileGDB(ByVal gdbLocation As String, ByVal name As String) As IWorkspaceName
-        Dim factoryType As Type = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
-        Dim workspaceFactory As IWorkspaceFactory = CType(Activator.CreateInstance(factoryType), IWorkspaceFactory)
+        Dim factoryType As String = "esriDataSourcesGDB.FileGDBWorkspaceFactory"
+        Dim workspaceFactory As IWorkspaceFactory = CType(CreateObject(factoryType), IWorkspaceFactory)
         Return workspaceFactory.Create(gdbLocation, name, Nothing, 0)
     End Function
     ''' <summary>
@@ -41,19 +41,19 @@ Public Class GDBProcedures
     ''' <param name="gdbLocation">Geodatabase path</param>
     ''' <param name="name">GDB name</param>
     Public Shared Function Create(ByVal gdbLocation As String, ByVal name As String) As IWorkspaceName2
-        Dim factoryType As Type = Nothing
+        Dim factoryType As String = Nothing
         ' The format is chosen from the extension of name: ".mdb" gives a personal geodatabase and
         ' ".gdb" a file geodatabase. Any other extension, or none, returns Nothing and creates
         ' nothing.
-        Dim extension As String = Path.GetExtension(name)
+        Dim extension As String = IO.Path.GetExtension(name)
         If extension = ".mdb" Then
-            factoryType = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
+            factoryType = "esriDataSourcesGDB.AccessWorkspaceFactory"
         ElseIf extension = ".gdb" Then
-            factoryType = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
+            factoryType = "esriDataSourcesGDB.FileGDBWorkspaceFactory"
         Else
             Return Nothing
         End If
-        Dim workspaceFactory As IWorkspaceFactory2 = CType(Activator.CreateInstance(factoryType), IWorkspaceFactory2)
+        Dim workspaceFactory As IWorkspaceFactory2 = CType(CreateObject(factoryType), IWorkspaceFactory2)
         Return CType(workspaceFactory.Create(gdbLocation, name, Nothing, 0), IWorkspaceName2)
     End Function
     ''' <summary>
@@ -61,17 +61,17 @@ Public Class GDBProcedures
     ''' </summary>
     ''' <param name="gdbLocation">gdbLocation</param>
     Public Shared Function OpenGDB(ByVal gdbLocation As String) As IWorkspace
-        Dim factoryType As Type = Nothing
+        Dim factoryType As String = Nothing
         ' The same extension rule applies to the full path. Callers must check for Nothing.
-        Dim extension As String = Path.GetExtension(gdbLocation)
+        Dim extension As String = IO.Path.GetExtension(gdbLocation)
         If extension = ".mdb" Then
-            factoryType = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
+            factoryType = "esriDataSourcesGDB.AccessWorkspaceFactory"
         ElseIf extension = ".gdb" Then
-            factoryType = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
+            factoryType = "esriDataSourcesGDB.FileGDBWorkspaceFactory"
         Else
             Return Nothing
         End If
-        Dim workspaceFactory As IWorkspaceFactory2 = CType(Activator.CreateInstance(factoryType), IWorkspaceFactory2)
+        Dim workspaceFactory As IWorkspaceFactory2 = CType(CreateObject(factoryType), IWorkspaceFactory2)
         Return workspaceFactory.OpenFromFile(gdbLocation, 0)
     End Function
 
@@ -80,10 +80,10 @@ Public Class GDBProcedures
     ''' </summary>
     ''' <param name="covLocation">Arc info coverage path</param>
     Public Shared Function OpenCov(ByVal covLocation As String) As IWorkspace
-        Dim extension As String = Path.GetExtension(covLocation)
+        Dim extension As String = IO.Path.GetExtension(covLocation)
 
-        Dim factoryType As Type = Type.GetTypeFromProgID("esriDataSourcesFile.ArcInfoWorkspaceFactory.1")
-        Dim workspaceFactory As IWorkspaceFactory2 = CType(Activator.CreateInstance(factoryType), IWorkspaceFactory2)
+        Dim factoryType As String = "esriDataSourcesFile.ArcInfoWorkspaceFactory.1"
+        Dim workspaceFactory As IWorkspaceFactory2 = CType(CreateObject(factoryType), IWorkspaceFactory2)
         Return (workspaceFactory.OpenFromFile(covLocation, 0))
     End Function
     ''' <summary>

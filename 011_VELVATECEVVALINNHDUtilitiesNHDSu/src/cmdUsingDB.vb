@@ -179,6 +179,7 @@ Public Class cmdUsingDB
 			If pFeatureClass Is Nothing Then
 				MsgBox(String.Concat("Error loading NHDFlowline in ", NHDAppState.DatabasePath, "."))
 				MsgBox("Cannot continue if geodatabase does not have a flowline layer.")
+				frmStatus.Hide()
 				GoTo ExitRoutine
 			Else
 				'Update Base Map Layers

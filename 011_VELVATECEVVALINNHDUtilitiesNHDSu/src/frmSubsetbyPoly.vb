@@ -442,6 +442,7 @@ Friend Class frmSubsetbyPoly
             If pGeoDatabase.OpenDB(NHDAppState.DatabasePath) <> 1 Then
                 MsgBox("Could not open geodatabase: " & NHDAppState.DatabasePath)
                 Me.Close()
+                Exit Sub
             End If
 
 

@@ -27,10 +27,12 @@ Public Class frmAOISelector
     ''' <remarks>Windows event auto-generated.</remarks>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles btnOK.Click
-        ' Only HU4 and HU8 are mapped. Any other state warns, clears the radios and leaves _choice
+        ' HU4, HU6 and HU8 are mapped. Any other state warns, clears the radios and leaves _choice
         ' unchanged before closing.
         If rdoHU4.Checked Then
             _choice = MISC.Enums.enhd_WbdAoi.HU4
+        ElseIf rdoHU6.Checked Then
+            _choice = MISC.Enums.enhd_WbdAoi.HU6
         ElseIf rdoHU8.Checked Then
             _choice = MISC.Enums.enhd_WbdAoi.HU8
         Else

@@ -75,21 +75,21 @@ Namespace Classes
   ''' </remarks>
   Private Shared Function OpenGDB(sGdbLocation As String) As IWorkspace
    Try
-    Dim pWorkspaceType As Type
+    Dim pWorkspaceType As String
     ' Any other extension returns Nothing instead of throwing. A path with a trailing separator,
     ' such as "C:\data\x.gdb\", has an empty extension and also returns Nothing.
     Select Case System.IO.Path.GetExtension(sGdbLocation)
      Case ".mdb"
-      pWorkspaceType = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
+      pWorkspaceType = "esriDataSourcesGDB.AccessWorkspaceFactory"
      Case ".gdb"
-      pWorkspaceType = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
+      pWorkspaceType = "esriDataSourcesGDB.FileGDBWorkspaceFactory"
      Case Else
       Return Nothing
     End Select
 
-    ' The factory is created from its ProgID. If that ProgID is not registered, the type is
-    ' Nothing, creation throws, and the caller gets "Error Opening GDB".
-    Dim pWorkspaceFactory2 As IWorkspaceFactory2 = DirectCast(Activator.CreateInstance(pWorkspaceType), IWorkspaceFactory2)
+    ' The factory is created from its ProgID. If that ProgID is not registered, creation
+    ' throws, and the caller gets "Error Opening GDB".
+    Dim pWorkspaceFactory2 As IWorkspaceFactory2 = DirectCast(CreateObject(pWorkspaceType), IWorkspaceFactory2)
     ' A window handle of 0 gives any factory dialog no parent window.
     Return pWorkspaceFactory2.OpenFromFile(sGdbLocation, 0)
    Catch ex As Exception

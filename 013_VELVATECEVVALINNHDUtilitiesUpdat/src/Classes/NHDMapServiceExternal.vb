@@ -175,7 +175,7 @@ Namespace Classes
 
             Catch ex As Exception
                 oExternalFlowlines.Clear()
-                SessionHandler.Log(String.Format("Map Service Query Failure (PermID: '{0}')", sPermId_Internal), LogLevel.ERR,
+                SessionHandler.Log(String.Format("Map Service Query Failure (PermID: '{0}')", sPermId_Internal), LogLevel.Error,
                                    Me.Log, ex)
                 Throw New ApplicationException("error while acquiring external connections...", ex)
             End Try
@@ -335,7 +335,7 @@ Namespace Classes
                     ' instead.
                     If (bFailedAttempt AndAlso iAttempt <= Me.MaxReAttempts) Then
                         SessionHandler.Log(String.Format("Query vs. map service {0} from PermID '{1}' failed ", sUrl, sPermId) &
-                                           String.Format("(attempt #{0})", iAttempt), LogLevel.WARN, Me.Log, Nothing)
+                                           String.Format("(attempt #{0})", iAttempt), LogLevel.Warning, Me.Log, Nothing)
                         Task.Delay(aReattemptSleepIntervals(iAttempt - 1)).Wait()
                     End If
                 End Try

@@ -217,7 +217,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class PolygonLabelPlacementDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
 
         ''' <summary>
         ''' Has no Specified flag, so the Type element is always written. If it was never set, the
@@ -246,7 +246,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class LineLabelPlacementDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
 
         ''' <summary>
         ''' Has no Specified flag, so the Type element is always written. If it was never set, the
@@ -275,7 +275,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class PointLabelPlacementDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.LabelPlacementDescription
 
         ''' <summary>
         ''' Has no Specified flag, so the Type element is always written. If it was never set, the
@@ -327,7 +327,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class JoinTableSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
 
         ''' <summary>
         ''' Both sides are typed as the base class, so either side may itself be a
@@ -425,7 +425,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class MapTableSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
 
         ''' <summary>
         ''' MapTableID has no Specified flag and is always written, with 0 when never set. A sent 0
@@ -477,7 +477,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class DataSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.MapServerSourceDescription
 
         Private workspaceIDField As String
 
@@ -502,7 +502,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class RasterDataSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
 
         Private rasterNameField As String
 
@@ -527,7 +527,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class QueryTableDataSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
 
         ''' <summary>
         ''' Query and OIDFields are sent as given. A null value omits its element.
@@ -597,7 +597,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class TableDataSourceDescription
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.DataSourceDescription
 
         ''' <summary>
         ''' A null TableName or VersionName omits its element.
@@ -667,7 +667,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public MustInherit Class GraphicElement
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Element
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Element
 
         Protected Sub New()
             MyBase.New()
@@ -723,7 +723,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class SymbolBorder
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Border
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Border
 
         ''' <summary>
         ''' HorizontalGap and VerticalGap have no Specified flag and are always written, with 0 when
@@ -813,7 +813,7 @@ Namespace NHDHigh_External
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.esri.com/schemas/ArcGIS/10.8")>
     Public Class SymbolBackground
-        Inherits VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Background
+        Inherits Global.VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.NHDHigh_External.Background
 
         ''' <summary>
         ''' Like the border gaps, these Doubles have no Specified flag and are always written, with

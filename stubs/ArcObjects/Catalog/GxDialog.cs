@@ -36,6 +36,24 @@ namespace ESRI.ArcGIS.Catalog
             return new ShapefileWorkspaceFactory();
         }
     }
+    public interface IGxDataset { IDataset Dataset { get; } IDatasetName DatasetName { get; } }
+    /// <summary>A dataset inside a workspace: a path below a geodatabase or connection file (X.gdb/Hydrography/NHDFlowline), or a shapefile.</summary>
+    public class GxDataset : GxObject, IGxDataset
+    {
+        readonly string _ws;
+        GxDataset(string path, string ws) : base(path) { _ws = ws; }
+        /// <summary>The catalog object at a path: a GxDataset when the path is not a workspace but lies in one.</summary>
+        internal static IGxObject At(string path)
+        {
+            var o = new GxObject(path);
+            if (Factory(o.FullName).IsWorkspace(o.FullName)) return o;
+            for (var d = Path.GetDirectoryName(o.FullName); d != null; d = Path.GetDirectoryName(d))
+                if (Factory(d).IsWorkspace(d)) return new GxDataset(o.FullName, d);
+            return o;
+        }
+        public IDataset Dataset { get { return (IDataset)((GdbWorkspace)Factory(_ws).OpenFromFile(_ws, 0)).OpenItem(FullName.EndsWith(".shp", StringComparison.OrdinalIgnoreCase) ? BaseName : Name); } }
+        public IDatasetName DatasetName { get { return (IDatasetName)Dataset.FullName; } }
+    }
     internal class EnumGxObject : IEnumGxObject
     {
         readonly List<IGxObject> _l; int _i;
@@ -49,6 +67,21 @@ namespace ESRI.ArcGIS.Catalog
         public string Name { get { return "File Geodatabases"; } }
         public bool CanChooseObject(IGxObject gxObject) { return new FileGDBWorkspaceFactory().IsWorkspace(gxObject.FullName); }
     }
+    public class GxFilterFeatureClasses : IGxObjectFilter
+    {
+        public string Name { get { return "Feature Classes"; } }
+        public bool CanChooseObject(IGxObject gxObject)
+        {
+            var d = gxObject as IGxDataset;
+            try { return d != null && d.Dataset.Type == esriDatasetType.esriDTFeatureClass; } catch (Exception) { return false; }
+        }
+    }
+    public class GxFilterPersonalGeodatabases : IGxObjectFilter
+    {
+        public string Name { get { return "Personal Geodatabases"; } }
+        public bool CanChooseObject(IGxObject gxObject) { return new AccessWorkspaceFactory().IsWorkspace(gxObject.FullName); }
+    }
+    public class GxFilterPersonalGeodatabasesClass : GxFilterPersonalGeodatabases { }
     /// <summary>Geodatabases, connection files and shapefile folders.</summary>
     public class GxFilterWorkspaces : IGxObjectFilter
     {
@@ -65,6 +98,7 @@ namespace ESRI.ArcGIS.CatalogUI
         string ButtonCaption { get; set; }
         bool AllowMultiSelect { get; set; }
         IGxObjectFilter ObjectFilter { get; set; }
+        object StartingLocation { get; set; }
         bool DoModalOpen(int parentWindow, ref IEnumGxObject selection);
     }
     public interface IGxObjectFilterCollection { void AddFilter(IGxObjectFilter filter, bool defaultFilter); }
@@ -88,6 +122,8 @@ namespace ESRI.ArcGIS.CatalogUI
         public string Title { get { return Text; } set { Text = value; } }
         public string ButtonCaption { get { return _ok.Text; } set { _ok.Text = value; } }
         public bool AllowMultiSelect { get; set; }
+        /// <summary>The folder the dialog starts in: the path box starts with it.</summary>
+        public object StartingLocation { get { return _paths.Text; } set { _paths.Text = Convert.ToString(value); } }
         public IGxObjectFilter ObjectFilter { get { return _filters.SelectedItem as IGxObjectFilter; } set { _filters.Items.Clear(); AddFilter(value, true); } }
         public void AddFilter(IGxObjectFilter filter, bool defaultFilter) { _filters.Items.Add(filter); if (defaultFilter || _filters.SelectedIndex < 0) _filters.SelectedItem = filter; }
 
@@ -101,7 +137,7 @@ namespace ESRI.ArcGIS.CatalogUI
 
         void Choose()
         {
-            var objs = _paths.Lines.Select(l => l.Trim()).Where(l => l.Length > 0).Select(p => (IGxObject)new GxObject(p)).ToList();
+            var objs = _paths.Lines.Select(l => l.Trim()).Where(l => l.Length > 0).Select(p => GxDataset.At(p)).ToList();
             var filter = ObjectFilter;
             var bad = objs.FirstOrDefault(o => filter != null && !filter.CanChooseObject(o));
             if (objs.Count == 0) _message.Text = "Give a path.";

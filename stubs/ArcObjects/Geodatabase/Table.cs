@@ -322,8 +322,9 @@ namespace ESRI.ArcGIS.Geodatabase
                 case esriSpatialRelEnum.esriSpatialRelTouches: return g.Touches(_g);
                 case esriSpatialRelEnum.esriSpatialRelOverlaps: return g.Overlaps(_g);
                 case esriSpatialRelEnum.esriSpatialRelCrosses: return g.Crosses(_g);
-                case esriSpatialRelEnum.esriSpatialRelWithin: return g.Within(_g);
-                case esriSpatialRelEnum.esriSpatialRelContains: return g.Contains(_g);
+                // Within / Contains: the filter's geometry is within / contains the feature.
+                case esriSpatialRelEnum.esriSpatialRelWithin: return _g.Within(g);
+                case esriSpatialRelEnum.esriSpatialRelContains: return _g.Contains(g);
                 default: return g.Intersects(_g);
             }
         }
