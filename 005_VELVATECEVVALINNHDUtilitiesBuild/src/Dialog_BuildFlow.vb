@@ -5,7 +5,7 @@ Imports VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.MISC
 Public Class Dialog_BuildFlow
     Inherits BaseForm
 
-    Public Property AOIType() As Enums.enhd_WbdAoi = Enums.enhd_WbdAoi.AOINull
+    Public Property AOIType() As Enums.enhd_WbdAoi = Enums.enhd_WbdAoi.None
     Public Property GDBPath() As String
     Public Property UpdateFlows() As Boolean
     Public Property UpdateFlows_NHDPlus() As Boolean
@@ -36,9 +36,9 @@ Public Class Dialog_BuildFlow
                     Me.GDBPath = Me_Renamed.GDBPath
                     Me.UpdateFlows = Me_Renamed.chkUpdate.Checked
                     Me.UpdateFlows_NHDPlus = Me_Renamed.chkNHDPlus.Checked
-                    ' This is reset on every pass, so AOIType is AOINull unless flows are being
+                    ' This is reset on every pass, so AOIType is None unless flows are being
                     ' updated and an HU button is checked.
-                    Me.AOIType = Enums.enhd_WbdAoi.AOINull
+                    Me.AOIType = Enums.enhd_WbdAoi.None
                     If Me.UpdateFlows = True Then
                         If Me_Renamed.rdoHU8.Checked = True Then
                             Me.AOIType = Enums.enhd_WbdAoi.hu8
@@ -87,9 +87,9 @@ Public Class Dialog_BuildFlow
                                "Enter Yes to End the program now, or No to Continue."
             Dim bEnd As MsgBoxResult = MsgBox(strHelp, MsgBoxStyle.YesNo)
 
-            ' Yes only leaves Load. The form still opens, but ValidateDialog and the command-line
-            ' build are skipped, so OK stays disabled as the designer set it.
+            ' Yes closes the dialog as Cancel, which ends Main's loop and the program.
             If bEnd.Equals(MsgBoxResult.Yes) = True Then
+                Me.Close()
                 Exit Sub
             Else
                 ValidateDialog()
@@ -102,7 +102,7 @@ Public Class Dialog_BuildFlow
         ' With any command-line argument, the first one is used as the path and the flow table is
         ' built without updates or an HU type. The form then closes.
         If My.Application.CommandLineArgs.Count <> 0 Then
-            BuildFlowTable.Program.BuildFlow(My.Application.CommandLineArgs(0), False, False, Enums.enhd_WbdAoi.AOINull, Nothing)
+            BuildFlowTable.Program.BuildFlow(My.Application.CommandLineArgs(0), False, False, Enums.enhd_WbdAoi.None, Nothing)
             Me.Close()
         End If
 
@@ -126,7 +126,7 @@ Public Class Dialog_BuildFlow
 
     Private Sub btnShowHelp_Click(sender As Object, e As EventArgs) Handles btnShowHelp.Click
         Dim sBaseName = Reflection.Assembly.GetExecutingAssembly.GetName.Name
-        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.hid_BuildFlow_BuildFlow, False, sBaseName, Nothing)
+        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.NetwokManipulation_BuildFlow, False, sBaseName, Nothing)
     End Sub
 
     Private Sub chkNHDPlus_CheckedChanged(sender As Object, e As EventArgs) Handles chkNHDPlus.CheckedChanged
@@ -182,7 +182,7 @@ Public Class Dialog_BuildFlow
         ' OK needs an existing folder that validates as a file geodatabase, plus an HU type when
         ' flows are updated.
         Dim bGDBPathExists As Boolean = IO.Directory.Exists(GDBPath)
-        Dim bValidDB As Boolean = Utilities.UtilityHelper.ValidateDatabasePath(GDBPath, eusgs_ESRIDatabaseType.FileGDB)
+        Dim bValidDB As Boolean = Utilities.UtilityHelper.ValidateDatabasePath(GDBPath, eusgs_ESRIDatabaseType.FileGeodatabase)
         Dim bHUTypeOK As Boolean = Not chkUpdate.Checked OrElse rdoHU4.Checked OrElse rdoHU8.Checked
 
         ' The warning appears only after focus leaves a non-empty, invalid path.

@@ -48,15 +48,8 @@ Public Class Program
 		Application.SetCompatibleTextRenderingDefault(False)
 		Dim myApp As Dialog_BuildFlow = New Dialog_BuildFlow()
 		Dim bld_rslt As DialogResult = myApp.Show(Nothing, ApplicationTitle)
-		Do While (Not bld_rslt.Equals(DialogResult.Cancel))
+		Do While bld_rslt.Equals(DialogResult.OK)
 			If bld_rslt.Equals(DialogResult.OK) Then
-				FileName_Log = Path.GetFileName(CStr(myApp.GDBPath))
-				' Keeps the geodatabase name through its last dot and appends "log", so
-				' "Hydro.gdb" gives "BuildFlow_Hydro.log". A name with no dot gives
-				' "BuildFlow_log".
-				FileName_Log = $"BuildFlow_{Mid(FileName_Log, 1, InStrRev(FileName_Log, "."))}log"
-				' Each run gets a logger writing to the file named after the chosen geodatabase.
-				Log = SessionHandler.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType, Level.All, FileName_Log)
 				If BuildFlow(myApp.GDBPath, myApp.UpdateFlows_NHDPlus, myApp.UpdateFlows, myApp.AOIType, New Win32Window(myApp.Handle)) Then
 					System.Windows.Forms.MessageBox.Show("Flow Table Built Successfully.", ApplicationTitle)
 				Else
@@ -76,6 +69,15 @@ Public Class Program
 
 		Const sFCN_Flow As String = "NHDFlow"
 		Const sFCN_Flowline As String = "NHDFlowline"
+
+		FileName_Log = Path.GetFileName(sPath_Gdb)
+		' Keeps the geodatabase name through its last dot and appends "log", so
+		' "Hydro.gdb" gives "BuildFlow_Hydro.log". A name with no dot gives
+		' "BuildFlow_log".
+		FileName_Log = $"BuildFlow_{Mid(FileName_Log, 1, InStrRev(FileName_Log, "."))}log"
+		' Each run, from the dialog or the command line, gets a logger writing to the file named
+		' after the chosen geodatabase.
+		Log = SessionHandler.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType, Level.All, FileName_Log)
 
 		Try
 			Dim bVal As Integer
