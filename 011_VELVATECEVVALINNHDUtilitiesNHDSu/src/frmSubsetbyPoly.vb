@@ -295,7 +295,8 @@ Friend Class frmSubsetbyPoly
             cmdOK.Enabled = False
             ' The closing status message is set after the form closes. Exit Sub still runs the
             ' Finally block.
-            Me.Close()
+            ' Enabled again first: under Mono, Close does nothing on a disabled form.
+            Me.Enabled = True : Me.Close()
             m_pApp.StatusBar.Message(0) = "Successfully completed the Subset process."
             System.Windows.Forms.Application.DoEvents()
             Exit Sub

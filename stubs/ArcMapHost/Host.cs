@@ -18,7 +18,7 @@ namespace ArcMapHost
     {
         public readonly MxApplication App;
         readonly ToolStrip _toolbar = new ToolStrip { Dock = DockStyle.Top };
-        readonly ListBox _contents = new ListBox { Dock = DockStyle.Fill, Name = "lstContents" };
+        readonly ListBox _contents = new ListBox { Dock = DockStyle.Fill };
         readonly StatusStrip _status = new StatusStrip();
         readonly Timer _timer = new Timer { Interval = 250 };
 
@@ -28,20 +28,24 @@ namespace ArcMapHost
             App = new MxApplication(this);
             XNamespace ns = "http://schemas.esri.com/Desktop/AddIns";
             var addIn = XDocument.Load(config).Root.Element(ns + "AddIn");
-            var assembly = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(config)), (string)addIn.Attribute("library")));
+            var folder = Path.GetDirectoryName(Path.GetFullPath(config));
+            // The add-in's own dependencies come from its folder, whatever version it asks for.
+            ResolveEventHandler resolve = (s, e) => { var f = Path.Combine(folder, new AssemblyName(e.Name).Name + ".dll"); return File.Exists(f) ? Assembly.LoadFrom(f) : null; };
+            AppDomain.CurrentDomain.AssemblyResolve += resolve;
+            var assembly = Assembly.LoadFrom(Path.Combine(folder, (string)addIn.Attribute("library")));
             var commands = addIn.Descendants(ns + "Commands").Elements(ns + "Button").ToDictionary(b => (string)b.Attribute("id"));
             foreach (var item in addIn.Descendants(ns + "Toolbar").Descendants(ns + "Button"))
             {
                 var command = commands[(string)item.Attribute("refID")];
                 var button = (AddInButton)Activator.CreateInstance(assembly.GetType(addIn.Attribute("namespace").Value + "." + (string)command.Attribute("class")));
-                var tool = new ToolStripButton((string)command.Attribute("caption")) { Name = (string)command.Attribute("class"), ToolTipText = (string)command.Attribute("tip"), Tag = button };
+                var tool = new ToolStripButton((string)command.Attribute("caption")) { Name = (string)command.Attribute("class"), Tag = button };
                 tool.Click += (s, e) => Press(tool.Name);
                 _toolbar.Items.Add(tool);
             }
-            _status.Items.Add(new ToolStripStatusLabel { Name = "lblStatus" });
+            _status.Items.Add(new ToolStripStatusLabel());
             Controls.AddRange(new Control[] { _contents, _toolbar, _status });
             _timer.Tick += (s, e) => UpdateAll();
-            Disposed += (s, e) => _timer.Dispose();
+            Disposed += (s, e) => { _timer.Dispose(); AppDomain.CurrentDomain.AssemblyResolve -= resolve; };
             _timer.Start();
             UpdateAll();
         }
