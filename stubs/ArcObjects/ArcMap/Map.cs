@@ -69,12 +69,9 @@ namespace ESRI.ArcGIS.Carto
         public void Clear() { _selected.Clear(); }
     }
 
-    internal class EnumLayer : IEnumLayer
+    internal class EnumLayer : ListEnumerator<ILayer>, IEnumLayer
     {
-        readonly List<ILayer> _l; int _i;
-        internal EnumLayer(List<ILayer> l) { _l = l; }
-        public ILayer Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumLayer(List<ILayer> l) : base(l) { }
     }
 
     /// <summary>The map: its layers top first (the table of contents' order).</summary>

@@ -54,12 +54,9 @@ namespace ESRI.ArcGIS.Catalog
         public IDataset Dataset { get { return (IDataset)((GdbWorkspace)Factory(_ws).OpenFromFile(_ws, 0)).OpenItem(FullName.EndsWith(".shp", StringComparison.OrdinalIgnoreCase) ? BaseName : Name); } }
         public IDatasetName DatasetName { get { return (IDatasetName)Dataset.FullName; } }
     }
-    internal class EnumGxObject : IEnumGxObject
+    internal class EnumGxObject : ListEnumerator<IGxObject>, IEnumGxObject
     {
-        readonly List<IGxObject> _l; int _i;
-        internal EnumGxObject(List<IGxObject> l) { _l = l; }
-        public IGxObject Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumGxObject(List<IGxObject> l) : base(l) { }
     }
 
     public class GxFilterFileGeodatabases : IGxObjectFilter

@@ -145,12 +145,9 @@ namespace ESRI.ArcGIS.Geodatabase
         public int Next() { return _i < _l.Count ? _l[_i++] : 0; }
         public void Reset() { _i = 0; }
     }
-    internal class EnumFeatureClass : IEnumFeatureClass
+    internal class EnumFeatureClass : ListEnumerator<IFeatureClass>, IEnumFeatureClass
     {
-        readonly List<IFeatureClass> _l; int _i;
-        internal EnumFeatureClass(List<IFeatureClass> l) { _l = l; }
-        public IFeatureClass Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumFeatureClass(List<IFeatureClass> l) : base(l) { }
     }
 }
 

@@ -20,14 +20,12 @@ namespace ESRI.ArcGIS.Geodatabase
     public partial class GdbWorkspace : IWorkspaceReplicas2, IWorkspaceReplicasAdmin, IDatabaseCompact
     {
         class Replica : IReplica { public string Name { get; set; } }
-        class EnumReplica : IEnumReplica
+        class EnumReplica : ListEnumerator<IReplica>, IEnumReplica
         {
-            internal List<IReplica> L; int _i;
-            public IReplica Next() { return _i < L.Count ? L[_i++] : null; }
-            public void Reset() { _i = 0; }
+            internal EnumReplica(List<IReplica> l) : base(l) { }
         }
         bool HasReplicas { get { return Scalar("SELECT 1 FROM sqlite_master WHERE name='gdb_replicas'") != null; } }
-        public IEnumReplica Replicas { get { return new EnumReplica { L = HasReplicas ? Rows("SELECT name FROM gdb_replicas").Select(r => (IReplica)new Replica { Name = S(r[0]) }).ToList() : new List<IReplica>() }; } }
+        public IEnumReplica Replicas { get { return new EnumReplica(HasReplicas ? Rows("SELECT name FROM gdb_replicas").Select(r => (IReplica)new Replica { Name = S(r[0]) }).ToList() : new List<IReplica>()); } }
         public void UnregisterReplica(IReplica replica, bool removeAll) { Exec("DELETE FROM gdb_replicas WHERE name=@p0", replica.Name); }
         public bool CanCompact() { return true; }
         public void Compact() { Exec("VACUUM"); }

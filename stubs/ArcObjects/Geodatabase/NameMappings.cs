@@ -15,12 +15,10 @@ namespace ESRI.ArcGIS.esriSystem
 {
     public interface IEnumName { IName Next(); void Reset(); }
     public interface IEnumNameEdit { void Add(IName name); }
-    public class NamesEnumerator : IEnumName, IEnumNameEdit
+    public class NamesEnumerator : ListEnumerator<IName>, IEnumName, IEnumNameEdit
     {
-        readonly List<IName> _l = new List<IName>(); int _i;
-        public void Add(IName name) { _l.Add(name); }
-        public IName Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        public NamesEnumerator() : base(new List<IName>()) { }
+        public void Add(IName name) { List.Add(name); }
     }
     public class NamesEnumeratorClass : NamesEnumerator { }
 }

@@ -296,26 +296,17 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
     }
     public class WorkspaceNameClass : WorkspaceName { }
 
-    internal class EnumDataset : IEnumDataset
+    internal class EnumDataset : ListEnumerator<IDataset>, IEnumDataset
     {
-        readonly List<IDataset> _l; int _i;
-        internal EnumDataset(List<IDataset> l) { _l = l; }
-        public IDataset Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumDataset(List<IDataset> l) : base(l) { }
     }
-    internal class EnumDatasetName : IEnumDatasetName
+    internal class EnumDatasetName : ListEnumerator<IDatasetName>, IEnumDatasetName
     {
-        readonly List<IDatasetName> _l; int _i;
-        internal EnumDatasetName(List<IDatasetName> l) { _l = l; }
-        public IDatasetName Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumDatasetName(List<IDatasetName> l) : base(l) { }
     }
-    internal class EnumDomain : IEnumDomain
+    internal class EnumDomain : ListEnumerator<IDomain>, IEnumDomain
     {
-        readonly List<IDomain> _l; int _i;
-        internal EnumDomain(List<IDomain> l) { _l = l; }
-        public IDomain Next() { return _i < _l.Count ? _l[_i++] : null; }
-        public void Reset() { _i = 0; }
+        internal EnumDomain(List<IDomain> l) : base(l) { }
     }
 
     /// <summary>Workspace factory of SQLite geodatabases: file (folder X.gdb holding gdb.sqlite) or personal (X.mdb file).</summary>
