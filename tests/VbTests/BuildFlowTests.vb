@@ -49,7 +49,7 @@ Public Class BuildFlowTests
                                             iShown += 1
                                             pFill(DirectCast(pForm, Dialog_BuildFlow), iShown)
                                         ElseIf pForm.GetType().Name = "MessageBoxForm" Then
-                                            _pSeen.Add(CStr(pForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pForm)))
+                                            _pSeen.Add(MessageText(pForm))
                                             pForm.DialogResult = eAnswer
                                         End If
                                     Next
@@ -112,15 +112,8 @@ Public Class BuildFlowTests
         Dim pOutside As IWorkspace = NewGdb()
         Flowline(pOutside, "OUT1", 460, -1, 1.2, 0.5, 1, 0.5)
         Flowline(pOutside, "OUT2", 460, -1, 1, 0.2, 1.3, 0.2)
-        Dim pListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        pListener.Start()
-        Dim iPort As Integer = DirectCast(pListener.LocalEndpoint, Net.IPEndPoint).Port
-        pListener.Stop()
-        Dim pService = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapService.exe"), iPort, pOutside.PathName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim pService As Process = StartMapService(pOutside)
         Try
-            pService.StandardOutput.ReadLine()
-            Dim pSettings As Object = GetType(FlowUpdater).Assembly.GetType("VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.My.MySettings").GetProperty("Default").GetValue(Nothing)
-            pSettings("NHDHigh_External_MapServer") = String.Format("http://127.0.0.1:{0}/NHDHigh/MapServer", iPort)
             pAction()
         Finally
             pService.Kill()

@@ -24,7 +24,7 @@ Public Class MValuesTests
                                             f.Controls.Find("txtPaths", True)(0).Text = sPath
                                             DirectCast(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
                                         ElseIf f.GetType().Name = "MessageBoxForm" Then
-                                            pSeen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                            pSeen.Add(MessageText(f))
                                             f.DialogResult = DialogResult.OK
                                         End If
                                     Next

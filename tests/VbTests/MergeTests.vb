@@ -18,7 +18,7 @@ Public Class MergeTests
         Dim pTimer As New Timer With {.Interval = 100}
         AddHandler pTimer.Tick, Sub()
                                     For Each pBox In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm").ToList()
-                                        pSeen.Add(pBox.Text & ": " & CStr(pBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pBox)))
+                                        pSeen.Add(pBox.Text & ": " & MessageText(pBox))
                                         pBox.DialogResult = pAnswer
                                     Next
                                 End Sub

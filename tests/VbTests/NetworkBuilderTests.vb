@@ -39,7 +39,7 @@ Public Class NetworkBuilderTests
         AddHandler pTimer.Tick, Sub()
                                     For Each pBox In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso Not pDone.Contains(f)).ToList()
                                         pDone.Add(pBox)
-                                        pSeen.Add(CStr(pBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pBox)))
+                                        pSeen.Add(MessageText(pBox))
                                         pBox.DialogResult = If(pSeen.Count <= pAnswers.Length, pAnswers(pSeen.Count - 1), DialogResult.OK)
                                     Next
                                 End Sub

@@ -58,7 +58,7 @@ Public Class ShapefileExportTests
                                     Dim pBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
                                     If pBox Is Nothing Then Exit Sub
                                     pTimer.Stop()
-                                    sMessage = pBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pBox)
+                                    sMessage = MessageText(pBox)
                                     pBox.Close()
                                 End Sub
         pTimer.Start()

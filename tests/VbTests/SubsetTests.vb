@@ -21,14 +21,6 @@ Public Class SubsetTests
         _pHost.Dispose()
     End Sub
 
-    Private Shared Function Square(x0 As Double, y0 As Double, x1 As Double, y1 As Double) As IPolygon
-        Dim pRing As IPointCollection = New PolygonClass
-        For Each xy In {({x0, y0}), ({x0, y1}), ({x1, y1}), ({x1, y0}), ({x0, y0})}
-            pRing.AddPoint(New PointClass With {.X = xy(0), .Y = xy(1)})
-        Next
-        Return DirectCast(pRing, IPolygon)
-    End Function
-
     Private Shared Sub Row(pWs As IWorkspace, sTable As String, pShape As IGeometry, ParamArray pPairs As Object())
         Dim pValues As New Dictionary(Of String, Object)
         For i As Integer = 0 To pPairs.Length - 1 Step 2
@@ -126,7 +118,7 @@ Public Class SubsetTests
                                     For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso x.Modal AndAlso Not pDone.Contains(x)).ToList()
                                         pDone.Add(f)
                                         If f.GetType().Name = "MessageBoxForm" Then
-                                            pSeen.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                            pSeen.Add(f.Text & ": " & MessageText(f))
                                             f.DialogResult = DialogResult.OK
                                         Else
                                             ' Answered after this tick, so the timer also answers what the answer opens.

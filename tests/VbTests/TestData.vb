@@ -40,6 +40,33 @@ Public Module TestData
         Return DirectCast(pLine, IPolyline)
     End Function
 
+    Public Function Square(x0 As Double, y0 As Double, x1 As Double, y1 As Double) As IPolygon
+        Dim pRing As IPointCollection = New PolygonClass
+        For Each xy In {({x0, y0}), ({x0, y1}), ({x1, y1}), ({x1, y0}), ({x0, y0})}
+            pRing.AddPoint(New PointClass With {.X = xy(0), .Y = xy(1)})
+        Next
+        Return DirectCast(pRing, IPolygon)
+    End Function
+
+    ''' <summary>Starts the map service stand-in (stubs/MapService) on a free port, answering from
+    ''' pOutside's NHDFlowline, and points 013's service address setting at it.</summary>
+    Public Function StartMapService(pOutside As IWorkspace) As Process
+        Dim pListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        pListener.Start()
+        Dim iPort As Integer = DirectCast(pListener.LocalEndpoint, Net.IPEndPoint).Port
+        pListener.Stop()
+        Dim pService = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapService.exe"), iPort, pOutside.PathName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        pService.StandardOutput.ReadLine()
+        Dim pSettings As Object = GetType(VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.Classes.FlowUpdater).Assembly.GetType("VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        pSettings("NHDHigh_External_MapServer") = String.Format("http://127.0.0.1:{0}/NHDHigh/MapServer", iPort)
+        Return pService
+    End Function
+
+    ''' <summary>The text of a message box (a MessageBoxForm under Mono).</summary>
+    Public Function MessageText(pBox As Form) As String
+        Return CStr(pBox.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(pBox))
+    End Function
+
     ''' <summary>Runs pAction while a timer answers the modal form of type T it opens with pAnswer.</summary>
     Public Function Answering(Of T As Form)(pAnswer As Action(Of T), pAction As Action) As Boolean
         Dim bSeen As Boolean = False

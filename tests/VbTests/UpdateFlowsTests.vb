@@ -17,13 +17,7 @@ Public Class UpdateFlowsTests
         Dim pOutside As IWorkspace = NewGdb()
         NetworkTests.AddFlowline(pOutside, "OUT1", 460, 1, 1, 1.2, 0.5, 1, 0.5)
         NetworkTests.AddFlowline(pOutside, "OUT2", 460, 1, 1, 1, 0.2, 1.3, 0.2)
-        Dim pListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        pListener.Start()
-        Dim iPort As Integer = DirectCast(pListener.LocalEndpoint, Net.IPEndPoint).Port
-        pListener.Stop()
-        _pService = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapService.exe"), iPort, pOutside.PathName)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        _pService.StandardOutput.ReadLine()
-        ServiceUrl = String.Format("http://127.0.0.1:{0}/NHDHigh/MapServer", iPort)
+        _pService = StartMapService(pOutside)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -31,25 +25,9 @@ Public Class UpdateFlowsTests
         _pService.WaitForExit()
     End Sub
 
-    ''' <summary>The client reads its address from 013's application setting.</summary>
-    Private Shared WriteOnly Property ServiceUrl As String
-        Set(value As String)
-            Dim pSettings As Object = GetType(FlowUpdater).Assembly.GetType("VELVATEC.EVVALIN.NHDUtilities.UpdateFlows.My.MySettings").GetProperty("Default").GetValue(Nothing)
-            pSettings("NHDHigh_External_MapServer") = value
-        End Set
-    End Property
-
     Private Shared Sub Press(pForm As Form, sButton As String)
         DirectCast(pForm.Controls.Find(sButton, True)(0), Button).PerformClick()
     End Sub
-
-    Private Shared Function Square(x0 As Double, y0 As Double, x1 As Double, y1 As Double) As IPolygon
-        Dim pPoints As IPointCollection = New PolygonClass
-        For Each pXY In {({x0, y0}), ({x1, y0}), ({x1, y1}), ({x0, y1}), ({x0, y0})}
-            pPoints.AddPoint(New PointClass With {.X = pXY(0), .Y = pXY(1)})
-        Next
-        Return DirectCast(pPoints, IPolygon)
-    End Function
 
     ''' <summary>A geodatabase with WBDHU8 units 01020003 (x 0..1) and optionally 01020004 (x 1..2), lines A (start
     ''' placeholder at the edge), B (end placeholder at the edge) and coastline C linked to D.</summary>
