@@ -61,7 +61,7 @@ Public Class MergeTests
     ''' <summary>Two inputs with rows repeated across them by key (and two flowlines without a key).</summary>
     Private Shared Function TwoInputs(sFolder As String, Optional sTemplate As String = Nothing) As String()
         Dim pA = Input(sFolder, "a.gdb", sTemplate:=sTemplate), pB = Input(sFolder, "b.gdb", sTemplate:=sTemplate)
-        Row(pA, "NHDFlowline", "Permanent_Identifier", "P1")
+        Row(pA, "NHDFlowline", "Permanent_Identifier", "P1", "LengthKM", 1.4)
         Row(pA, "NHDFlowline", "Permanent_Identifier", "P2", "GNIS_Name", "first")
         Row(pA, "NHDFlowline", "GNIS_Name", "no key")
         Row(pB, "NHDFlowline", "Permanent_Identifier", "P2", "GNIS_Name", "second")
@@ -79,6 +79,7 @@ Public Class MergeTests
     Private Shared Sub AssertMerged(pOut As IWorkspace)
         Assert.Equal(5, Count(pOut, "NHDFlowline"))
         Assert.Equal(2, Count(pOut, "NHDFlowline", "Permanent_Identifier IS NULL"))
+        Assert.Equal(1, Count(pOut, "NHDFlowline", "LengthKM = 1.4"))
         Assert.Equal(1, Count(pOut, "NHDFlowline", "Permanent_Identifier = 'P2' AND GNIS_Name = 'first'"))
         Assert.Equal(2, Count(pOut, "WBDHU8"))
         Assert.Equal(2, Count(pOut, "NHDFlow"))

@@ -26,7 +26,7 @@ Public Class ShapefileExportTests
         Dim pWs As IWorkspace = NewGdb("2.2", "Area1.gdb")
         Dim pFws As IFeatureWorkspace = DirectCast(pWs, IFeatureWorkspace)
         Dim pSquare = Function() Shape(New PolygonClass, Pt(0, 0), Pt(0, 1), Pt(1, 1), Pt(1, 0), Pt(0, 0))
-        AddRow(pWs, "NHDFlowline", New Dictionary(Of String, Object) From {{"Permanent_Identifier", "P1"}, {"ReachCode", "01020003000123"}, {"FlowDir", iFlowDir}, {"FType", 460}, {"FCode", 46006}, {"Resolution", 2}},
+        AddRow(pWs, "NHDFlowline", New Dictionary(Of String, Object) From {{"Permanent_Identifier", "P1"}, {"ReachCode", "01020003000123"}, {"FlowDir", iFlowDir}, {"FType", 460}, {"FCode", 46006}, {"Resolution", 2}, {"LengthKM", 0.05}},
                Shape(New PolylineClass, Pt(0, 0, 5, 0), Pt(3, 4, 6, 100)))
         AddRow(pWs, "NHDWaterbody", New Dictionary(Of String, Object) From {{"Permanent_Identifier", "W1"}, {"FType", 390}, {"Resolution", 3}}, pSquare())
         AddRow(pWs, "NHDPointEventFC", New Dictionary(Of String, Object) From {{"Permanent_Identifier", "E1"}, {"Measure", 50.0}}, Pt(1, 1, 7))
@@ -97,6 +97,7 @@ Public Class ShapefileExportTests
         Assert.False(File.Exists(IO.Path.Combine(sOut, "stale.txt")))
         Dim pFlowline = Shapefile.ReadAllFeatures(IO.Path.Combine(sOut, "hydrography", "NHDFlowline.shp")).Single()
         Assert.Equal({"StreamRiver", "WithDigitized", "High"}, {"FTYPE", "FLOWDIR", "RESOLUTION"}.Select(Function(s) CStr(pFlowline.Attributes.Item(s))))
+        Assert.Equal(0.05, pFlowline.Attributes.Item("LENGTHKM"))
         Assert.Equal({5.0, 6.0}, pFlowline.Geometry.Coordinates.Select(Function(c) c.Z))
         Assert.Equal({0.0, 100.0}, pFlowline.Geometry.Coordinates.Select(Function(c) c.M))
         Using pReader = Shapefile.OpenRead(IO.Path.Combine(sOut, "hydrography", "NHDFlowline.shp")) : Assert.Equal(ShapeType.PolyLineZM, pReader.ShapeType) : End Using

@@ -192,7 +192,7 @@ namespace ESRI.ArcGIS.NetworkAnalysis
             if (ws.Item(NetworkName) != null) throw new ArgumentException("Name already exists: " + NetworkName);
             string t = GdbWorkspace.Q("gdb_net_" + NetworkName), ix = "gdb_net_" + NetworkName + "_";
             ws.Exec("SAVEPOINT netload");
-            ws.Exec("CREATE TABLE " + t + "(kind INTEGER, eid INTEGER, class_id INTEGER, oid INTEGER, from_j INTEGER, to_j INTEGER, enabled INTEGER, flow INTEGER, x REAL, y REAL, PRIMARY KEY(kind, eid));" +
+            ws.Exec("CREATE TABLE " + t + "(kind INTEGER, eid INTEGER, class_id INTEGER, oid INTEGER, from_j INTEGER, to_j INTEGER, enabled INTEGER, flow INTEGER, x DOUBLE, y DOUBLE, PRIMARY KEY(kind, eid));" +
                 "CREATE INDEX " + GdbWorkspace.Q(ix + "f") + " ON " + t + "(from_j); CREATE INDEX " + GdbWorkspace.Q(ix + "t") + " ON " + t + "(to_j); CREATE INDEX " + GdbWorkspace.Q(ix + "o") + " ON " + t + "(class_id, oid)");
             var cells = new Dictionary<Tuple<long, long>, List<int>>();
             var xy = new List<IPoint>();

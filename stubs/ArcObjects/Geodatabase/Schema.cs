@@ -168,7 +168,8 @@ namespace ESRI.ArcGIS.Geodatabase
             switch (t)
             {
                 case esriFieldType.esriFieldTypeSmallInteger: case esriFieldType.esriFieldTypeInteger: case esriFieldType.esriFieldTypeOID: return "INTEGER";
-                case esriFieldType.esriFieldTypeSingle: case esriFieldType.esriFieldTypeDouble: return "REAL";
+                case esriFieldType.esriFieldTypeSingle: return "REAL";
+                case esriFieldType.esriFieldTypeDouble: return "DOUBLE";
                 case esriFieldType.esriFieldTypeGeometry: case esriFieldType.esriFieldTypeBlob: case esriFieldType.esriFieldTypeRaster: return "BLOB";
                 default: return "TEXT";
             }
