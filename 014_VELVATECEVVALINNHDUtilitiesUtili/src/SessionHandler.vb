@@ -56,7 +56,7 @@ Public Class SessionHandler
   Public Shared Sub CloseSession(pLog As ILog)
     'get the underlying ILogger instance on our ILog instance
     Dim hLogger As Logger = DirectCast(pLog.Logger, Logger)
-    ' GetLogger puts a new logger's appenders on Root: close those then.
+    ' GetLogger puts the session's appenders on Root: close those then.
     If hLogger.Appenders.Count = 0 Then hLogger = hLogger.Hierarchy.Root
 
     'get all Appenders attached to this ILogger/Logger
@@ -151,16 +151,16 @@ Public Class SessionHandler
     vbLogger = vbHierarchy.GetCurrentLoggers.FirstOrDefault(Function(x) x.Name.Equals(pType.ToString))
 
     If vbLogger Is Nothing Then
-      ' A logger not yet created gets its appenders on Root, so every logger that passes events up
-      ' to Root shares them.
       vbLog = LogManager.GetLogger(pType)
-      vbLogger = vbHierarchy.Root
     Else
       vbLog = New LogImpl(vbLogger)
     End If
+    ' The session's appenders sit on Root, so every logger that passes events up to Root shares them.
+    vbLogger = vbHierarchy.Root
 
-    ' Appenders are added only when the target has none. A later call with another file name adds
-    ' no file if Root already has appenders.
+    ' A file name other than the open session's starts a new session: the earlier file is closed.
+    ' An empty name joins the open session.
+    If Not String.IsNullOrEmpty(sFileName_Log) AndAlso vbLogger.GetAppender(GetRollingFileAppenderName(sFileName_Log)) Is Nothing Then CloseSession(vbLog)
     If vbLogger.Appenders Is Nothing OrElse vbLogger.Appenders.Count.Equals(0) Then
       Dim sAppender As String = GetRollingFileAppenderName(sFileName_Log)
 

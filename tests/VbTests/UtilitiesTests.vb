@@ -22,6 +22,23 @@ Public Class UtilitiesTests
     End Sub
 
     <Fact>
+    Public Sub GetLogger_SecondSessionInOneProcess_TakesTheLibraryLinesIntoItsOwnFile()
+        Dim sFolder As String = NewFolder()
+        Environment.SetEnvironmentVariable("NHD_LOAD_LOGS", sFolder)
+        For Each sSession In {"First", "Second"}
+            Dim pLog = SessionHandler.GetLogger(GetType(UtilitiesTests), log4net.Core.Level.All, sSession & ".log")
+            SessionHandler.LogInfo("program line " & sSession, pLog)
+            SessionHandler.LogInfo("library line " & sSession, SessionHandler.GetLogger(GetType(UtilityHelper), log4net.Core.Level.All, ""))
+        Next
+        SessionHandler.CloseSession(log4net.LogManager.GetLogger(GetType(UtilitiesTests)))
+        Dim sFirst As String = File.ReadAllText(IO.Path.Combine(sFolder, "First.log")), sSecond As String = File.ReadAllText(IO.Path.Combine(sFolder, "Second.log"))
+        Assert.Contains("library line First", sFirst)
+        Assert.DoesNotContain("Second", sFirst)
+        Assert.Contains("program line Second", sSecond)
+        Assert.Contains("library line Second", sSecond)
+    End Sub
+
+    <Fact>
     Public Sub NhdParameters_OnGeodatabase_GetSetAndSchemaMatch()
         Dim pWorkspace As IFeatureWorkspace = NewGdb("2.2")
         Assert.Equal("2.2", UtilityHelper.GetNhdParameter(pWorkspace, "SchemaVersion"))
