@@ -366,13 +366,13 @@ Partial Public Class LoadMerge
     ''' </summary>
     Public Sub ExecuteDataMerge()
         Try
+            InitializeLogger()
             SessionHandler.LogInfo("--Start: Data Merge", Log)
 
             _pProjectConfiguration = New ProjectConfiguration
 
             _sCurrentSubFuncName = "Data Merge"
 
-            InitializeLogger()
             SetGlobals()
             GetOutputFeatWorkspace()
             GetRelationshipInfo()

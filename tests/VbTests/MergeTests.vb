@@ -121,7 +121,9 @@ Public Class MergeTests
         SessionHandler.CloseSession(log4net.LogManager.GetLogger(GetType(LoadMerge)))
         Dim sLog As String = File.ReadAllText(IO.Path.Combine(sLogs, "merged.log"))
         Assert.Contains("Geodatabase: b", sLog)
+        Assert.Single(Text.RegularExpressions.Regex.Matches(sLog, "--Start: Data Merge"))
         Assert.Contains("--End: Data Merge", sLog)
+        Assert.Contains("--Start: Data Merge", File.ReadAllText(IO.Path.Combine(sLogs, "again.log")))
         pForm.Close()
     End Sub
 
