@@ -183,8 +183,9 @@ Public Class IOHelper
         Dim bReturnValue As Boolean = Nothing
 
         Try
-            ' Only an UnauthorizedAccessException while reading the folder's access control
-            ' gives False; any other error, such as a missing folder, is wrapped and thrown.
+            ' An UnauthorizedAccessException while reading the folder's access control gives
+            ' False; where the platform keeps no such list, an existing folder counts as writable;
+            ' any other error is wrapped and thrown.
             Dim pAccess = Directory.GetAccessControl(sDirectoryPath)
             bReturnValue = True
         Catch pEx As UnauthorizedAccessException

@@ -673,7 +673,7 @@ Namespace Classes
 
                         pList_EnclosedOID.Add(pFeature.OID)
 
-                        ComReleaser.ReleaseCOMObject(pFeature)
+                        COMHelper.ReleaseObject(pFeature)
                         pFeature = pFeatureCursor.NextFeature()
                     Loop
                 End Using
@@ -713,7 +713,7 @@ Namespace Classes
                             dict_CoastlinePermId_OID.Add(sCoastlinePermId, pFeature_Coastline.OID)
                         End If
 
-                        ComReleaser.ReleaseCOMObject(pFeature_Coastline)
+                        COMHelper.ReleaseObject(pFeature_Coastline)
                         pFeature_Coastline = pFeatureCursor_Coastline.NextFeature()
                     Loop
                 End Using
@@ -767,7 +767,7 @@ Namespace Classes
                                 oList_NonCoastalLines.Add(sPermId_NonCoastline)
                             End If
 
-                            ComReleaser.ReleaseCOMObject(pRow)
+                            COMHelper.ReleaseObject(pRow)
                             pRow = pRowCursor.NextRow()
                         Loop
 
