@@ -10,7 +10,7 @@ using ESRI.ArcGIS.esriSystem;
 
 namespace ESRI.ArcGIS.esriSystem
 {
-    public enum esriExtensionState { esriESEnabled = 1, esriESDisabled = 2, esriESUnavailable = 4 }
+    public enum esriExtensionState { }
     public interface IExtension { string Name { get; } void Startup(ref object initializationData); void Shutdown(); }
     public interface IExtensionConfig { string ProductName { get; } string Description { get; } esriExtensionState State { get; set; } }
 }

@@ -5,7 +5,7 @@ using ESRI.ArcGIS.Geodatabase;
 
 namespace ESRI.ArcGIS.Editor
 {
-    public enum esriEditState { esriStateNotEditing = 0, esriStateEditing = 1, esriStateEditingUnfocused = 2 }
+    public enum esriEditState { esriStateNotEditing = 0, esriStateEditing = 1 }
     public interface IEditor
     {
         esriEditState EditState { get; }

@@ -20,7 +20,7 @@ namespace ESRI.ArcGIS.Display
 
 namespace ESRI.ArcGIS.Carto
 {
-    public enum esriSelectionResultEnum { esriSelectionResultNew = 0, esriSelectionResultAdd = 1, esriSelectionResultSubtract = 2, esriSelectionResultAnd = 3 }
+    public enum esriSelectionResultEnum { esriSelectionResultNew = 0 }
     public interface ILayer { string Name { get; set; } }
     public interface IFeatureLayer : ILayer { IFeatureClass FeatureClass { get; set; } }
     public interface IFeatureSelection
@@ -60,9 +60,7 @@ namespace ESRI.ArcGIS.Carto
             var ids = new List<int>();
             var e = FeatureClass.Select(filter, esriSelectionType.esriSelectionTypeIDSet, justOne ? esriSelectionOption.esriSelectionOptionOnlyOne : esriSelectionOption.esriSelectionOptionNormal, null).IDs;
             for (int id = e.Next(); id >= 0; id = e.Next()) ids.Add(id);
-            _selected = method == esriSelectionResultEnum.esriSelectionResultNew ? ids
-                : method == esriSelectionResultEnum.esriSelectionResultAdd ? _selected.Union(ids).ToList()
-                : method == esriSelectionResultEnum.esriSelectionResultSubtract ? _selected.Except(ids).ToList() : _selected.Intersect(ids).ToList();
+            _selected = ids;
         }
         public void SelectionChanged() { }
         public void Add(IFeature feature) { if (!_selected.Contains(feature.OID)) _selected.Add(feature.OID); }

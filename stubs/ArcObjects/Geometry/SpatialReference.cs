@@ -2,104 +2,49 @@
 // plain objects carrying name, WKID and WKT, made from a small table; no datum or projection maths.
 using System;
 using System.Globalization;
-using System.IO;
 using System.Text.RegularExpressions;
 
 namespace ESRI.ArcGIS.Geometry
 {
-    public interface IUnit { string Name { get; } int FactoryCode { get; } }
-    public interface ILinearUnit : IUnit { double MetersPerUnit { get; } }
-    public interface IAngularUnit : IUnit { double RadiansPerUnit { get; } }
+    public interface ILinearUnit { string Name { get; } double MetersPerUnit { get; } }
     public interface ISpatialReference
     {
         string Name { get; }
         int FactoryCode { get; }
-        string Abbreviation { get; }
-        string Alias { get; }
-        void SetDomain(double xMin, double xMax, double yMin, double yMax);
-        void GetDomain(out double xMin, out double xMax, out double yMin, out double yMax);
-        void SetZDomain(double inZMin, double inZMax);
-        void GetZDomain(out double outZMin, out double outZMax);
-        void SetMDomain(double inMMin, double inMMax);
-        void GetMDomain(out double outMMin, out double outMMax);
-        void SetFalseOriginAndUnits(double falseX, double falseY, double xyUnits);
-        void SetZFalseOriginAndUnits(double falseZ, double zUnits);
-        void SetMFalseOriginAndUnits(double falseM, double mUnits);
-        bool HasXYPrecision();
         bool HasZPrecision();
         bool HasMPrecision();
-        void Changed();
     }
-    public interface ISpatialReferenceTolerance { double XYTolerance { get; set; } double ZTolerance { get; set; } double MTolerance { get; set; } void SetDefaultXYTolerance(); void SetDefaultZTolerance(); void SetDefaultMTolerance(); }
-    public interface IESRISpatialReferenceGEN { string ExportToESRISpatialReference(out int size); }
-    public interface IGeographicCoordinateSystem : ISpatialReference { IAngularUnit CoordinateUnit { get; } }
-    public interface IProjectedCoordinateSystem : ISpatialReference { ILinearUnit CoordinateUnit { get; } IGeographicCoordinateSystem GeographicCoordinateSystem { get; } }
-    public interface IUnknownCoordinateSystem : ISpatialReference { }
-    public interface ISpatialReferenceFactory
-    {
-        IGeographicCoordinateSystem CreateGeographicCoordinateSystem(int gcsType);
-        IProjectedCoordinateSystem CreateProjectedCoordinateSystem(int pcsType);
-        ISpatialReference CreateSpatialReference(int srType);
-        ILinearUnit CreateUnit(int unitType);
-        ISpatialReference CreateESRISpatialReferenceFromPRJFile(string prjFile);
-    }
-    public interface ISpatialReferenceFactory2 : ISpatialReferenceFactory { }
-    public interface ISpatialReferenceFactory3 : ISpatialReferenceFactory2 { }
+    public interface ISpatialReferenceTolerance { double XYTolerance { get; set; } }
+    public interface IGeographicCoordinateSystem : ISpatialReference { }
+    public interface IProjectedCoordinateSystem : ISpatialReference { ILinearUnit CoordinateUnit { get; } }
 
     public class LinearUnit : ILinearUnit
     {
-        public string Name { get; set; } public int FactoryCode { get; set; } public double MetersPerUnit { get; set; }
-        internal static LinearUnit Meter => new LinearUnit { Name = "Meter", FactoryCode = 9001, MetersPerUnit = 1 };
-        internal static LinearUnit Foot => new LinearUnit { Name = "Foot", FactoryCode = 9002, MetersPerUnit = 0.3048 };
-        internal static LinearUnit FootUS => new LinearUnit { Name = "Foot_US", FactoryCode = 9003, MetersPerUnit = 1200.0 / 3937 };
+        public string Name { get; set; } public double MetersPerUnit { get; set; }
+        internal static LinearUnit Meter => new LinearUnit { Name = "Meter", MetersPerUnit = 1 };
     }
-    public class LinearUnitClass : LinearUnit { }
-    public class AngularUnit : IAngularUnit { public string Name { get; set; } = "Degree"; public int FactoryCode { get; set; } = 9102; public double RadiansPerUnit { get; set; } = Math.PI / 180; }
 
-    public abstract class SpatialReferenceBase : ISpatialReference, ISpatialReferenceTolerance, IESRISpatialReferenceGEN
+    public abstract class SpatialReferenceBase : ISpatialReference, ISpatialReferenceTolerance
     {
-        double[] _dom = { double.NaN, double.NaN, double.NaN, double.NaN }; double[] _z = { double.NaN, double.NaN }, _m = { double.NaN, double.NaN };
         public string Name { get; set; } = "Unknown";
         public int FactoryCode { get; set; }
-        public string Abbreviation { get; set; } = "";
-        public string Alias { get; set; } = "";
         public string Wkt { get; set; } = "";
         public double XYTolerance { get; set; } = double.NaN;
-        public double ZTolerance { get; set; } = 0.001;
-        public double MTolerance { get; set; } = 0.001;
         public void SetDefaultXYTolerance() { XYTolerance = this is IGeographicCoordinateSystem ? 8.983152841195215E-09 : 0.001 / Meters; }
-        public void SetDefaultZTolerance() { ZTolerance = 0.001; }
-        public void SetDefaultMTolerance() { MTolerance = 0.001; }
         internal virtual double Meters => 1;
-        public void SetDomain(double xMin, double xMax, double yMin, double yMax) { _dom = new[] { xMin, xMax, yMin, yMax }; }
-        public void GetDomain(out double xMin, out double xMax, out double yMin, out double yMax) { xMin = _dom[0]; xMax = _dom[1]; yMin = _dom[2]; yMax = _dom[3]; }
-        public void SetZDomain(double a, double b) { _z = new[] { a, b }; }
-        public void GetZDomain(out double a, out double b) { a = _z[0]; b = _z[1]; }
-        public void SetMDomain(double a, double b) { _m = new[] { a, b }; }
-        public void GetMDomain(out double a, out double b) { a = _m[0]; b = _m[1]; }
-        public void SetFalseOriginAndUnits(double falseX, double falseY, double xyUnits) { }
-        public void SetZFalseOriginAndUnits(double falseZ, double zUnits) { }
-        public void SetMFalseOriginAndUnits(double falseM, double mUnits) { }
-        public bool HasXYPrecision() => true;
         public bool HasZPrecision() => true;
         public bool HasMPrecision() => true;
-        public void Changed() { }
-        public string ExportToESRISpatialReference(out int size) { size = Wkt.Length; return Wkt; }
         public override string ToString() => Name;
     }
-    public class GeographicCoordinateSystem : SpatialReferenceBase, IGeographicCoordinateSystem { public IAngularUnit CoordinateUnit { get; set; } = new AngularUnit(); }
-    public class GeographicCoordinateSystemClass : GeographicCoordinateSystem { }
+    public class GeographicCoordinateSystem : SpatialReferenceBase, IGeographicCoordinateSystem { }
     public class ProjectedCoordinateSystem : SpatialReferenceBase, IProjectedCoordinateSystem
     {
         public ILinearUnit CoordinateUnit { get; set; } = LinearUnit.Meter;
-        public IGeographicCoordinateSystem GeographicCoordinateSystem { get; set; }
         internal override double Meters => CoordinateUnit.MetersPerUnit;
     }
-    public class ProjectedCoordinateSystemClass : ProjectedCoordinateSystem { }
-    public class UnknownCoordinateSystem : SpatialReferenceBase, IUnknownCoordinateSystem { }
-    public class UnknownCoordinateSystemClass : UnknownCoordinateSystem { }
+    public class UnknownCoordinateSystem : SpatialReferenceBase { }
 
-    public class SpatialReferenceEnvironment : ISpatialReferenceFactory3
+    public class SpatialReferenceEnvironment
     {
         static string GeoName(int code)
         {
@@ -137,7 +82,7 @@ namespace ESRI.ArcGIS.Geometry
         {
             var n = ProjName(pcsType, out int geo, out ILinearUnit unit) ?? throw new ArgumentException("Unknown projected coordinate system " + pcsType);
             var gcs = CreateGeographicCoordinateSystem(geo);
-            var p = new ProjectedCoordinateSystem { Name = n, FactoryCode = pcsType, CoordinateUnit = unit, GeographicCoordinateSystem = gcs,
+            var p = new ProjectedCoordinateSystem { Name = n, FactoryCode = pcsType, CoordinateUnit = unit,
                 Wkt = "PROJCS[\"" + n + "\"," + ((GeographicCoordinateSystem)gcs).Wkt + ",UNIT[\"" + unit.Name + "\"," + unit.MetersPerUnit.ToString("R", CultureInfo.InvariantCulture) + "]]" };
             p.SetDefaultXYTolerance(); return p;
         }
@@ -147,8 +92,6 @@ namespace ESRI.ArcGIS.Geometry
             if (ProjName(srType, out _, out _) != null) return CreateProjectedCoordinateSystem(srType);
             throw new ArgumentException("Unknown spatial reference " + srType);
         }
-        public ILinearUnit CreateUnit(int unitType) => unitType == 9002 ? LinearUnit.Foot : unitType == 9003 ? LinearUnit.FootUS : LinearUnit.Meter;
-        public ISpatialReference CreateESRISpatialReferenceFromPRJFile(string prjFile) => FromWkt(File.ReadAllText(prjFile));
 
         // Builds a spatial reference from ESRI-style WKT: the kind and the linear unit are read
         // from the text, the WKID from the name table when the name is known.
@@ -161,9 +104,8 @@ namespace ESRI.ArcGIS.Geometry
             {
                 var u = Regex.Match(wkt, "UNIT\\[\"([^\"]*)\",([0-9.Ee+-]+)\\]\\]\\s*$");
                 ILinearUnit unit = LinearUnit.Meter;
-                if (u.Success) { var mpu = double.Parse(u.Groups[2].Value, CultureInfo.InvariantCulture); unit = new LinearUnit { Name = u.Groups[1].Value, MetersPerUnit = mpu, FactoryCode = Math.Abs(mpu - 0.3048) < 1e-9 ? 9002 : Math.Abs(mpu - 1) < 1e-12 ? 9001 : Math.Abs(mpu - 1200.0 / 3937) < 1e-9 ? 9003 : 0 }; }
-                var g = Regex.Match(wkt, "GEOGCS\\[\"([^\"]*)\"").Groups[1].Value;
-                sr = new ProjectedCoordinateSystem { CoordinateUnit = unit, GeographicCoordinateSystem = new GeographicCoordinateSystem { Name = g, Wkt = GcsWkt(g.Length > 4 ? g : "GCS_" + g) } };
+                if (u.Success) unit = new LinearUnit { Name = u.Groups[1].Value, MetersPerUnit = double.Parse(u.Groups[2].Value, CultureInfo.InvariantCulture) };
+                sr = new ProjectedCoordinateSystem { CoordinateUnit = unit };
             }
             else if (wkt.StartsWith("GEOGCS")) sr = new GeographicCoordinateSystem();
             else sr = new UnknownCoordinateSystem();
@@ -178,5 +120,4 @@ namespace ESRI.ArcGIS.Geometry
             return sr;
         }
     }
-    public class SpatialReferenceEnvironmentClass : SpatialReferenceEnvironment { }
 }

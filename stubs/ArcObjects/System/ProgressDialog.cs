@@ -7,13 +7,11 @@ using ESRI.ArcGIS.esriSystem;
 
 namespace ESRI.ArcGIS.Framework
 {
-    public enum esriProgressAnimationTypes { esriProgressSpiral = 0, esriDownloadFile = 1, esriProgressGlobe = 2 }
     public interface IProgressDialog2
     {
         bool CancelEnabled { get; set; }
         string Title { get; set; }
         string Description { get; set; }
-        esriProgressAnimationTypes Animation { get; set; }
         void ShowDialog();
         void HideDialog();
     }
@@ -40,7 +38,6 @@ namespace ESRI.ArcGIS.Framework
             _form.Controls.AddRange(new Control[] { _description, _bar, _message, _cancel });
             _cancel.Click += (s, e) => { if (_tracker != null && _tracker.CancelOnClick) _tracker.Cancel(); };
             _form.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape && _tracker != null && _tracker.CancelOnKeyPress) _tracker.Cancel(); };
-            if (_tracker != null) _tracker.Progressor = this;
         }
         void Refresh()
         {
@@ -51,7 +48,6 @@ namespace ESRI.ArcGIS.Framework
         public bool CancelEnabled { get => _cancel.Visible; set => _cancel.Visible = value; }
         public string Title { get => _form.Text; set => _form.Text = value ?? ""; }
         public string Description { get => _description.Text; set { _description.Text = value ?? ""; Refresh(); } }
-        public esriProgressAnimationTypes Animation { get; set; }
         public void ShowDialog() { _form.Show(); Application.DoEvents(); }
         public void HideDialog() { _form.Hide(); Application.DoEvents(); }
 
@@ -63,7 +59,5 @@ namespace ESRI.ArcGIS.Framework
         public int StepValue { get; set; } = 1;
         public int Position { get => _pos; set { _pos = value; Refresh(); } }
         public void Step() { Position = Math.Min(_pos + StepValue, Math.Max(_pos, _max)); }
-        public void OffsetPosition(int offsetValue) { Position = _pos + offsetValue; }
     }
-    public class ProgressDialogClass : ProgressDialog { public ProgressDialogClass() : base(null) { } }
 }
