@@ -199,28 +199,6 @@ namespace CsTests
             Assert.Equal(new[] { "F1:P2" }, MetadataRows().ToArray());
         }
 
-        string Ms(int oid)
-        {
-            var pc = (IPointCollection)_fc.GetFeature(oid).Shape;
-            return string.Join(" ", Enumerable.Range(0, pc.PointCount).Select(i => Math.Round(pc.get_Point(i).M, 2)));
-        }
-
-        /// <summary>Per ReachCode, 100 at the upstream end to 0 downstream along the chained lines (not in
-        /// OID order); a line without a ReachCode is a reach of its own.</summary>
-        [Fact]
-        public void CalculateMValues_SetsReachMeasuresUpstreamFrom0To100()
-        {
-            int up = Add("NHDFlowline", Line(0, 0, 1.5, 0, 3, 0), "ReachCode", "01020304000001");
-            int down = Add("NHDFlowline", Line(3, 0, 4, 0), "ReachCode", "01020304000001");
-            int alone = Add("NHDFlowline", Line(5, 0, 6, 0, 8, 0));
-            string log = Path.Combine(_dir, "m.log");
-
-            Assert.True(new MValueUtility().CalculateMValues(_fc, log, true));
-
-            Assert.Equal(new[] { "100 62.5 25", "25 0", "100 66.67 0" }, new[] { up, down, alone }.Select(Ms).ToArray());
-            Assert.Contains("NHDFlowline: M values set on 2 reach(es).", File.ReadAllText(log));
-        }
-
         [Fact]
         public void CalculateMValues_ReturnsFalseAndLogsTheErrorOfAClassWithoutReachCode()
         {

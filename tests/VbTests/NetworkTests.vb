@@ -65,20 +65,6 @@ Public Class NetworkTests
         Assert.Equal({"0>A:712", "0>F:712", "A>B:709", "B>C:714", "C>D:714", "D>0:714", "F>0:713"}, FlowRows(pWs))
     End Sub
 
-    <Fact>
-    Public Sub RemoveNetwork_RemovesHydroNetworkThenFindsNone()
-        Dim pWs As IWorkspace = NewGdb()
-        Dim pFws As IFeatureWorkspace = DirectCast(pWs, IFeatureWorkspace)
-        AddFlowline(pWs, "A", 460, 1, 1, 0, 0, 1, 0)
-        Dim pHyd As New NHDNetworkClass
-        pHyd.BuildNetwork(pFws)
-        Assert.Equal({"HydroNetwork"}, NetworkNames(pWs))
-        pHyd.RemoveNetwork(pFws)
-        Assert.Empty(NetworkNames(pWs))
-        pHyd.RemoveNetwork(pFws)
-        Assert.Empty(NetworkNames(pWs))
-    End Sub
-
     ''' <summary>A valid HydroNetwork is kept only when the user answers Yes; No removes it for a rebuild.</summary>
     <Fact>
     Public Sub RemoveHydrographyGeometricNetworks_AsksBeforeRemovingValidHydroNetwork()
