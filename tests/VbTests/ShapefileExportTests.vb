@@ -53,17 +53,10 @@ Public Class ShapefileExportTests
     ''' <summary>Presses the form's button; returns the text of the message box it shows (closed here).</summary>
     Private Shared Function Press(pForm As Form, sButton As String) As String
         Dim sMessage As String = Nothing
-        Dim pTimer As New Timer With {.Interval = 100}
-        AddHandler pTimer.Tick, Sub()
-                                    Dim pBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
-                                    If pBox Is Nothing Then Exit Sub
-                                    pTimer.Stop()
-                                    sMessage = MessageText(pBox)
-                                    pBox.Close()
-                                End Sub
-        pTimer.Start()
-        GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pForm.Controls.Find(sButton, True)(0), {EventArgs.Empty})
-        pTimer.Stop()
+        Answering(Of Form)(Sub(f)
+                               sMessage = MessageText(f)
+                               f.Close()
+                           End Sub, Sub() GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pForm.Controls.Find(sButton, True)(0), {EventArgs.Empty}))
         Return sMessage
     End Function
 
