@@ -13,8 +13,6 @@ namespace ESRI.ArcGIS.DataSourcesFile
         static Exception NotHere(string path) { return new NotSupportedException("ArcInfo coverages are not read by the stand-in: " + path); }
         public IWorkspaceName Create(string parentDirectory, string name, IPropertySet connectionProperties, int hWnd) { throw NotHere(Path.Combine(parentDirectory, name)); }
         public IWorkspace OpenFromFile(string fileName, int hWnd) { throw NotHere(fileName); }
-        public IWorkspace Open(IPropertySet connectionProperties, int hWnd) { throw NotHere(""); }
         public bool IsWorkspace(string fileName) { return Directory.Exists(Path.Combine(fileName, "info")); }
-        public esriWorkspaceType WorkspaceType { get { return esriWorkspaceType.esriFileSystemWorkspace; } }
     }
 }

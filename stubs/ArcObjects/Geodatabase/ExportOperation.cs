@@ -26,7 +26,6 @@ namespace ESRI.ArcGIS.Geodatabase
     {
         public string Name { get; set; }
         public esriDatasetType Type { get { return esriDatasetType.esriDTFeatureClass; } }
-        public string Category { get { return "Feature Class"; } }
         public IWorkspaceName WorkspaceName { get; set; }
         public IEnumDatasetName SubsetNames { get { return new EnumDatasetName(new List<IDatasetName>()); } }
         public IDatasetName FeatureDatasetName { get; set; }
@@ -34,7 +33,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public esriGeometryType ShapeType { get; set; }
         public string ShapeFieldName { get; set; } = "Shape";
     }
-    public class FeatureClassNameClass : FeatureClassName { }
 
 }
 
@@ -90,5 +88,4 @@ namespace ESRI.ArcGIS.GeoDatabaseUI
                 .Cast<System.Runtime.InteropServices.ProgIdAttribute>().Any(a => id == a.Value || id.StartsWith(a.Value + "."))));
         }
     }
-    public class ExportOperationClass : ExportOperation { }
 }

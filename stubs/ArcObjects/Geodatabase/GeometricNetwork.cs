@@ -13,21 +13,19 @@ using ESRI.ArcGIS.Geometry;
 
 namespace ESRI.ArcGIS.Geodatabase
 {
-    public enum esriNetworkType { esriNTUtilityNetwork = 1, esriNTStreetNetwork = 2 }
-    public enum esriElementType { esriETNone = 0, esriET_Junction = 1, esriET_Edge = 2 }
-    public enum esriFlowDirection { esriFDUninitialized = 0, esriFDWithFlow = 1, esriFDAgainstFlow = 2, esriFDIndeterminate = 3 }
+    public enum esriNetworkType { esriNTUtilityNetwork = 1 }
+    public enum esriElementType { esriET_Edge = 2 }
+    public enum esriFlowDirection { esriFDUninitialized = 0, esriFDWithFlow = 1 }
 
     public partial interface IGeometricNetwork
     {
         INetwork Network { get; }
         esriNetworkType NetworkType { get; }
         Indexed<esriFeatureType, IEnumFeatureClass> ClassesByType { get; }
-        IEnumFeatureClass get_ClassesByType(esriFeatureType type);
     }
     public partial interface INetworkCollection
     {
         Indexed<string, IGeometricNetwork> GeometricNetworkByName { get; }
-        IGeometricNetwork get_GeometricNetworkByName(string name);
     }
     public partial interface IFeatureClass { int FeatureClassID { get; } }
     public partial class GdbTable { public int FeatureClassID { get { return Id; } } }
@@ -107,7 +105,6 @@ namespace ESRI.ArcGIS.Geodatabase
         }
         public void SetFlowDirection(int edgeEID, esriFlowDirection flowDirection) { Ws.Exec("UPDATE " + Table + " SET flow=@p0 WHERE kind=2 AND eid=@p1", (int)flowDirection, edgeEID); }
 
-        public string Category { get { return "Geometric Network"; } }
         public esriDatasetType Type { get { return esriDatasetType.esriDTGeometricNetwork; } }
         public IWorkspace Workspace { get { return Ws; } }
         public IName FullName { get { return new GdbName(Ws, Name, Type); } }
@@ -115,8 +112,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public IEnumDataset Subsets { get { return new EnumDataset(new List<IDataset>()); } }
         public bool CanDelete() { return true; }
         public void Delete() { Ws.Exec("DROP TABLE IF EXISTS " + Table); Ws.RemoveItem(Name); }
-        public bool CanRename() { return false; }
-        public void Rename(string name) { throw new NotSupportedException(); }
         public void ChangeSchemaLock(esriSchemaLock schemaLock) { }
     }
 

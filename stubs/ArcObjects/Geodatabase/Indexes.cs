@@ -8,14 +8,13 @@ namespace ESRI.ArcGIS.Geodatabase
     public partial interface ITable { IIndexes Indexes { get; } void AddIndex(IIndex index); void DeleteIndex(IIndex index); }
     public interface IIndex { string Name { get; } IFields Fields { get; } }
     public interface IIndexEdit : IIndex { new string Name { get; set; } new IFields Fields { get; set; } }
-    public interface IIndexes { int IndexCount { get; } Indexed<int, IIndex> Index { get; } IIndex get_Index(int index); }
+    public interface IIndexes { int IndexCount { get; } Indexed<int, IIndex> Index { get; } }
 
     public class Index : IIndexEdit
     {
         public string Name { get; set; }
         public IFields Fields { get; set; }
     }
-    public class IndexClass : Index { }
 
     public partial class GdbTable : IIndexes
     {

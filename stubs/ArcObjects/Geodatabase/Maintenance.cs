@@ -13,7 +13,7 @@ namespace ESRI.ArcGIS.Geodatabase
     public interface IWorkspaceReplicasAdmin { void UnregisterReplica(IReplica replica, bool removeAll); }
     public interface IDatabaseCompact { bool CanCompact(); void Compact(); }
     public interface ITopology { }
-    public interface ITopologyContainer { int TopologyCount { get; } Indexed<int, ITopology> Topology { get; } ITopology get_Topology(int index); }
+    public interface ITopologyContainer { Indexed<int, ITopology> Topology { get; } }
     public interface IWorkspaceName2 : IWorkspaceName { }
     public interface IObjectClassDescription { IFields RequiredFields { get; } }
 
@@ -36,7 +36,6 @@ namespace ESRI.ArcGIS.Geodatabase
         readonly GdbWorkspace _ws;
         internal GdbTopology(GdbWorkspace ws, string name) { _ws = ws; Name = name; }
         public string Name { get; private set; }
-        public string Category { get { return "Topology"; } }
         public esriDatasetType Type { get { return esriDatasetType.esriDTTopology; } }
         public IWorkspace Workspace { get { return _ws; } }
         public esriSystem.IName FullName { get { return new GdbName(_ws, Name, Type); } }
@@ -44,14 +43,11 @@ namespace ESRI.ArcGIS.Geodatabase
         public IEnumDataset Subsets { get { return new EnumDataset(new List<IDataset>()); } }
         public bool CanDelete() { return true; }
         public void Delete() { _ws.RemoveItem(Name); }
-        public bool CanRename() { return false; }
-        public void Rename(string name) { throw new System.NotSupportedException(); }
     }
 
     public partial class GdbFeatureDataset : ITopologyContainer
     {
         List<object[]> Topologies() { return Ws.Items("dataset=@p0 AND type=@p1", Name, (int)esriDatasetType.esriDTTopology).ToList(); }
-        public int TopologyCount { get { return Topologies().Count; } }
         public Indexed<int, ITopology> Topology { get { return new Indexed<int, ITopology>(get_Topology); } }
         public ITopology get_Topology(int index) { return new GdbTopology(Ws, (string)Topologies()[index][0]); }
     }

@@ -11,7 +11,6 @@ namespace ESRI.ArcGIS.Geodatabase
     {
         int GeometricNetworkCount { get; }
         Indexed<int, IGeometricNetwork> GeometricNetwork { get; }
-        IGeometricNetwork get_GeometricNetwork(int index);
     }
 
     public partial class GdbFeatureDataset : INetworkCollection

@@ -9,8 +9,8 @@ using ESRI.ArcGIS.esriSystem;
 
 namespace ESRI.ArcGIS.Geodatabase
 {
-    public enum esriRelCardinality { esriRelCardinalityOneToOne = 1, esriRelCardinalityOneToMany, esriRelCardinalityManyToMany }
-    public enum esriRelNotification { esriRelNotificationNone = 1, esriRelNotificationForward, esriRelNotificationBackward, esriRelNotificationBoth }
+    public enum esriRelCardinality { esriRelCardinalityOneToMany = 2 }
+    public enum esriRelNotification { esriRelNotificationNone = 1 }
 
     public interface IRelationshipClass
     {
@@ -90,7 +90,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public IObjectClass DestinationClass { get { return Class("DestinationClassNames"); } }
 
         public string Name { get; private set; }
-        public string Category { get { return "Relationship Class"; } }
         public esriDatasetType Type { get { return esriDatasetType.esriDTRelationshipClass; } }
         public IWorkspace Workspace { get { return _ws; } }
         public IName FullName { get { return new GdbName(_ws, Name, Type); } }
@@ -98,7 +97,5 @@ namespace ESRI.ArcGIS.Geodatabase
         public IEnumDataset Subsets { get { return new EnumDataset(new System.Collections.Generic.List<IDataset>()); } }
         public bool CanDelete() { return true; }
         public void Delete() { _ws.RemoveItem(Name); }
-        public bool CanRename() { return false; }
-        public void Rename(string name) { throw new NotSupportedException(); }
     }
 }

@@ -18,23 +18,13 @@ namespace ESRI.ArcGIS.Geodatabase
         public bool IsNullable { get; set; } = true;
         public bool Editable { get; set; } = true;
         public bool Required { get; set; }
-        public bool DomainFixed { get; set; }
         public object DefaultValue { get; set; }
         public IDomain Domain { get; set; }
         public IGeometryDef GeometryDef { get; set; }
         public string Name_2 { set { Name = value; } }
-        public string AliasName_2 { set { _alias = value; } }
         public esriFieldType Type_2 { set { Type = value; if (value == esriFieldType.esriFieldTypeOID || value == esriFieldType.esriFieldTypeGeometry) { Required = true; } if (value == esriFieldType.esriFieldTypeOID) { Editable = false; IsNullable = false; } } }
         esriFieldType IFieldEdit.Type { get { return Type; } set { Type_2 = value; } }
         public int Length_2 { set { Length = value; } }
-        public int Precision_2 { set { Precision = value; } }
-        public int Scale_2 { set { Scale = value; } }
-        public bool IsNullable_2 { set { IsNullable = value; } }
-        public bool Editable_2 { set { Editable = value; } }
-        public bool Required_2 { set { Required = value; } }
-        public bool DomainFixed_2 { set { DomainFixed = value; } }
-        public object DefaultValue_2 { set { DefaultValue = value; } }
-        public IDomain Domain_2 { set { Domain = value; } }
         public IGeometryDef GeometryDef_2 { set { GeometryDef = value; } }
         internal Field Copy() { return (Field)MemberwiseClone(); }
         internal static Field From(IField f)
@@ -64,13 +54,9 @@ namespace ESRI.ArcGIS.Geodatabase
                     if (List[i] != null && string.Equals(List[i].Name, name, StringComparison.OrdinalIgnoreCase)) return i;
             return -1;
         }
-        public int FindFieldByAliasName(string name) { return List.FindIndex(f => f != null && string.Equals(f.AliasName, name, StringComparison.OrdinalIgnoreCase)); }
         public int FieldCount_2 { set { while (List.Count < value) List.Add(null); if (List.Count > value) List.RemoveRange(value, List.Count - value); } }
-        public Indexed<int, IField> Field_2 { get { return new Indexed<int, IField>(get_Field, set_Field); } }
         public void set_Field(int index, IField field) { List[index] = field; }
         public void AddField(IField field) { List.Add(field); }
-        public void DeleteField(IField field) { List.Remove(field); }
-        public void DeleteAllFields() { List.Clear(); }
     }
     public class FieldsClass : Fields { }
 
@@ -80,17 +66,11 @@ namespace ESRI.ArcGIS.Geodatabase
         public bool HasZ { get; set; }
         public bool HasM { get; set; }
         public ISpatialReference SpatialReference { get; set; }
-        public int GridCount { get; set; }
         public esriGeometryType GeometryType_2 { set { GeometryType = value; } }
-        public bool HasZ_2 { set { HasZ = value; } }
-        public bool HasM_2 { set { HasM = value; } }
-        public ISpatialReference SpatialReference_2 { set { SpatialReference = value; } }
-        public int GridCount_2 { set { GridCount = value; } }
-        public int AvgNumPoints_2 { set { } }
     }
     public class GeometryDefClass : GeometryDef { }
 
-    public partial class CodedValueDomain : IDomain, ICodedValueDomain2
+    public partial class CodedValueDomain : IDomain, ICodedValueDomain
     {
         internal readonly List<KeyValuePair<object, string>> Codes = new List<KeyValuePair<object, string>>();
         public string Name { get; set; }
@@ -100,7 +80,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public esriMergePolicyType MergePolicy { get; set; } = esriMergePolicyType.esriMPTDefaultValue;
         public esriSplitPolicyType SplitPolicy { get; set; } = esriSplitPolicyType.esriSPTDefaultValue;
         public esriDomainType Type { get { return esriDomainType.esriDTCodedValue; } }
-        public bool MemberOf(object value) { return Codes.Exists(c => object.Equals(c.Key, GdbValue.ToFieldType(value, FieldType))); }
         public int CodeCount { get { return Codes.Count; } }
         Indexed<int, object> ICodedValueDomain.Value { get { return new Indexed<int, object>(get_Value); } }
         public object get_Value(int index) { return Codes[index].Key; }
@@ -112,15 +91,12 @@ namespace ESRI.ArcGIS.Geodatabase
             if (Codes.Exists(c => object.Equals(c.Key, v))) throw new ArgumentException("Code " + v + " is already in domain " + Name);
             Codes.Add(new KeyValuePair<object, string>(v, name));
         }
-        public void DeleteCode(object value) { Codes.RemoveAll(c => object.Equals(c.Key, GdbValue.ToFieldType(value, FieldType))); }
     }
-    public class CodedValueDomainClass : CodedValueDomain { }
 
     public class QueryFilter : IQueryFilter2, IQueryFilterDefinition
     {
         public string WhereClause { get; set; } = "";
         public string SubFields { get; set; } = "*";
-        public void AddField(string name) { SubFields = SubFields == "*" || string.IsNullOrEmpty(SubFields) ? name : SubFields + "," + name; }
         public string PostfixClause { get; set; } = "";
     }
     public class QueryFilterClass : QueryFilter { }
@@ -129,7 +105,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public IGeometry Geometry { get; set; }
         public string GeometryField { get; set; }
         public esriSpatialRelEnum SpatialRel { get; set; } = esriSpatialRelEnum.esriSpatialRelIntersects;
-        public esriSearchOrder SearchOrder { get; set; }
     }
     public class SpatialFilterClass : SpatialFilter { }
 

@@ -23,8 +23,6 @@ namespace ESRI.ArcGIS.Geodatabase
         readonly string _user;
         internal SdeWorkspace(string connectionFile, IWorkspaceFactory factory, string dbFile, string user) : base(connectionFile, factory, dbFile) { _user = user; }
         public override esriWorkspaceType Type { get { return esriWorkspaceType.esriRemoteDatabaseWorkspace; } }
-        public override string Category { get { return "Spatial Database Connection"; } }
-        public override bool IsDirectory() { return false; }
         internal override string Local(string name)
         {
             int dot = name.LastIndexOf('.');
@@ -71,7 +69,5 @@ namespace ESRI.ArcGIS.DataSourcesGDB
             }
         }
         public IWorkspaceName Create(string parentDirectory, string name, IPropertySet connectionProperties, int hWnd) { throw new NotSupportedException("Write the connection file (DATABASE=, USER=) instead."); }
-        public IWorkspace Open(IPropertySet connectionProperties, int hWnd) { throw new NotSupportedException("Open a connection file with OpenFromFile."); }
-        public esriWorkspaceType WorkspaceType { get { return esriWorkspaceType.esriRemoteDatabaseWorkspace; } }
     }
 }

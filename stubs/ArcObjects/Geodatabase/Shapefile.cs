@@ -25,7 +25,6 @@ namespace ESRI.ArcGIS.Geodatabase
             AppDomain.CurrentDomain.ProcessExit += (s, e) => { foreach (var n in _dirty.ToList()) Write(n); };
         }
         public override esriWorkspaceType Type { get { return esriWorkspaceType.esriFileSystemWorkspace; } }
-        public override string Category { get { return "Shapefile Folder"; } }
 
         string FileOf(string name, string ext)
         {
@@ -179,7 +178,6 @@ namespace ESRI.ArcGIS.Geodatabase
             if (!IsWorkspace(path)) throw new IOException("Not a shapefile workspace: " + fileName);
             return new ShapefileWorkspace(path, this);
         }
-        public IWorkspace Open(IPropertySet connectionProperties, int hWnd) { return OpenFromFile(Convert.ToString(connectionProperties.GetProperty("DATABASE")), hWnd); }
         public bool IsWorkspace(string fileName)
         {
             string path = Resolve(GdbWorkspace.Norm(fileName));
@@ -192,7 +190,6 @@ namespace ESRI.ArcGIS.Geodatabase
             if (Directory.Exists(path) || parent == null || !Directory.Exists(parent = Resolve(parent))) return path;
             return Directory.GetDirectories(parent).FirstOrDefault(d => string.Equals(Path.GetFileName(d), Path.GetFileName(path), StringComparison.OrdinalIgnoreCase)) ?? path;
         }
-        public esriWorkspaceType WorkspaceType { get { return esriWorkspaceType.esriFileSystemWorkspace; } }
     }
 }
 

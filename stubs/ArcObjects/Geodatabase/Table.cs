@@ -68,7 +68,6 @@ namespace ESRI.ArcGIS.Geodatabase
             Ws.Exec("UPDATE gdb_fields SET pos=(SELECT COUNT(*) FROM gdb_fields g WHERE g.item=gdb_fields.item AND g.pos<gdb_fields.pos) WHERE item=@p0", Name);
             Reload(); Ws.Save(Name);
         }
-        public int ObjectClassID { get { return Id; } }
         public string AliasName { get { return Alias ?? Name; } }
 
         // ---- rows
@@ -165,7 +164,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public IFeatureBuffer CreateFeatureBuffer() { return NewRow(); }
 
         // ---- IDataset / IGeoDataset
-        public string Category { get { return DsType == esriDatasetType.esriDTTable ? "Table" : "Feature Class"; } }
         public esriDatasetType Type { get { return DsType; } }
         public IWorkspace Workspace { get { return Ws; } }
         public IName FullName { get { return new GdbName(Ws, Name, DsType); } }
@@ -173,25 +171,7 @@ namespace ESRI.ArcGIS.Geodatabase
         public IEnumDataset Subsets { get { return new EnumDataset(new List<IDataset>()); } }
         public bool CanDelete() { return true; }
         public virtual void Delete() { Ws.Exec("DROP TABLE IF EXISTS " + GdbWorkspace.Q(Name)); Ws.RemoveItem(Name); Ws.Save(Name); }
-        public bool CanRename() { return true; }
-        public void Rename(string name)
-        {
-            Ws.Exec("ALTER TABLE " + GdbWorkspace.Q(Name) + " RENAME TO " + GdbWorkspace.Q(name));
-            foreach (var t in new[] { "gdb_items SET name=@p1 WHERE name", "gdb_fields SET item=@p1 WHERE item", "gdb_subtypes SET item=@p1 WHERE item", "gdb_subtype_fields SET item=@p1 WHERE item" }) Ws.Exec("UPDATE " + t + "=@p0", Name, name);
-            Ws.Opened.Remove(Name); Name = name; Ws.Opened[name] = this;
-        }
         public ISpatialReference SpatialReference { get { return SR; } }
-        public IEnvelope Extent
-        {
-            get
-            {
-                NetTopologySuite.Geometries.Envelope e = new NetTopologySuite.Geometries.Envelope();
-                if (ShapeIndex >= 0)
-                    foreach (var r in Ws.Rows("SELECT " + GdbWorkspace.Q(ShapeField) + " FROM " + GdbWorkspace.Q(Name) + " WHERE " + GdbWorkspace.Q(ShapeField) + " IS NOT NULL"))
-                        e.ExpandToInclude(new NetTopologySuite.IO.WKBReader().Read((byte[])r[0]).EnvelopeInternal);
-                return (IEnvelope)GeometryCodec.FromNts(new NetTopologySuite.Geometries.GeometryFactory().ToGeometry(e).Envelope, SR).Envelope;
-            }
-        }
 
         // ---- ISubtypes
         public bool HasSubtype { get { return SubtypeField != null && Ws.Rows("SELECT 1 FROM gdb_subtypes WHERE item=@p0", Name).Count > 0; } }
@@ -214,26 +194,10 @@ namespace ESRI.ArcGIS.Geodatabase
             if (r == null) throw new ArgumentException("No subtype " + code + " in " + Name);
             return (string)r[0];
         }
-        Indexed<int, string, IDomain> ISubtypes.Domain { get { return new Indexed<int, string, IDomain>(get_Domain, set_Domain); } }
-        public IDomain get_Domain(int code, string field)
-        {
-            var r = Ws.Rows("SELECT domain FROM gdb_subtype_fields WHERE item=@p0 AND code=@p1 AND field=@p2", Name, code, field).FirstOrDefault();
-            if (r != null) return r[0] is DBNull ? null : Ws.get_DomainByName((string)r[0]);
-            int i = FindField(field);
-            return i < 0 ? null : Flds.get_Field(i).Domain;
-        }
         public void set_Domain(int code, string field, IDomain domain)
         {
             if (domain != null && Ws.get_DomainByName(domain.Name) == null) Ws.AddDomain(domain);
             SetSubtypeField(code, field, "domain", domain == null ? null : domain.Name);
-        }
-        Indexed<int, string, object> ISubtypes.DefaultValue { get { return new Indexed<int, string, object>(get_DefaultValue, set_DefaultValue); } }
-        public object get_DefaultValue(int code, string field)
-        {
-            int i = FindField(field);
-            var r = Ws.Rows("SELECT default_value FROM gdb_subtype_fields WHERE item=@p0 AND code=@p1 AND field=@p2", Name, code, field).FirstOrDefault();
-            if (r != null && !(r[0] is DBNull)) return GdbValue.ToFieldType(r[0], Flds.List[i].Type);
-            return i < 0 ? null : Flds.get_Field(i).DefaultValue ?? DBNull.Value;
         }
         public void set_DefaultValue(int code, string field, object value) { SetSubtypeField(code, field, "default_value", GdbValue.ToStorage(value, Flds.List[FindField(field)].Type)); }
         void SetSubtypeField(int code, string field, string column, object value)
@@ -242,7 +206,6 @@ namespace ESRI.ArcGIS.Geodatabase
                 Ws.Exec("INSERT INTO gdb_subtype_fields(item,code,field," + column + ") VALUES(@p0,@p1,@p2,@p3)", Name, code, field, value);
         }
         public void AddSubtype(int code, string name) { Ws.Exec("INSERT INTO gdb_subtypes VALUES(@p0,@p1,@p2)", Name, code, name); }
-        public void DeleteSubtype(int code) { Ws.Exec("DELETE FROM gdb_subtypes WHERE item=@p0 AND code=@p1", Name, code); Ws.Exec("DELETE FROM gdb_subtype_fields WHERE item=@p0 AND code=@p1", Name, code); }
 
         public void ChangeSchemaLock(esriSchemaLock schemaLock) { }
     }
@@ -269,7 +232,6 @@ namespace ESRI.ArcGIS.Geodatabase
             Changed.Add(index);
         }
         public IFields Fields { get { return T.Flds; } }
-        public bool HasOID { get { return T.HasOID; } }
         public int OID { get { return _oid; } }
         public ITable Table { get { return T; } }
         public IObjectClass Class { get { return T; } }
@@ -293,23 +255,22 @@ namespace ESRI.ArcGIS.Geodatabase
 
     internal class GdbCursor : ICursor, IFeatureCursor
     {
-        readonly GdbTable _t; readonly List<int> _ids; readonly ISpatialFilter _sf; int _pos; GdbRow _cur;
+        readonly GdbTable _t; readonly List<int> _ids; readonly ISpatialFilter _sf; int _pos;
         readonly NetTopologySuite.Geometries.Geometry _g;
         internal GdbCursor(GdbTable t, List<int> ids, ISpatialFilter sf)
         {
             _t = t; _ids = ids;
             if (sf != null && sf.Geometry != null && t.ShapeIndex >= 0) { _sf = sf; _g = GeometryCodec.ToNts(sf.Geometry); }
         }
-        public IFields Fields { get { return _t.Flds; } }
         public int FindField(string name) { return _t.FindField(name); }
         public IRow NextRow()
         {
             while (_pos < _ids.Count)
             {
                 var r = _t.Fetch(_ids[_pos++]);
-                if (r != null && (_sf == null || Match(r))) return _cur = r;
+                if (r != null && (_sf == null || Match(r))) return r;
             }
-            return _cur = null;
+            return null;
         }
         bool Match(GdbRow r)
         {
@@ -336,12 +297,9 @@ namespace ESRI.ArcGIS.Geodatabase
             return _t.Insert(v);
         }
         public void UpdateRow(IRow row) { row.Store(); }
-        public void DeleteRow() { if (_cur != null) _cur.Delete(); }
         public void Flush() { _t.Ws.Save(_t.Name); }
         public IFeature NextFeature() { return (IFeature)NextRow(); }
         public object InsertFeature(IFeatureBuffer buffer) { return InsertRow((IRowBuffer)buffer); }
-        public void UpdateFeature(IFeature feature) { feature.Store(); }
-        public void DeleteFeature() { DeleteRow(); }
     }
 
     internal class SelectionSet : ISelectionSet, IEnumIDs
@@ -352,11 +310,6 @@ namespace ESRI.ArcGIS.Geodatabase
         public IEnumIDs IDs { get { return new SelectionSet(_t, _ids); } }
         public int Next() { return _i < _ids.Count ? _ids[_i++] : -1; }
         public void Reset() { _i = 0; }
-        public void Search(IQueryFilter filter, bool recycling, out ICursor cursor)
-        {
-            var keep = new HashSet<int>(_t.Ids(filter));
-            cursor = new GdbCursor(_t, _ids.Where(keep.Contains).ToList(), filter as ISpatialFilter);
-        }
     }
 
     internal class EnumSubtype : IEnumSubtype
@@ -368,6 +321,5 @@ namespace ESRI.ArcGIS.Geodatabase
             if (_i >= _l.Count) { code = 0; return null; }
             var r = _l[_i++]; code = GdbWorkspace.I(r[0]); return (string)r[1];
         }
-        public void Reset() { _i = 0; }
     }
 }

@@ -11,8 +11,6 @@ namespace ESRI.ArcGIS.Geodatabase
     {
         string Fields { get; set; }
         Indexed<string, bool> Ascending { get; }
-        bool get_Ascending(string field);
-        void set_Ascending(string field, bool value);
         IQueryFilter QueryFilter { get; set; }
         ITable Table { get; set; }
         void Sort(ITrackCancel trackCancel);

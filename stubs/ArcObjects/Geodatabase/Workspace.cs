@@ -56,7 +56,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
                 return Cache[path] = new GdbWorkspace(path, factory, dbFile);
             }
         }
-        internal static void Register(string path, GdbWorkspace ws) { lock (Cache) Cache[path] = ws; }
 
         // ---- SQL helpers (values always as parameters @p0, @p1, ...)
         public SqliteCommand Command(string sql, params object[] args)
@@ -120,10 +119,7 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         public IEnumDataset get_Datasets(esriDatasetType type) { return new EnumDataset(TopItems(type).Select(r => (IDataset)OpenItem((string)r[0])).ToList()); }
         public Indexed<esriDatasetType, IEnumDatasetName> DatasetNames { get { return new Indexed<esriDatasetType, IEnumDatasetName>(get_DatasetNames); } }
         public IEnumDatasetName get_DatasetNames(esriDatasetType type) { return new EnumDatasetName(TopItems(type).Select(r => (IDatasetName)new GdbName(this, (string)r[0], (esriDatasetType)I(r[1]))).ToList()); }
-        public virtual bool IsDirectory() { return Directory.Exists(PathName); }
-        public bool Exists() { return Directory.Exists(PathName) || File.Exists(PathName); }
         public bool NameExists(esriDatasetType type, string name) { var it = Item(name); return it != null && (type == esriDatasetType.esriDTAny || I(it[2]) == (int)type) || it == null && LoadItem(name); }
-        public bool get_NameExists(esriDatasetType type, string name) { return NameExists(type, name); }
 
         ITable IFeatureWorkspace.OpenTable(string name) { return (ITable)OpenItem(name); }
         IFeatureClass IFeatureWorkspace.OpenFeatureClass(string name) { return (IFeatureClass)OpenItem(name); }
@@ -206,12 +202,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
             if (cd != null) for (int i = 0; i < cd.Codes.Count; i++) Exec("INSERT INTO gdb_codes VALUES(@p0,@p1,@p2,@p3)", domain.Name, i, GdbValue.ToStorage(cd.Codes[i].Key, cd.FieldType), cd.Codes[i].Value);
             return I(Scalar("SELECT rowid FROM gdb_domains WHERE name=@p0", domain.Name));
         }
-        public void DeleteDomain(string name)
-        {
-            if (!CanDeleteDomain(name)) throw new InvalidOperationException("Domain is in use: " + name);
-            Exec("DELETE FROM gdb_domains WHERE name=@p0", name); Exec("DELETE FROM gdb_codes WHERE domain=@p0", name);
-        }
-        public bool CanDeleteDomain(string name) { return I(Scalar("SELECT (SELECT COUNT(*) FROM gdb_fields WHERE domain=@p0)+(SELECT COUNT(*) FROM gdb_subtype_fields WHERE domain=@p0)", name)) == 0; }
         public void AlterDomain(IDomain domain)
         {
             Exec("DELETE FROM gdb_domains WHERE name=@p0", domain.Name); Exec("DELETE FROM gdb_codes WHERE domain=@p0", domain.Name);
@@ -221,7 +211,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
 
         // ---- IDataset
         public string Name { get { return Path.GetFileName(PathName); } }
-        public virtual string Category { get { return PathName.EndsWith(".mdb", StringComparison.OrdinalIgnoreCase) ? "Personal Geodatabase" : "File Geodatabase"; } }
         esriDatasetType IDataset.Type { get { return esriDatasetType.esriDTContainer; } }
         public IWorkspace Workspace { get { return this; } }
         public IName FullName { get { return new WorkspaceName { PathName = PathName, Factory = WorkspaceFactory, WorkspaceFactoryProgID = System.Runtime.InteropServices.Marshal.GenerateProgIdForType(WorkspaceFactory.GetType()) }; } }
@@ -229,8 +218,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         public IEnumDataset Subsets { get { return get_Datasets(esriDatasetType.esriDTAny); } }
         public bool CanDelete() { return false; }
         public void Delete() { throw new NotSupportedException(); }
-        public bool CanRename() { return false; }
-        public void Rename(string name) { throw new NotSupportedException(); }
     }
 
     public partial class GdbFeatureDataset : IFeatureDataset, IGeoDataset
@@ -239,7 +226,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         public string Name { get; private set; }
         readonly string _srs;
         internal GdbFeatureDataset(GdbWorkspace ws, string name, string srs) { Ws = ws; Name = name; _srs = srs; }
-        public string Category { get { return "Feature Dataset"; } }
         public esriDatasetType Type { get { return esriDatasetType.esriDTFeatureDataset; } }
         public IWorkspace Workspace { get { return Ws; } }
         public IName FullName { get { return new GdbName(Ws, Name, Type); } }
@@ -251,10 +237,7 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
             foreach (var r in Ws.Items("dataset=@p0", Name).ToList()) ((IDataset)Ws.OpenItem((string)r[0])).Delete();
             Ws.RemoveItem(Name);
         }
-        public bool CanRename() { return false; }
-        public void Rename(string name) { throw new NotSupportedException(); }
         public ISpatialReference SpatialReference { get { return _srs == null ? null : GeometryCodec.SpatialReferenceFromText(_srs); } }
-        public IEnvelope Extent { get { return null; } }
         /// <summary>Creates a feature class in this feature dataset.</summary>
         public IFeatureClass CreateFeatureClass(string name, IFields fields, object clsid, object extClsid, esriFeatureType featureType, string shapeFieldName, string configKeyword)
         {
@@ -262,13 +245,12 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         }
     }
 
-    public partial class GdbName : IName, IDatasetName, IFeatureClassName, ITableName, IFeatureDatasetName
+    public partial class GdbName : IName, IDatasetName, IFeatureClassName
     {
         readonly GdbWorkspace _ws;
         internal GdbName(GdbWorkspace ws, string name, esriDatasetType type) { _ws = ws; Name = name; Type = type; }
         public string Name { get; set; }
         public esriDatasetType Type { get; private set; }
-        public string Category { get { return Type.ToString(); } }
         public IWorkspaceName WorkspaceName { get { return (IWorkspaceName)_ws.FullName; } set { } }
         public string NameString { get { return Name; } set { Name = value; } }
         public object Open() { return _ws.OpenItem(Name); }
@@ -288,13 +270,9 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
         internal IWorkspaceFactory Factory;
         public string PathName { get; set; }
         public string WorkspaceFactoryProgID { get; set; }
-        public IWorkspaceFactory WorkspaceFactory { get { return Factory; } }
-        public esriWorkspaceType Type { get { return Factory.WorkspaceType; } }
-        public string BrowseName { get { return Path.GetFileName(PathName); } set { } }
         public string NameString { get { return PathName; } set { PathName = value; } }
         public object Open() { return Factory.OpenFromFile(PathName, 0); }
     }
-    public class WorkspaceNameClass : WorkspaceName { }
 
     internal class EnumDataset : ListEnumerator<IDataset>, IEnumDataset
     {
@@ -330,7 +308,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
             if (!IsWorkspace(path)) throw new IOException("Not a " + (Folder ? "file" : "personal") + " geodatabase: " + fileName);
             return GdbWorkspace.Get(path, this, DbFile(path), false);
         }
-        public IWorkspace Open(IPropertySet connectionProperties, int hWnd) { return OpenFromFile(Convert.ToString(connectionProperties.GetProperty("DATABASE")), hWnd); }
         public bool IsWorkspace(string fileName)
         {
             string f = DbFile(GdbWorkspace.Norm(fileName));
@@ -339,7 +316,6 @@ CREATE TABLE IF NOT EXISTS gdb_subtype_fields(item TEXT COLLATE NOCASE, code INT
             using (var s = File.OpenRead(f)) s.Read(head, 0, 15);
             return System.Text.Encoding.ASCII.GetString(head) == "SQLite format 3";
         }
-        public esriWorkspaceType WorkspaceType { get { return esriWorkspaceType.esriLocalDatabaseWorkspace; } }
     }
 }
 

@@ -12,7 +12,7 @@ using ESRI.ArcGIS.Geometry;
 
 namespace ESRI.ArcGIS.GeoDatabaseDistributed
 {
-    public partial interface INameMapping { string Name { get; } string TargetName { get; set; } bool NameConflicts { get; } esriDatasetType DatasetType { get; } }
+    public partial interface INameMapping { string TargetName { get; set; } bool NameConflicts { get; } }
     public interface IEnumNameMapping { INameMapping Next(); void Reset(); }
     public interface IGdbXmlImport
     {
@@ -138,7 +138,6 @@ namespace ESRI.ArcGIS.GeoDatabaseDistributed
                 var t = Xw.En(f, "Type", esriFieldType.esriFieldTypeString);
                 var fe = new Field { Name = Xw.V(f, "Name"), Type_2 = t, Length = Xw.I(f, "Length"), Precision = Xw.I(f, "Precision"), Scale = Xw.I(f, "Scale") };
                 fe.IsNullable = Xw.B(f, "IsNullable", fe.IsNullable); fe.Required = Xw.B(f, "Required", fe.Required); fe.Editable = Xw.B(f, "Editable", fe.Editable);
-                fe.DomainFixed = Xw.B(f, "DomainFixed", false);
                 if (Xw.V(f, "AliasName") != null) fe.AliasName = Xw.V(f, "AliasName");
                 if (Xw.V(f, "DefaultValue") != null) fe.DefaultValue = GdbValue.ToFieldType(Xw.V(f, "DefaultValue"), t);
                 var dn = f.Element("Domain") == null ? null : Xw.V(f.Element("Domain"), "DomainName");
