@@ -2,7 +2,7 @@
 // ArcObjects exposes COM properties with parameters (IRow.Value(i), IFields.Field(i), ...).
 // C# cannot declare those, so such a property returns an Indexed object whose default
 // indexer (Item) takes the arguments: Visual Basic's pRow.Value(i) = v reaches it unchanged.
-// C# callers use the get_X / set_X methods the interfaces declare beside it.
+// C# callers use the get_X / set_X methods the interfaces declare beside it, where they call them.
 using System;
 
 namespace ESRI.ArcGIS
