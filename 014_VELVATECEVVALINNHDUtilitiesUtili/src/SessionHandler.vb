@@ -134,8 +134,8 @@ Public Class SessionHandler
   End Function
 
   ''' <summary>
-  ''' Returns a log for pType and sets pLevel on that logger and on the whole default repository.
-  ''' The threshold affects every logger in that repository.
+  ''' Returns a log for pType and sets pLevel on Root, where the session's appenders sit, and on the
+  ''' whole default repository. The threshold affects every logger in that repository.
   ''' </summary>
   Public Shared Function GetLogger(pType As Type, _
                                    pLevel As log4net.Core.Level, _
