@@ -124,9 +124,7 @@ Public Class BuildFlowTests
     <Fact>
     Public Sub BuildFlow_ReplacesOldNetwork_FillsNHDFlow_CutsCircularCoast()
         Dim pWs As IWorkspace = Basin("basin")
-        Dim pLoader As INetworkLoader2 = New NetworkLoaderClass With {.NetworkName = "OldNetwork", .FeatureDatasetName = DirectCast(DirectCast(pWs, IFeatureWorkspace).OpenFeatureDataset("Hydrography").FullName, IDatasetName)}
-        pLoader.AddFeatureClass("NHDFlowline", esriFeatureType.esriFTSimpleEdge, Nothing, False)
-        pLoader.LoadNetwork()
+        NetworkTests.LoadFlowlineNetwork(pWs, "OldNetwork")
         Assert.True(Built(pWs.PathName))
         Dim pNets = DirectCast(DirectCast(pWs, IFeatureWorkspace).OpenFeatureDataset("Hydrography"), INetworkCollection)
         Assert.Equal("HydroNetwork", Assert.Single(Enumerable.Range(0, pNets.GeometricNetworkCount).Select(Function(i) DirectCast(pNets.GeometricNetwork(i), IDataset).Name)))

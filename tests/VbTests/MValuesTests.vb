@@ -50,9 +50,7 @@ Public Class MValuesTests
         Dim pFws As IFeatureWorkspace = DirectCast(pWs, IFeatureWorkspace)
         Dim iUp As Integer = AddRow(pWs, "NHDFlowline", New Dictionary(Of String, Object) From {{"ReachCode", "01020304000001"}}, Line(0, 0, 3, 0))
         Dim iDown As Integer = AddRow(pWs, "NHDFlowline", New Dictionary(Of String, Object) From {{"ReachCode", "01020304000001"}}, Line(3, 0, 4, 0))
-        Dim pLoader As INetworkLoader2 = New NetworkLoaderClass With {.NetworkName = "HydroNetwork", .FeatureDatasetName = DirectCast(pFws.OpenFeatureDataset("Hydrography").FullName, IDatasetName)}
-        pLoader.AddFeatureClass("NHDFlowline", esriFeatureType.esriFTSimpleEdge, Nothing, False)
-        pLoader.LoadNetwork()
+        NetworkTests.LoadFlowlineNetwork(pWs, "HydroNetwork")
         ' A new session: no log open yet.
         SessionHandler.CloseSession(log4net.LogManager.GetLogger("MValuesTests"))
 

@@ -35,7 +35,7 @@ Public Class NetworkTests
     End Function
 
     ''' <summary>Loads a network of NHDFlowline under another name, as an older build would have left it.</summary>
-    Private Shared Sub LoadOtherNetwork(pWs As IWorkspace, sName As String)
+    Friend Shared Sub LoadFlowlineNetwork(pWs As IWorkspace, sName As String)
         Dim pLoader As INetworkLoader2 = New NetworkLoaderClass With {.NetworkName = sName, .FeatureDatasetName = DirectCast(DirectCast(pWs, IFeatureWorkspace).OpenFeatureDataset("Hydrography").FullName, IDatasetName)}
         pLoader.AddFeatureClass("NHDFlowline", esriFeatureType.esriFTSimpleEdge, Nothing, False)
         pLoader.LoadNetwork()
@@ -53,7 +53,7 @@ Public Class NetworkTests
         AddFlowline(pWs, "E", 460, 0, 1, 1, 1, 1, 0)
         AddFlowline(pWs, "F", 460, 1, 0, 2, 0, 2, 1)
         AddFlowline(pWs, "G", 460, 0, 0, 5, 5, 6, 5)
-        LoadOtherNetwork(pWs, "OldNetwork")
+        LoadFlowlineNetwork(pWs, "OldNetwork")
 
         Dim pHyd As New NHDNetworkClass
         If pHyd.RemoveHydrographyGeometricNetworks(pFws, "NHDFlowline") Then pHyd.BuildNetwork(pFws, "NHDFlowline")
