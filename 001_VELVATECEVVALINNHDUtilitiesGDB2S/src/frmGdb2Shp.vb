@@ -80,6 +80,7 @@ Friend Class frmGdb2Shp
             ' The message box is owned by this form's window handle.
             MessageBox.Show(New Utilities.Win32Window(Me.Handle), excep.Message, "Form Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            Call EnableControls(True)
             'Set cursor to default
             Me.Cursor = Windows.Forms.Cursors.Default
         End Try
