@@ -67,6 +67,8 @@ Public Class Dialog_BuildFlow
             Me_Renamed.Hide()
             RetVal = System.Windows.Forms.DialogResult.Abort
 
+        Finally
+            Me_Renamed.Dispose()
         End Try
         Return RetVal
     End Function
