@@ -90,8 +90,8 @@ Public Class Program
 			SessionHandler.LogInfo($"Build Flow Settings: End -------------------------------", Log)
 
 			'Create/rebuild the network
-			If Mid(sPath_Gdb, Len(sPath_Gdb) - 3) = ".gdb" Then pWf = New FileGDBWorkspaceFactory Else pWf = New AccessWorkspaceFactoryClass
-			' A path ending in ".gdb" opens as a file geodatabase, and any other path opens as an
+			If LCase(Mid(sPath_Gdb, Len(sPath_Gdb) - 3)) = ".gdb" Then pWf = New FileGDBWorkspaceFactory Else pWf = New AccessWorkspaceFactoryClass
+			' A path ending in ".gdb", in any case, opens as a file geodatabase; any other opens as an
 			' Access personal geodatabase.
 			pWs = pWf.OpenFromFile(sPath_Gdb, 0)
 			Dim pFWS As IFeatureWorkspace = TryCast(pWs, IFeatureWorkspace)
@@ -156,6 +156,7 @@ Public Class Program
 		Catch ex As Exception
 			' Any failure returns False, which Main reports with a pointer to the log file.
 			SessionHandler.Log("Exception during Build Flow operation...", LogLevel.Fatal, Log, ex)
+			ESRIProgressBar.HideProgressBar()
 			Return False
 		Finally
 			' Runs on both success and failure, so every run logs an end line.

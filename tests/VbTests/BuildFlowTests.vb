@@ -138,7 +138,14 @@ Public Class BuildFlowTests
         Dim pWs As IWorkspace = NewGdb("2.2", "bare.gdb")
         DirectCast(DirectCast(pWs, IFeatureWorkspace).OpenFeatureClass("NHDFlowline"), IDataset).Delete()
         Assert.False(Built(pWs.PathName))
+        Assert.False(ESRIProgressBar.Instance.Visible)
         Assert.Contains("[FATAL] (VELVATEC.EVVALIN.NHDUtilities.BuildFlowTable.Program) - Exception during Build Flow operation", LogText("bare"))
+    End Sub
+
+    <Fact>
+    Public Sub BuildFlow_UpperCaseGdbExtension_OpensAsFileGdb()
+        Assert.True(Built(NewGdb("2.2", "upper.GDB").PathName))
+        Assert.Contains("Build Flow: Completed", LogText("upper"))
     End Sub
 
     ''' <summary>OK with Update Flows but no HU type (the OK button is off then) says so and reopens; HU8 then updates.</summary>
