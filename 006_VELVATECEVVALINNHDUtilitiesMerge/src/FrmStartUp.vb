@@ -21,6 +21,7 @@ Public Class FrmStartUp
         Catch ex As Exception
             MessageBox.Show("Unable to Open Application: " & ex.Message, "System Error",
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Show()
         End Try
     End Sub
 End Class
