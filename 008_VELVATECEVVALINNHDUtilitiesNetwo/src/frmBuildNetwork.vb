@@ -54,13 +54,22 @@ Public Class frmBuildNetwork
                  m_sFlowlineFCName = pGXDataset.DatasetName.Name
                  txtFlowlineFC.Text = pGxObj.FullName
                  ' The check looks in the feature dataset named "Hydrography" in the picked
-                 ' class's workspace, not in the picked class itself. Any failure there surfaces
-                 ' as an ApplicationException from this handler.
-                 If getNetworkCount("Hydrography") > 0 Then
-                     _bHasNetwork = True
-                 Else
+                 ' class's workspace, not in the picked class itself. Any failure there is logged
+                 ' and clears the selection.
+                 Try
+                     If getNetworkCount("Hydrography") > 0 Then
+                         _bHasNetwork = True
+                     Else
+                         _bHasNetwork = False
+                     End If
+                 Catch ex As ApplicationException
+                     SessionHandler.Log("Network Count Error", LogLevel.ERROR, Log, ex)
+                     m_pFlowlineFWorkspace = Nothing
+                     m_sFlowlineFCName = Nothing
+                     txtFlowlineFC.Text = ""
                      _bHasNetwork = False
-                 End If
+                     MsgBox("Unable to get Network count.  See log files for details", MsgBoxStyle.Exclamation)
+                 End Try
              End If
          End If
 
@@ -95,11 +104,11 @@ Public Class frmBuildNetwork
                     ' Build and flow direction both use the fixed class name "NHDFlowline", not
                     ' m_sFlowlineFCName. Flow direction runs only if the build did not throw.
                     nhdNetwork.BuildNetwork(m_pFlowlineFWorkspace, "NHDFlowline")
+                    ' Set so that the next click offers removal instead of a second build.
+                    _bHasNetwork = True
                     nhdNetwork.SetFlowDirection(m_pFlowlineFWorkspace, "NHDFlowline")
                     SessionHandler.LogInfo("Build Network completed successfully", Log)
                     MsgBox("NetworkBuilder completed successfully!")
-                    ' Set so that the next click offers removal instead of a second build.
-                    _bHasNetwork = True
                 Else
                     SessionHandler.LogInfo("Must Remove Network before Building Network.", Log)
                     MsgBox("Must Remove Network before Building Network.")
