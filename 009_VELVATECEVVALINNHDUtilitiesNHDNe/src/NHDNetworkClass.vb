@@ -917,7 +917,7 @@ Public Class NHDNetworkClass
                     Dim pRowBuffer_Updatable As IRow = pCursor_Update.NextRow
                     While Not pRowBuffer_Updatable Is Nothing
                         iCountRecsUpdated += 1
-                        pRowBuffer_Updatable.Value(iIndex_Enabled) = 0
+                        pRowBuffer_Updatable.Value(iIndex_Enabled) = 1
                         pCursor_Update.UpdateRow(pRowBuffer_Updatable)
 
                         ' Update(..., True) recycles one row buffer. Rows flush every 1000 updates

@@ -63,6 +63,9 @@ Public Class NetworkTests
         Assert.Equal({"HydroNetwork"}, NetworkNames(pWs))
         ' E and G (FlowDir 0) are never linked; F (disabled) is not reached from B, so it starts a path.
         Assert.Equal({"0>A:712", "0>F:712", "A>B:709", "B>C:714", "C>D:714", "D>0:714", "F>0:713"}, FlowRows(pWs))
+        ' Setting the flow direction enables G, disabled with FlowDir 0.
+        Dim pFlowlines As IFeatureClass = pFws.OpenFeatureClass("NHDFlowline")
+        Assert.Equal(1, CInt(pFlowlines.GetFeature(7).Value(pFlowlines.FindField("Enabled"))))
     End Sub
 
     ''' <summary>A valid HydroNetwork is kept only when the user answers Yes; No removes it for a rebuild.</summary>
