@@ -136,7 +136,7 @@ Public Class Form_WebHelp
 
 				'ensure that we only set this collection's *owner* to a form that has an active window handle!
 				For Each pForm As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms _
-				 .Cast(Of System.Windows.Forms.Form).Where(Function(pForm_Test) pForm_Test.Handle.ToInt32().Equals(owner.Handle.ToInt32()))
+				 .Cast(Of System.Windows.Forms.Form).Where(Function(pForm_Test) owner IsNot Nothing AndAlso pForm_Test.Handle.ToInt32().Equals(owner.Handle.ToInt32()))
 					' The first open form whose handle equals owner's becomes Owner; if none
 					' matches, Owner stays unset.
 					.Owner = pForm
@@ -150,6 +150,7 @@ Public Class Form_WebHelp
 					Else
 						.ShowDialog()
 					End If
+					.Dispose()
 				Else
 					If owner IsNot Nothing Then
 						.Show(owner)
