@@ -55,6 +55,10 @@ Public Class Helpers
 
         End If
 
+        For Each p As Process In processCollection
+            p.Dispose()
+        Next
+
         ' Stays IntPtr.Zero when no ArcMap process is found.
         Return arcWindHanlde
 
@@ -97,6 +101,9 @@ Public Class Helpers
             ' ReadToEnd blocks until the process closes its output, which is what makes the call
             ' synchronous.
             sOutput = sr.ReadToEnd()
+            messages = sOutput
+            sr.Close()
+            oProcess.Dispose()
 
         Catch ex As Exception
 
