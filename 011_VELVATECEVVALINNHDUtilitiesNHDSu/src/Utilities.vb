@@ -73,7 +73,7 @@ Public Class Utilities
                 ' The workspace is set first because the kill command runs against the current
                 ' workspace.
                 arcCmd.Command("w " + covPath, strs)
-                arcCmd.Command("kill fl_net all", strs)
+                arcCmd.Command("kill " + covName + " all", strs)
                 ' The command output collected in strs is joined with line breaks and shown to the
                 ' user.
                 For ii = 0 To strs.Count - 1
