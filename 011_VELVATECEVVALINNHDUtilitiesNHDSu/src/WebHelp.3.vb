@@ -110,8 +110,8 @@ Partial Public Class WebHelp
 			End Select
 
 
-			'If the path is not correct or, the user doesn't have Administrator rights, an exception will be thrown
-			If regKey.GetValueNames.Contains(sAppName) Then
+			'If the path is not present, the key is created by SetValue below; if the user doesn't have Administrator rights, an exception will be thrown
+			If regKey IsNot Nothing AndAlso regKey.GetValueNames.Contains(sAppName) Then
 				Dim keyValue = regKey.GetValue(sAppName)
 				If keyValue IsNot Nothing Then
 					Dim keyReg As Integer = Convert.ToInt32(keyValue)
