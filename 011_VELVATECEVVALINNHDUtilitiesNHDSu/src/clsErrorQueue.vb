@@ -389,6 +389,10 @@ Public Class clsErrorQueue
             pErrorState_Cursor = Nothing
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If (pGeoDatabase Is Nothing) = False AndAlso pGeoDatabase.isOpen = True Then
+                pGeoDatabase.CloseDB()
+            End If
         End Try
         '----------------------------------------
     End Function
@@ -610,7 +614,9 @@ Public Class clsErrorQueue
                     pStateCursor.UpdateRow(pErrorState_Row)
                 End If
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(pStateCursor)
+            If Not (pStateCursor Is Nothing) Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(pStateCursor)
+            End If
 
             AddFeature = clsExtension.ReturnStates.retsuccess
             pGeoDatabase.CloseDB()
@@ -623,6 +629,10 @@ Public Class clsErrorQueue
             pErrorTable = Nothing
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If (pGeoDatabase Is Nothing) = False AndAlso pGeoDatabase.isOpen = True Then
+                pGeoDatabase.CloseDB()
+            End If
         End Try
         '--------------------------------------------------
     End Function
