@@ -115,13 +115,13 @@ Public Class clsExtension
         '------------------------------------------------------------
     End Sub
 
-    Private Function m_pDoc_NewDocument() As Boolean
+    Private Function m_pDoc_NewDocument() As Boolean Handles m_pDoc.NewDocument
         '================================================
         MainMenu("clsMenu")
         '------------------------------------------------
     End Function
 
-    Private Function m_pDoc_OpenDocument() As Boolean
+    Private Function m_pDoc_OpenDocument() As Boolean Handles m_pDoc.OpenDocument
         '=========================================================
         MainMenu("clsMenu")
         '---------------------------------------------------------

@@ -112,5 +112,10 @@ namespace ESRI.ArcGIS.ArcMapUI
         public void AddLayer(ILayer layer) { _map.AddLayer(layer); }
         public void UpdateContents() { }
         public ICommandBars CommandBars { get { throw new NotSupportedException("The stand-in ArcMap has no command bars."); } }
+        // The stand-in host keeps one document: it neither creates nor opens another.
+#pragma warning disable CS0067
+        public event Action NewDocument;
+        public event Action OpenDocument;
+#pragma warning restore CS0067
     }
 }
