@@ -118,9 +118,7 @@ Public Class clsGeoDatabase
                 Exit Function
             End If
 
-            Dim tabletemp As ITable = m_pFeatureWorkspace.OpenTable(strTableName)
-
-            If Not tabletemp Is Nothing Then
+            If TableExists(strTableName) Then
                 m_bCreateTable = False
                 CreateTableStart = 3
                 Exit Function
@@ -197,6 +195,9 @@ Public Class clsGeoDatabase
                 m_pFieldsEdit = Nothing
             End If
         Catch ex As Exception
+            m_bCreateTable = False
+            m_bCreateField = False
+            m_pFieldsEdit = Nothing
             Throw ex
         End Try
     End Function
