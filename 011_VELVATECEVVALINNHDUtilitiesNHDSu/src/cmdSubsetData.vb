@@ -13,6 +13,7 @@ Public Class cmdSubsetData
     Inherits ESRI.ArcGIS.Desktop.AddIns.Button
 
     Private _application As ESRI.ArcGIS.Framework.IApplication = Nothing
+    Private _lastFailedPath As String = Nothing
 
     Public Sub New()
         Try
@@ -46,6 +47,7 @@ Public Class cmdSubsetData
                 Dim pGFeatureLayer As IFeatureLayer
                 Dim pEnumLayer As IEnumLayer
                 Dim pLayer As IFeatureLayer
+                Dim pNextLayer As ILayer
                 Dim Ds1, Ds2 As IDataset
                 Dim bFoundFC As Boolean
 
@@ -62,16 +64,20 @@ Public Class cmdSubsetData
                         'See if the layer is already part of the map
                         pEnumLayer = .Layers(Nothing, True)
                         pEnumLayer.Reset()
-                        pLayer = CType(pEnumLayer.Next, IFeatureLayer)
+                        pNextLayer = pEnumLayer.Next
+                        pLayer = TryCast(pNextLayer, IFeatureLayer)
                         bFoundFC = False
                         ' A layer counts as present only when it has the same workspace path and
                         ' the name CustomArea. A renamed copy leads to another layer being added.
-                        Do Until pLayer Is Nothing Or bFoundFC = True
-                            Ds2 = CType(pLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset)
-                            If Ds1.Workspace.PathName = Ds2.Workspace.PathName And pGFeatureLayer.Name = pLayer.Name Then
-                                bFoundFC = True
+                        Do Until pNextLayer Is Nothing Or bFoundFC = True
+                            If pLayer IsNot Nothing Then
+                                Ds2 = CType(pLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset)
+                                If Ds1.Workspace.PathName = Ds2.Workspace.PathName And pGFeatureLayer.Name = pLayer.Name Then
+                                    bFoundFC = True
+                                End If
                             End If
-                            pLayer = CType(pEnumLayer.Next, IFeatureLayer)
+                            pNextLayer = pEnumLayer.Next
+                            pLayer = TryCast(pNextLayer, IFeatureLayer)
                         Loop
                         If Not bFoundFC Then
                             .AddLayer(pGFeatureLayer)
@@ -93,6 +99,9 @@ Public Class cmdSubsetData
         Catch ex As Exception
             ErrorMessage.ShowError(ex)
         Finally
+            If pGeoDatabase IsNot Nothing Then
+                pGeoDatabase.CloseDB()
+            End If
             My.Settings.busy = False
         End Try
 
@@ -119,16 +128,20 @@ Public Class cmdSubsetData
                 pGeoDatabase = New clsGeoDatabase
 
                 If pGeoDatabase.OpenDB(NHDAppState.DatabasePath) <> 1 Then
-                    MsgBox("Could not open geodatabase: " & NHDAppState.DatabasePath)
+                    If Not String.Equals(_lastFailedPath, NHDAppState.DatabasePath) Then
+                        _lastFailedPath = NHDAppState.DatabasePath
+                        MsgBox("Could not open geodatabase: " & NHDAppState.DatabasePath)
+                    End If
                     Me.Enabled = False
                     pGeoDatabase = Nothing
                     Exit Sub
                 Else
+                    _lastFailedPath = Nothing
 
                     'p_pGeoDatabase is open and ready to go
                     Dim pFeatureClass As ITable
                     Dim pQueryFilter As IQueryFilter
-                    Dim iRowCount As Short
+                    Dim iRowCount As Integer
                     Me.Enabled = False
                     If pGeoDatabase.FeatureClassExists("CustomArea") Then
                         pFeatureClass = CType(pGeoDatabase.GetFeatureClass("CustomArea"), ITable)
@@ -136,9 +149,9 @@ Public Class cmdSubsetData
                         ' ObjectIDs are positive, so this filter counts every row.
                         pQueryFilter.WhereClause = "Objectid > 0"
 
-                        ' More than 32767 rows overflows CShort. The exception goes to
-                        ' ErrorMessage, and the button stays disabled from the line above.
-                        iRowCount = CShort(pFeatureClass.RowCount(pQueryFilter))
+                        ' Any exception goes to ErrorMessage, and the button stays disabled
+                        ' from the line above.
+                        iRowCount = CInt(pFeatureClass.RowCount(pQueryFilter))
                         If (iRowCount > 0) Then
                             Me.Enabled = True
                         End If
