@@ -27,7 +27,7 @@ Module modArcMapManip
             '---------------------------------------------------------
 
             Dim oidstr As String
-            Dim i As Short
+            Dim i As Integer
             pQFlt = New QueryFilter
 
             ' Clear selection if has one or more elements.
@@ -51,7 +51,7 @@ Module modArcMapManip
                 If pTracker IsNot Nothing Then
                     pTracker.Reset(pCol.Count, 0, 0)
                 End If
-                ' The Short counter limits the collection to 32767 items before it overflows.
+                ' The Integer counter covers every item in the collection.
                 For i = 1 To pCol.Count
                     pFet = pCol(i)
                     pFetSel.Add(pFet)
@@ -103,7 +103,7 @@ Module modArcMapManip
             Else
 
             End If
-            If (pFet.FeatureType = esriFeatureType.esriFTComplexJunction Or esriFeatureType.esriFTSimpleJunction) Then
+            If (pFet.FeatureType = esriFeatureType.esriFTComplexJunction Or pFet.FeatureType = esriFeatureType.esriFTSimpleJunction) Then
                 enve = pFet.Extent
                 ' With asRatio False the padding is added to each side, which gives a point's
                 ' zero-size extent a visible area: 0.00001 degrees or 5 map units.
@@ -138,14 +138,14 @@ Module modArcMapManip
             Dim pDoc As IMxDocument
             Dim pfet As IFeature
             Dim enve As IEnvelope
-            Dim i As Short
+            Dim i As Integer
             Dim xmax As Double, xmin As Double, ymax As Double, ymin As Double
             'get document and maps
             pfet = Nothing
             pDoc = pApp.Document
             Dim pMap As IMap
             pMap = pDoc.FocusMap
-            If pFetCol Is Nothing Then
+            If pFetCol Is Nothing OrElse pFetCol.Count = 0 Then
                 MsgBox("ArcMapZoomFeatures: No feature submitted.")
                 Exit Sub
             End If
@@ -154,6 +154,7 @@ Module modArcMapManip
                 pfet = pFetCol(i)
                 If pfet Is Nothing Then
                     MsgBox("pfet is nothing")
+                    Exit Sub
                 End If
                 ' The first feature seeds the bounds; later features only widen them.
                 If i = 1 Then
