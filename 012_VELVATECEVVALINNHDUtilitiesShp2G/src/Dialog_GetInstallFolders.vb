@@ -50,9 +50,10 @@ Public Class Dialog_GetInstallFolders
                     tooltipPath = pathTrimmed & "..."
                 Loop
             End If
+            pLabelGraphic.Dispose()
 
             'only show a tooltip if the string was abbreviated
-            If pathTrimmed.Length > tooltipPath.Length Then
+            If tooltipPath.Length > pathTrimmed.Length Then
                 ToolTip1.SetToolTip(pLabel, sPath)
             Else
                 ToolTip1.SetToolTip(pLabel, "")
@@ -65,8 +66,6 @@ Public Class Dialog_GetInstallFolders
             pLabel.Tag = sPath.Trim
             LastFolder = sPath.Trim
         End If
-
-        ToolTip1.SetToolTip(pLabel, sPath)
 
     End Sub
 
@@ -99,6 +98,8 @@ Public Class Dialog_GetInstallFolders
                                        String.Format("{0}{1}StackTrace:{2}", ex.Message, vbNewLine, ex.StackTrace), _
                                         "Installer Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+            Finally
+                .Dispose()
             End Try
         End With
 
@@ -121,9 +122,9 @@ Public Class Dialog_GetInstallFolders
     End Sub
 
     Private Sub cmdOK_Click(sender As Object, e As System.EventArgs) Handles cmdOK.Click
-        ' Both paths come from Tag, so both folders must have been chosen before OK.
-        Me.LogPath = Me.lblEnvLogPath.Tag.Trim
-        Me.OutputPath = Me.lblEnvOutputPath.Tag.Trim
+        ' Both paths come from Tag; a folder not chosen gives an empty path.
+        Me.LogPath = Convert.ToString(Me.lblEnvLogPath.Tag).Trim
+        Me.OutputPath = Convert.ToString(Me.lblEnvOutputPath.Tag).Trim
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
