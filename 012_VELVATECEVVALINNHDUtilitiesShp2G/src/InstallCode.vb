@@ -92,12 +92,12 @@ Imports VELVATEC.EVVALIN.NHDUtilities.Utilities
             Try
 
                 Dim dlg As New Dialog_GetInstallFolders
-                ' Answering Yes shows the folder dialog again, and answering No leaves lookup as
-                ' Nothing so no variables are written.
-                Do While (lookup Is Nothing)
+                ' Answering Yes shows the folder dialog again, and answering No leaves lookup
+                ' Nothing or empty so no variables are written.
+                Do While (lookup Is Nothing OrElse lookup.Count = 0)
                     lookup = dlg.Show(New Win32Window(0), String.Empty)
 
-                    If lookup Is Nothing AndAlso MessageBox.Show("Couldn't get system environment values.", "Install Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.No Then
+                    If (lookup Is Nothing OrElse lookup.Count = 0) AndAlso MessageBox.Show("Couldn't get system environment values.", "Install Warning", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.No Then
                         Exit Do
                     End If
                 Loop
