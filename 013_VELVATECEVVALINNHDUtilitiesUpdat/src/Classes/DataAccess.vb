@@ -258,7 +258,7 @@ Namespace Classes
   ''' <remarks></remarks>
   Public Shared Function QueryTableForSingleRow(pWorkspace As IWorkspace, sTableName As String, Optional ByVal sWhereClause As String = "", Optional ByVal sSubFields As String = "") As IRow
    Dim pQueryFilter As IQueryFilter = Nothing
-   Dim pICursor As ICursor
+   Dim pICursor As ICursor = Nothing
    Dim pIRow As IRow = Nothing
    Try
     If Not (String.IsNullOrEmpty(sWhereClause) And String.IsNullOrEmpty(sSubFields)) Then
@@ -278,6 +278,7 @@ Namespace Classes
     Return pIRow
    Catch ex As Exception
     Debug.WriteLine("NHDGeoDatabaseLib Error:" & vbCrLf & ex.Message)
+    DisposeObject(pICursor)
     Throw New ApplicationException("Error querying table for single row.", ex)
    End Try
    'Shouldn't reach here
