@@ -135,7 +135,7 @@ Public Class NHDGeoDatabase
     ''' <returns>IRow or Feature Object</returns>
     Public Function QueryTableForSingleRow(sTableName As String, Optional sWhereClause As String = "", Optional sSubFields As String = "") As IRow
         Dim pQf As IQueryFilter = Nothing
-        Dim pCursor As ICursor
+        Dim pCursor As ICursor = Nothing
         Dim pRow As IRow = Nothing
         Try
             If String.IsNullOrEmpty(sWhereClause) And String.IsNullOrEmpty(sSubFields) Then
@@ -157,11 +157,12 @@ Public Class NHDGeoDatabase
             If pCursor IsNot Nothing Then pRow = pCursor.NextRow
             ' The cursor is released before returning so it does not hold the table open. Only the
             ' row leaves this method.
-            DisposeObject(pCursor)
             Return pRow
         Catch ex As Exception
             Debug.WriteLine("NHDGeoDatabaseLib Error:" & vbNewLine & ex.Message)
             Throw New ApplicationException("Error querying table for single row.", ex)
+        Finally
+            DisposeObject(pCursor)
         End Try
     End Function
 
@@ -221,7 +222,7 @@ Public Class NHDGeoDatabase
                     pQf.SubFields = sSubFields
                 End If
             End If
-            Dim pFc As IFeatureClass = OpenFeatureClass(sFeatureClassName)
+            Dim pFc As IFeatureClass = CType(pWorkspace, IFeatureWorkspace).OpenFeatureClass(sFeatureClassName)
             Return pFc.Search(pQf, False)
         Catch ex As Exception
             Throw New ApplicationException("Error Querying Feature Class", ex)
