@@ -101,6 +101,7 @@ Public Class UpdateFlowsTests
         Dim pEx = Assert.Throws(Of ApplicationException)(Function() New FlowUpdater(DirectCast(pWs, IFeatureWorkspace)))
         Assert.Equal("Error initializing Update In/Out flows process.", pEx.Message)
         Assert.Equal("NHD Map Service Initialization Error", pEx.InnerException.Message)
+        Assert.StartsWith("Web Exception on 'get map server info' request", pEx.InnerException.InnerException.Message)
     End Sub
 
 End Class

@@ -256,9 +256,9 @@ Namespace Classes
 
             sUrl = Me.NHDHigh_MapServer.Url
 
-            ' With MaxReAttempts at 3, this runs attempts 1 and 2. After a failed attempt it waits
-            ' 2000 ms before continuing. If no attempt succeeds, Nothing is returned.
-            While (iAttempt < Me.MaxReAttempts)
+            ' This runs attempts 1 to MaxReAttempts + 1. Each failed attempt but the last waits
+            ' before continuing. A failure on the last attempt throws ApplicationException.
+            While (iAttempt - 1 <= Me.MaxReAttempts)
                 Try
                     bFailedAttempt = False
 
