@@ -38,6 +38,8 @@ Public Class Dialog_SelectHU
             theDialog.Hide()
             oReturn = DialogResult.Abort
             Throw New ApplicationException("error launching 'Select Hydrological Unit (HU)' dialog...", ex)
+        Finally
+            theDialog.Dispose()
         End Try
         Return oReturn
     End Function
