@@ -23,8 +23,8 @@ Public Class WbdSchemaTracking
 
    Private Sub Initialize()
       Dim bDefault As Boolean
-      Dim emanifest As IO.Stream
-      Dim sr As IO.StreamReader
+      Dim emanifest As IO.Stream = Nothing
+      Dim sr As IO.StreamReader = Nothing
       Dim sXml As String
       Dim pXmlDoc As XmlDocument = Nothing
       Dim pXmlNode_WbdSchema As XmlNode
@@ -96,6 +96,12 @@ Public Class WbdSchemaTracking
          ' exception type.
          Throw New ApplicationException("Unable to obtain values from the Configuration file.", ex)
       Finally
+         If Not sr Is Nothing Then
+            sr.Dispose()
+         End If
+         If Not emanifest Is Nothing Then
+            emanifest.Dispose()
+         End If
          COMHelper.DisposeObject(pXmlDoc)
       End Try
    End Sub
