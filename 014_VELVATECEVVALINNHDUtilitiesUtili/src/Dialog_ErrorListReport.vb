@@ -59,9 +59,10 @@ Public Class Dialog_ErrorListReport
                 Show = oDialog.ShowDialog()
             End If
 
-            ' Hiding after ShowDialog returns leaves the instance undisposed. The result is
+            ' The instance is hidden and disposed after ShowDialog returns. The result is
             ' already captured.
             oDialog.Hide()
+            oDialog.Dispose()
         Catch ex As Exception
             oDialog.Hide()
             ' Abort tells the caller that the dialog failed rather than being closed by the user.
