@@ -69,6 +69,8 @@ Public Class Dialog_ErrorReport
                               MessageBoxDefaultButton.Button1)
             End If
             eaResult = Windows.Forms.DialogResult.Abort
+        Finally
+            pDialog.Dispose()
         End Try
 
         Return eaResult
@@ -107,6 +109,8 @@ Public Class Dialog_ErrorReport
 
         Dim pFont As System.Drawing.Font = New System.Drawing.Font(Me.Font, System.Drawing.FontStyle.Bold)
         Dim eaSize As System.Drawing.SizeF = pGraphics.MeasureString(Me.Title, pFont)
+        pFont.Dispose()
+        pGraphics.Dispose()
         ' Half as many points as characters needed to show an icon
         Dim eaPoints As Integer = CType(eaSize.Width + (Me.Title.Length \ 2) + 50, Integer)
 
