@@ -265,7 +265,7 @@ Public NotInheritable Class ESRIProgressBar
         If _pStepProgressor IsNot Nothing AndAlso iSteps > 0 Then
             ' _dValue + iSteps is a Double, so this calls the Double overload and keeps any
             ' fractional part already built up. Zero or negative steps never move the bar.
-            IncrementTo((_dValue + iSteps), sStatus, True)
+            IncrementTo((_dValue + iSteps), sStatus, bDoEvents)
         Else
             Cursor.Current = Cursors.WaitCursor
             If bDoEvents Then Application.DoEvents()
@@ -280,7 +280,7 @@ Public NotInheritable Class ESRIProgressBar
     ''' <param name="dIncrement">The value for which to increment.</param>
     Public Overloads Sub Increment(ByVal dIncrement As Double, Optional ByVal sStatus As String = "", Optional ByVal bDoEvents As Boolean = True)
         If _pStepProgressor IsNot Nothing AndAlso dIncrement > 0.0 Then
-            IncrementTo(_dValue + dIncrement, sStatus, True)
+            IncrementTo(_dValue + dIncrement, sStatus, bDoEvents)
         Else
             Cursor.Current = Cursors.WaitCursor
             If bDoEvents Then Application.DoEvents()
@@ -408,7 +408,9 @@ Public NotInheritable Class ESRIProgressBar
     ''' Call ResetCancel when you want to continue processing using the ESRIProgressBar after being 
     ''' canceled.</remarks>
     Public Sub ResetCancel()
-        _pCancelTracker.Reset()
+        If _pCancelTracker IsNot Nothing Then
+            _pCancelTracker.Reset()
+        End If
         _bCanceled = False
     End Sub
 
