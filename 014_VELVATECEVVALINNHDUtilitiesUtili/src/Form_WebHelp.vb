@@ -64,7 +64,7 @@ Public Class Form_WebHelp
             pWebHelpForm.HelpTopicPath = sHelpTopicPath
             pWebHelpForm.Window = New Win32Window(pWebHelpForm.Handle)
             pWebHelpForm.HelpPortalAddress = sHelpPortalAddress
-            For Each pOwnerForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(pForm_Test As Form) pForm_Test.Handle.ToInt32().Equals(owner.Handle.ToInt32()))
+            For Each pOwnerForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(pForm_Test As Form) owner IsNot Nothing AndAlso pForm_Test.Handle.ToInt32().Equals(owner.Handle.ToInt32()))
                 pWebHelpForm.Owner = pOwnerForm
                 Exit For
             Next
@@ -80,6 +80,7 @@ Public Class Form_WebHelp
                 Else
                     pWebHelpForm.ShowDialog()
                 End If
+                pWebHelpForm.Dispose()
             Else
                 If (owner IsNot Nothing) Then
                     pWebHelpForm.Show(owner)
