@@ -41,7 +41,10 @@ Public Class ProjectConfiguration
             Dim sExecutingAssemblyName As String = String.Format("{0}.ConfigurationSchema.xml", Assembly.GetExecutingAssembly().FullName.Split(","c)(0))
 
             ' Reads embedded resource file into memory as string
-            Dim sSchema As String = New StreamReader(Assembly.GetExecutingAssembly().GetManifestResourceStream(sExecutingAssemblyName)).ReadToEnd()
+            Dim sSchema As String
+            Using sr As New StreamReader(Assembly.GetExecutingAssembly().GetManifestResourceStream(sExecutingAssemblyName))
+                sSchema = sr.ReadToEnd()
+            End Using
 
             ' Builds XML doc from string
             xdoc = New XmlDocument()
@@ -149,7 +152,7 @@ Public Class ProjectConfiguration
     <Obsolete("currently unused")> _
     Public ReadOnly Property CurrentSchema_Nhd As String
         Get
-            Return CStr(IIf(_pDict_CurrentSchemas Is Nothing OrElse Not _pDict_CurrentSchemas.ContainsKey("NHD"), String.Empty, _pDict_CurrentSchemas("NHD")))
+            Return If(_pDict_CurrentSchemas Is Nothing OrElse Not _pDict_CurrentSchemas.ContainsKey("NHD"), String.Empty, _pDict_CurrentSchemas("NHD"))
         End Get
     End Property
 
