@@ -52,7 +52,8 @@ Public Class ProjectException
     ''' <param name="sErrorDescription">A thorough description of the error </param>
     ''' <param name="innerException">a reference of a System Exception object to further narrow the error context this was created for other errors</param>
     Public Sub New(logLevel As LogLevel, sErrorTitle As String, sErrorDescription As String, Optional innerException As Exception = Nothing)
-        Me.New(logLevel)
+        MyBase.New(Nothing, innerException)
+        _pLogLevel_Exception = logLevel
         _sTitle = sErrorTitle
         _sDescription = sErrorDescription
         If innerException IsNot Nothing Then _pException_Inner = innerException
@@ -141,8 +142,7 @@ Public Class ProjectException
 
     ''' <summary>
     ''' Shadows rather than overrides, so code holding this object as Exception reads the base
-    ''' property. That property stays Nothing because no inner exception reaches the base
-    ''' constructor.
+    ''' property. That property holds the inner exception passed to the constructor.
     ''' </summary>
     Public Shadows Property InnerException As Exception
         Get
