@@ -242,12 +242,15 @@ Public Class ResourceLoader
         Try
             'Gets the name of the Project from the namespace - the first part
             Dim stream As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(String.Format("{0}.{1}", GetType(ResourceLoader).Assembly.GetName().Name, sName))
-            Dim fstream As New FileStream(sFileName, FileMode.Create)
-            Dim data As Byte() = New Byte(CInt(stream.Length) - 1) {}
-            stream.Read(data, 0, data.Length)
-            fstream.Write(data, 0, data.Length)
-            stream.Close()
-            fstream.Close()
+            Using stream
+                Dim data As Byte() = New Byte(CInt(stream.Length) - 1) {}
+                stream.Read(data, 0, data.Length)
+                Using fstream As New FileStream(sFileName, FileMode.Create)
+                    fstream.Write(data, 0, data.Length)
+                    fstream.Close()
+                End Using
+                stream.Close()
+            End Using
         Catch
             Return False
         End Try
