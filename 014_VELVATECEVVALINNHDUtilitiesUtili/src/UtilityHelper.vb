@@ -955,7 +955,7 @@ Public Class UtilityHelper
             'define the amount of padded horizontal space that will be used to enable the dropdown to display its contents 
             Dim iDropDownWidth As Integer = 0
             Dim iWidth_DropDownItem As Integer
-            Dim pGraphic As Drawing.Graphics = pComboBox.CreateGraphics
+            Using pGraphic As Drawing.Graphics = pComboBox.CreateGraphics
 
             'examine the first item and extract the 'derived' type
             Dim oItem As Object = pComboBox.Items(0)
@@ -1011,6 +1011,7 @@ Public Class UtilityHelper
                 Next
 
             End If
+            End Using
 
             'set the combo box's drop down width, if neccessary, to include all of its contents
             If iDropDownWidth > iComboBox_Width Then
