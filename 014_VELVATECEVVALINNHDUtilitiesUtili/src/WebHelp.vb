@@ -259,9 +259,9 @@ Public Class WebHelp
         Dim pRegistryKey As RegistryKey = Nothing
         Try
 
-            ' On 64-bit Windows the Wow6432Node path is the registry view that 32-bit
-            ' processes read.
-            Dim sFeatureControlRegKey = If(Environment.Is64BitOperatingSystem, "SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\" _
+            ' On 64-bit Windows the machine's Wow6432Node path is the registry view that 32-bit
+            ' processes read; the current user's SOFTWARE key is one view for both.
+            Dim sFeatureControlRegKey = If(Environment.Is64BitOperatingSystem AndAlso sRoot = "HKEY_LOCAL_MACHINE", "SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\" _
                     , "SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\") & "FEATURE_BROWSER_EMULATION"
 
             Select Case sRoot

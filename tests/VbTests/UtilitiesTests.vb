@@ -190,8 +190,7 @@ Public Class UtilitiesTests
             pProcess.WaitForExit()
             Assert.True(pProcess.ExitCode = 0, sOut)
         End Using
-        Dim sKey As String = If(Environment.Is64BitOperatingSystem, "SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\", "SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\") & "FEATURE_BROWSER_EMULATION"
-        Using pKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sKey)
+        Using pKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
             Assert.NotNull(pKey.GetValue("VELVATEC.EVVALIN.NHDUtilities.Shp2GDB.exe"))
         End Using
     End Sub
