@@ -41,4 +41,8 @@ Public NotInheritable Class Win32Window
     Return Equals
   End Function
 
+  Public Overrides Function GetHashCode() As Integer
+    Return _pHandle.GetHashCode()
+  End Function
+
 End Class
