@@ -92,8 +92,8 @@ Partial Public Class WebHelp
 		Dim regKey As Microsoft.Win32.RegistryKey = Nothing
 		Try
 			Dim sKeyName As String
-			'For 64 bit machine
-			If Environment.Is64BitOperatingSystem Then
+			'For 64 bit machine; the current user's SOFTWARE key is one view for 32 and 64 bit
+			If Environment.Is64BitOperatingSystem AndAlso sRoot = "HKEY_LOCAL_MACHINE" Then
 				sKeyName = "SOFTWARE\Wow6432Node\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION"
 			Else 'For 32 bit machine
 				sKeyName = "SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION"
