@@ -114,6 +114,10 @@ Public Class clsErrorQueue
             pErrorCursor = Nothing
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If (pGeoDatabase Is Nothing) = False AndAlso pGeoDatabase.isOpen = True Then
+                pGeoDatabase.CloseDB()
+            End If
         End Try
         '---------------------------------
     End Function
@@ -424,6 +428,10 @@ Public Class clsErrorQueue
             pGeodatabase = Nothing
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If (pGeodatabase Is Nothing) = False AndAlso pGeodatabase.isOpen = True Then
+                pGeodatabase.CloseDB()
+            End If
         End Try
     End Function
 
@@ -482,6 +490,10 @@ Public Class clsErrorQueue
                 pErrorCursor = Nothing
             Catch ex As System.Exception
                 Throw ex
+            Finally
+                If (pGeoDatabase Is Nothing) = False AndAlso pGeoDatabase.isOpen = True Then
+                    pGeoDatabase.CloseDB()
+                End If
             End Try
             '----------------------------------
         End Get
@@ -686,6 +698,10 @@ Public Class clsErrorQueue
             pGeoDatabase = Nothing
         Catch ex As System.Exception
             Throw ex
+        Finally
+            If (pGeoDatabase Is Nothing) = False AndAlso pGeoDatabase.isOpen = True Then
+                pGeoDatabase.CloseDB()
+            End If
         End Try
         '-------------------------------------
 
