@@ -172,7 +172,7 @@ Public Class NHDGeoDatabase
     ''' </summary>
     Public Shared Function QueryTableForSingleRow(pTable As ITable, Optional sWhereClause As String = "", Optional sSubFields As String = "") As IRow
         Dim pQf As IQueryFilter = Nothing
-        Dim pCursor As ICursor
+        Dim pCursor As ICursor = Nothing
         Dim pRow As IRow = Nothing
         Try
             If String.IsNullOrEmpty(sWhereClause) And String.IsNullOrEmpty(sSubFields) Then
@@ -187,11 +187,12 @@ Public Class NHDGeoDatabase
             End If
             pCursor = pTable.Search(pQf, False)
             If pCursor IsNot Nothing Then pRow = pCursor.NextRow
-            DisposeObject(pCursor)
             Return pRow
         Catch ex As Exception
             Debug.WriteLine("NHDGeoDatabaseLib Error:" & vbNewLine & ex.Message)
             Throw New ApplicationException("Error querying table for single row.", ex)
+        Finally
+            DisposeObject(pCursor)
         End Try
     End Function
 
