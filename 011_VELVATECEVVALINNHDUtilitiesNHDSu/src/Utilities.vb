@@ -200,6 +200,10 @@ Public NotInheritable Class Win32Window
         Return bRes
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        Return _pHandle.GetHashCode()
+    End Function
+
 End Class
 Public Class WindowWrapper
     Implements System.Windows.Forms.IWin32Window

@@ -51,4 +51,8 @@ Public NotInheritable Class Win32Window
 
         Return bRet
     End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return _pHandle.GetHashCode()
+    End Function
 End Class
