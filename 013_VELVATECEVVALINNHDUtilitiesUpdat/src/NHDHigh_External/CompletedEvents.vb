@@ -1070,4 +1070,142 @@ Namespace NHDHigh_External
         End Property
     End Class
 
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class GetDocumentInfoCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        ''' <summary>
+        ''' Element 0 holds the return value of the asynchronous call. The array reference is kept
+        ''' as passed in, without copying.
+        ''' </summary>
+        Private results() As Object
+        
+        ''' <summary>
+        ''' Friend limits construction to this assembly. The base constructor stores exception,
+        ''' cancelled and userState, which surface as Error, Cancelled and UserState.
+        ''' </summary>
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As PropertySet
+            Get
+                ' This throws a TargetInvocationException wrapping Error when the call failed, and
+                ' an InvalidOperationException when it was cancelled. It must stay before the
+                ' index so a failed or cancelled call reports that instead of reading a result.
+                ' Check Error and Cancelled first to avoid the throw.
+                Me.RaiseExceptionIfNecessary
+                ' An element of another type throws InvalidCastException. A Nothing element is
+                ' returned as Nothing.
+                Return CType(Me.results(0),PropertySet)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class GetTileImageInfoCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As TileImageInfo
+            Get
+                ' Same rule as the other completed-event results: Result throws on error or
+                ' cancellation, so test Error and Cancelled first.
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),TileImageInfo)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class QueryFeatureData2CompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As QueryResult
+            Get
+                ' Reading Result after a failed QueryFeatureData2 call throws rather than
+                ' returning Nothing.
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),QueryResult)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class QueryAttachmentInfosCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As AttachmentInfo()
+            Get
+                Me.RaiseExceptionIfNecessary
+                ' Array casts are reference conversions. Every read of Result hands back the same
+                ' AttachmentInfo array, and changes made to it by one handler are seen by the
+                ' next.
+                Return CType(Me.results(0),AttachmentInfo())
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class QueryAttachmentInfos2CompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As AttachmentInfo()
+            Get
+                Me.RaiseExceptionIfNecessary
+                ' Same behaviour as QueryAttachmentInfosCompletedEventArgs.Result: it throws on
+                ' error or cancellation and returns the shared array otherwise.
+                Return CType(Me.results(0),AttachmentInfo())
+            End Get
+        End Property
+    End Class
+
 End Namespace

@@ -13,18 +13,6 @@ Namespace NHDHigh_External
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
         
         '''<remarks/>
-        Public Event ComputeScaleCompleted As ComputeScaleCompletedEventHandler
-        
-        '''<remarks/>
-        Public Event FindCompleted As FindCompletedEventHandler
-        
-        '''<remarks/>
-        Public Event ExportMapImageCompleted As ExportMapImageCompletedEventHandler
-        
-        '''<remarks/>
-        Public Event QueryRelatedRecords2Completed As QueryRelatedRecords2CompletedEventHandler
-        
-        '''<remarks/>
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace:="http://www.esri.com/schemas/ArcGIS/10.8", ResponseNamespace:="http://www.esri.com/schemas/ArcGIS/10.8", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetDocumentInfo() As <System.Xml.Serialization.XmlElementAttribute("Result", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> PropertySet
             ' Invoke finds this class's method by the name passed as a string, so the string must
@@ -354,6 +342,22 @@ Namespace NHDHigh_External
             ' The five arguments must stay in the same order as in ExportScaleBar above, because
             ' the request is built by position.
             Me.InvokeAsync("ExportScaleBar", New Object() {ScaleBar, MapDescription, MapDisplay, BackGroundColor, ImageDescription}, Me.ExportScaleBarOperationCompleted, userState)
+        End Sub
+        
+        ''' <summary>
+        ''' Callback handed to InvokeAsync for ExportScaleBar. It runs once per finished call and
+        ''' only turns the framework's completion arguments into the typed event.
+        ''' </summary>
+        Private Sub OnExportScaleBarOperationCompleted(ByVal arg As Object)
+            ' With no handler attached, the outcome is dropped, including any error. A caller that
+            ' starts the call before subscribing never learns how it ended.
+            If (Not (Me.ExportScaleBarCompletedEvent) Is Nothing) Then
+                Dim invokeArgs As System.Web.Services.Protocols.InvokeCompletedEventArgs = CType(arg,System.Web.Services.Protocols.InvokeCompletedEventArgs)
+                ' Error, Cancelled and UserState pass through unchanged. A failed or cancelled
+                ' call still raises the event, so handlers must check Error and Cancelled before
+                ' reading the result.
+                RaiseEvent ExportScaleBarCompleted(Me, New ExportScaleBarCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
+            End If
         End Sub
         
     End Class

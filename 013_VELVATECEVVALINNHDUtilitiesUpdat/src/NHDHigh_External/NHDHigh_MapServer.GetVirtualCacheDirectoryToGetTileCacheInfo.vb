@@ -12,22 +12,6 @@ Namespace NHDHigh_External
     Partial Public Class NHDHigh_MapServer
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
         
-        ''' <summary>
-        ''' Callback handed to InvokeAsync for ExportScaleBar. It runs once per finished call and
-        ''' only turns the framework's completion arguments into the typed event.
-        ''' </summary>
-        Private Sub OnExportScaleBarOperationCompleted(ByVal arg As Object)
-            ' With no handler attached, the outcome is dropped, including any error. A caller that
-            ' starts the call before subscribing never learns how it ended.
-            If (Not (Me.ExportScaleBarCompletedEvent) Is Nothing) Then
-                Dim invokeArgs As System.Web.Services.Protocols.InvokeCompletedEventArgs = CType(arg,System.Web.Services.Protocols.InvokeCompletedEventArgs)
-                ' Error, Cancelled and UserState pass through unchanged. A failed or cancelled
-                ' call still raises the event, so handlers must check Error and Cancelled before
-                ' reading the result.
-                RaiseEvent ExportScaleBarCompleted(Me, New ExportScaleBarCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
-            End If
-        End Sub
-        
         '''<remarks/>
         <System.Web.Services.Protocols.SoapDocumentMethodAttribute("", RequestNamespace:="http://www.esri.com/schemas/ArcGIS/10.8", ResponseNamespace:="http://www.esri.com/schemas/ArcGIS/10.8", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
         Public Function GetVirtualCacheDirectory(<System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> ByVal MapName As String, <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> ByVal LayerID As Integer) As <System.Xml.Serialization.XmlElementAttribute("Result", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)> String

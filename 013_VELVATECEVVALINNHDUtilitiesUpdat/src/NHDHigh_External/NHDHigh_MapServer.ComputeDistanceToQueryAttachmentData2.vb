@@ -13,39 +13,6 @@ Namespace NHDHigh_External
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
         
         ''' <summary>
-        ''' Starts Identify without blocking, so the result arrives only through IdentifyCompleted.
-        ''' userState comes back unchanged in the event args. Calls that overlap must each pass a
-        ''' different non-null state, because the base class rejects a second pending call with the
-        ''' same state object. Nothing may be reused freely.
-        ''' </summary>
-        Public Overloads Sub IdentifyAsync(ByVal MapDescription As MapDescription, ByVal MapImageDisplay As ImageDisplay, ByVal SearchShape As Geometry, ByVal Tolerance As Integer, ByVal IdentifyOption As esriIdentifyOption, ByVal LayerIDs() As Integer, ByVal userState As Object)
-            ' The completion delegate is created on first use and kept in the field, so every
-            ' later async Identify call shares the same callback.
-            If (Me.IdentifyOperationCompleted Is Nothing) Then
-                Me.IdentifyOperationCompleted = AddressOf Me.OnIdentifyOperationCompleted
-            End If
-            ' The array order must match the parameter order of the method the string names. The
-            ' base class maps the values to the SOAP body by position using that method's
-            ' metadata.
-            Me.InvokeAsync("Identify", New Object() {MapDescription, MapImageDisplay, SearchShape, Tolerance, IdentifyOption, LayerIDs}, Me.IdentifyOperationCompleted, userState)
-        End Sub
-        
-        ''' <summary>
-        ''' Raised through the context captured when InvokeAsync was called. In Windows Forms, a
-        ''' call started on the UI thread completes on the UI thread.
-        ''' </summary>
-        Private Sub OnIdentifyOperationCompleted(ByVal arg As Object)
-            ' With no handler attached, the result is dropped silently, including any fault or
-            ' cancellation.
-            If (Not (Me.IdentifyCompletedEvent) Is Nothing) Then
-                ' The base class passes InvokeCompletedEventArgs here. Results is the raw response
-                ' array, which the event args class reads from.
-                Dim invokeArgs As System.Web.Services.Protocols.InvokeCompletedEventArgs = CType(arg,System.Web.Services.Protocols.InvokeCompletedEventArgs)
-                RaiseEvent IdentifyCompleted(Me, New IdentifyCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
-            End If
-        End Sub
-        
-        ''' <summary>
         ''' Wrapped literal style puts the parameters inside one element named after the operation,
         ''' in the request namespace. These attribute values must agree with the service's schema or
         ''' the request body will not match.
