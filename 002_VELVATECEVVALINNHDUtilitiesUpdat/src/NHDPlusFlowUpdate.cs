@@ -167,8 +167,8 @@ namespace VELVATEC.EVVALIN.NHDUtilities.UpdateFlowsNHDPlus
             pQueryFilter_Th.SubFields = string.Format("{0}, {1}", sFieldName_Direction, sFieldName_FromOrToPermId);
 
             // Update records if count > 0            
-            int iRevordCount = pTable_NhdFlow.RowCount(pQueryFilter_Th);
-            if (iRevordCount > 0)
+            int iRecordCount = pTable_NhdFlow.RowCount(pQueryFilter_Th);
+            if (iRecordCount > 0)
             {
                 using (ADF.ComReleaser pComReleaser_Th = new ADF.ComReleaser())
                 {

@@ -14,12 +14,12 @@ Public Class Dialog_BuildFlow
         Dim RetVal As DialogResult
         ' The dialog shown is a new instance, not Me; on OK its choices are copied back onto this
         ' caller's properties.
-        Dim Me_Renamed As Dialog_BuildFlow = New Dialog_BuildFlow
+        Dim pDialog As Dialog_BuildFlow = New Dialog_BuildFlow
         Dim bgood As Boolean
 
         Try
 
-            Me_Renamed.Text = sTitle
+            pDialog.Text = sTitle
 
             ' An OK with "Update Flows" checked but no HU type shows an error and reopens the same
             ' dialog. The loop exits only on Cancel, on another result, or on a complete set of
@@ -27,24 +27,24 @@ Public Class Dialog_BuildFlow
             While True
 
                 If owner IsNot Nothing Then
-                    RetVal = Me_Renamed.ShowDialog(owner)
+                    RetVal = pDialog.ShowDialog(owner)
                 Else
-                    RetVal = Me_Renamed.ShowDialog()
+                    RetVal = pDialog.ShowDialog()
                 End If
 
                 If RetVal = Windows.Forms.DialogResult.OK Then
-                    Me.GDBPath = Me_Renamed.GDBPath
-                    Me.UpdateFlows = Me_Renamed.chkUpdate.Checked
-                    Me.UpdateFlows_NHDPlus = Me_Renamed.chkNHDPlus.Checked
+                    Me.GDBPath = pDialog.GDBPath
+                    Me.UpdateFlows = pDialog.chkUpdate.Checked
+                    Me.UpdateFlows_NHDPlus = pDialog.chkNHDPlus.Checked
                     ' This is reset on every pass, so AOIType is None unless flows are being
                     ' updated and an HU button is checked.
                     Me.AOIType = Enums.enhd_WbdAoi.None
                     If Me.UpdateFlows = True Then
-                        If Me_Renamed.rdoHU8.Checked = True Then
+                        If pDialog.rdoHU8.Checked = True Then
                             Me.AOIType = Enums.enhd_WbdAoi.hu8
                             bgood = True
                         Else
-                            If Me_Renamed.rdoHU4.Checked = True Then
+                            If pDialog.rdoHU4.Checked = True Then
                                 Me.AOIType = Enums.enhd_WbdAoi.hu4
                                 bgood = True
                             Else
@@ -64,11 +64,11 @@ Public Class Dialog_BuildFlow
 
         Catch ex As Exception
             ' Any exception hides the dialog and returns Abort instead of the last result.
-            Me_Renamed.Hide()
+            pDialog.Hide()
             RetVal = System.Windows.Forms.DialogResult.Abort
 
         Finally
-            Me_Renamed.Dispose()
+            pDialog.Dispose()
         End Try
         Return RetVal
     End Function

@@ -1178,8 +1178,8 @@ Partial Public Class LoadMerge
                     ' The WBD key comes from the schema of _pFeatureWorkspace_Source. At this
                     ' point that is the last input opened by StartDataLoads, not the output.
                     ' If no tracked schema matches, sKey stays empty.
-                    Dim wbdShema = _pProjectConfiguration.WbdSchemaTracking.FindSchema(_pFeatureWorkspace_Source)
-                    If wbdShema IsNot Nothing Then sKey = wbdShema.KeyField
+                    Dim wbdSchema = _pProjectConfiguration.WbdSchemaTracking.FindSchema(_pFeatureWorkspace_Source)
+                    If wbdSchema IsNot Nothing Then sKey = wbdSchema.KeyField
             End Select
 
             'remove rows with duplicated key from feature class

@@ -428,7 +428,7 @@ Public Class GDBProcedures
             If pGeometry_Overlay IsNot Nothing Then
                 ' An overlay of Nothing, or a relation rejected here, gives an empty list rather
                 ' than Nothing.
-                If ValiditateRelationRules(pFeatureClass, pGeometry_Overlay, pSpatialRelation) = True Then  'check relation rules.
+                If ValidateRelationRules(pFeatureClass, pGeometry_Overlay, pSpatialRelation) = True Then  'check relation rules.
 
                     'get the records related to the overlay geometry
                     Using comReleaser As New ESRI.ArcGIS.ADF.ComReleaser()
@@ -480,21 +480,21 @@ Public Class GDBProcedures
     ''' <param name="pFeatureClass">Input feature class</param>
     ''' <param name="pGeometry">input geometry</param>
     ''' <param name="pSpatialRelation">spatial relationships</param>
-    Private Shared Function ValiditateRelationRules(ByRef pFeatureClass As IFeatureClass, ByRef pGeometry As IGeometry, ByVal pSpatialRelation As esriSpatialRelEnum) As Boolean
+    Private Shared Function ValidateRelationRules(ByRef pFeatureClass As IFeatureClass, ByRef pGeometry As IGeometry, ByVal pSpatialRelation As esriSpatialRelEnum) As Boolean
         ' The result starts as False, so any relation or geometry pair not listed below is
         ' rejected. This includes every relation that has no Case.
-        ValiditateRelationRules = False
+        ValidateRelationRules = False
         Try
             Dim pOverlayGeom As esriGeometryType = pGeometry.GeometryType
             Dim pFeatureLayerGeom As esriGeometryType = pFeatureClass.ShapeType
             Select Case pSpatialRelation
                 ' These relations are accepted for any pair of geometry types.
                 Case esriSpatialRelEnum.esriSpatialRelIntersects, esriSpatialRelEnum.esriSpatialRelEnvelopeIntersects, esriSpatialRelEnum.esriSpatialRelIndexIntersects, esriSpatialRelEnum.esriSpatialRelWithin, esriSpatialRelEnum.esriSpatialRelContains
-                    ValiditateRelationRules = True
+                    ValidateRelationRules = True
                 Case esriSpatialRelEnum.esriSpatialRelTouches
                     'Neither the input nor the overlay geometry can be a point.
                     If pFeatureLayerGeom <> esriGeometryType.esriGeometryPoint AndAlso pOverlayGeom <> esriGeometryType.esriGeometryPoint Then
-                        ValiditateRelationRules = True
+                        ValidateRelationRules = True
                     End If
                 ' Overlaps needs both geometries to have the same dimension. Point feature classes
                 ' are always rejected.
@@ -503,15 +503,15 @@ Public Class GDBProcedures
                     Select Case pFeatureLayerGeom
                         Case esriGeometryType.esriGeometryPolygon
                             If pOverlayGeom = esriGeometryType.esriGeometryPolygon Then
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             End If
                         Case esriGeometryType.esriGeometryPolyline, esriGeometryType.esriGeometryLine
                             If pOverlayGeom = esriGeometryType.esriGeometryLine OrElse pOverlayGeom = esriGeometryType.esriGeometryPolyline Then
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             End If
                         Case esriGeometryType.esriGeometryMultipoint
                             If pOverlayGeom = esriGeometryType.esriGeometryMultipoint Then
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             End If
                     End Select
                 ' Crosses accepts multipoint features against polygon or line overlays, and line
@@ -521,20 +521,20 @@ Public Class GDBProcedures
                     Select Case pFeatureLayerGeom
                         Case esriGeometryType.esriGeometryMultipoint
                             If pOverlayGeom = esriGeometryType.esriGeometryPolygon OrElse pOverlayGeom = esriGeometryType.esriGeometryPolyline OrElse pOverlayGeom = esriGeometryType.esriGeometryLine Then
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             End If
                         Case esriGeometryType.esriGeometryPolyline, esriGeometryType.esriGeometryLine
                             If pOverlayGeom = esriGeometryType.esriGeometryLine OrElse pOverlayGeom = esriGeometryType.esriGeometryPolyline Then
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             ElseIf pOverlayGeom = esriGeometryType.esriGeometryPolygon Then 'filter geometry is polygon
-                                ValiditateRelationRules = True
+                                ValidateRelationRules = True
                             End If
                     End Select
             End Select
         Catch
             ' Any error, such as a Nothing geometry or feature class, counts as an invalid rule
             ' instead of propagating.
-            ValiditateRelationRules = False
+            ValidateRelationRules = False
         End Try
     End Function
     ''' <summary>

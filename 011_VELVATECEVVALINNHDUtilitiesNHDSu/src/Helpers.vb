@@ -35,8 +35,8 @@ Public Class Helpers
         ' returned is used.
         If processCollection.Length Then
             'Return the Arcmap process and its MainWindowHandle 
-            Dim arcWinHanlde As IntPtr = processCollection(0).MainWindowHandle
-            arcWinWrapper = New WindowWrapper(arcWinHanlde)
+            Dim arcWinHandle As IntPtr = processCollection(0).MainWindowHandle
+            arcWinWrapper = New WindowWrapper(arcWinHandle)
         End If
 
         Return arcWinWrapper
@@ -44,14 +44,14 @@ Public Class Helpers
     End Function
 
     Private Shared Function IntegerWindowHandle() As IntPtr
-        Dim arcWindHanlde As IntPtr
+        Dim arcWindHandle As IntPtr
 
         ' Get all Processes called "ArcMap".
         ' We should get back one and only one Process object.
         Dim processCollection As Process() = Process.GetProcessesByName("ArcMap")
         If processCollection.Length Then
             'Return the Arcmap process and its MainWindowHandle 
-            arcWindHanlde = processCollection(0).MainWindowHandle
+            arcWindHandle = processCollection(0).MainWindowHandle
 
         End If
 
@@ -60,7 +60,7 @@ Public Class Helpers
         Next
 
         ' Stays IntPtr.Zero when no ArcMap process is found.
-        Return arcWindHanlde
+        Return arcWindHandle
 
     End Function
 

@@ -141,7 +141,7 @@ Module Subset
 
                 ' A flowline outside the polygon is kept when its reachcode was collected from a
                 ' flowline inside it. Its identifier is added to flowlinePermidList, so the same
-                ' list also keeps its rows when passed to SubsetNHDFlow, SubsetNHDFlowineVAA and
+                ' list also keeps its rows when passed to SubsetNHDFlow, SubsetNHDFlowlineVAA and
                 ' SubsetNHDVerticalRelationship. The reachcode list must therefore be complete
                 ' before this loop starts.
                 If Not String.IsNullOrEmpty(pFeature5Reach) Then
@@ -725,7 +725,7 @@ Module Subset
     ''' <summary>
     ''' Keeps VAA rows only for identifiers in flowlinePermidList.
     ''' </summary>
-    Public Sub SubsetNHDFlowineVAA(ByVal flowlinePermidList As List(Of String))
+    Public Sub SubsetNHDFlowlineVAA(ByVal flowlinePermidList As List(Of String))
         Try
 
             ' Use the flowlinePermidList to edit out NHDFlowlineVAA records

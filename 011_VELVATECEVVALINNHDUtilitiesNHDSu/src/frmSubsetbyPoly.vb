@@ -268,7 +268,7 @@ Friend Class frmSubsetbyPoly
 
             ' Subset the NHDFlowlineVAA
             m_pApp.StatusBar.Message(0) = "Deleting records without an associated PERMID from the NHDFlowlineVAA table. . . ."
-            Subset.SubsetNHDFlowineVAA(flowlinePermidList)
+            Subset.SubsetNHDFlowlineVAA(flowlinePermidList)
 
             ' Subset the NHDReachCrossReference
             m_pApp.StatusBar.Message(0) = "Deleting non-associated records from NHDReachCrossReference. . . ."

@@ -31,8 +31,8 @@ Module modGlobals
         ' A nonzero Length counts as True; the first ArcMap process returned is used.
         If processCollection.Length Then
             'Return the Arcmap process and its MainWindowHandle 
-            Dim arcWinHanlde As IntPtr = processCollection(0).MainWindowHandle
-            arcWinWrapper = New WindowWrapper(arcWinHanlde)
+            Dim arcWinHandle As IntPtr = processCollection(0).MainWindowHandle
+            arcWinWrapper = New WindowWrapper(arcWinHandle)
         End If
 
         Return arcWinWrapper

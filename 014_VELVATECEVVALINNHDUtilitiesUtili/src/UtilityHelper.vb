@@ -840,18 +840,18 @@ Public Class UtilityHelper
     ''' <summary>
     ''' Checks the 'SchemaVersion' to make sure the version numbers match.
     ''' </summary>
-    ''' <param name="sFeatureWorkspace_InputGdb">Input feature workspace.</param>
+    ''' <param name="pFeatureWorkspace_InputGdb">Input feature workspace.</param>
     ''' <param name="sPath_Template">Path to the template geodatabase.</param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Public Shared Function IsSchemaMatch(ByVal sFeatureWorkspace_InputGdb As IFeatureWorkspace, ByVal sPath_Template As String, Optional bShapeFile As Boolean = False) As Boolean
+    Public Shared Function IsSchemaMatch(ByVal pFeatureWorkspace_InputGdb As IFeatureWorkspace, ByVal sPath_Template As String, Optional bShapeFile As Boolean = False) As Boolean
 
         Dim bIsSchemaMatch As Boolean = False
 
         Try
 
             'retrieve version numbers
-            Dim sNumber_Version_GDB As String = (GetNhdParameter(sFeatureWorkspace_InputGdb, "SchemaVersion", bShapeFile)).Replace(" - unsupported", "")
+            Dim sNumber_Version_GDB As String = (GetNhdParameter(pFeatureWorkspace_InputGdb, "SchemaVersion", bShapeFile)).Replace(" - unsupported", "")
             ' An unrecognized template file name yields an empty string, which matches only an
             ' empty stored value.
             Dim sNumber_Version_Template As String = GetTemplateSchemaVersion(sPath_Template)

@@ -23,7 +23,7 @@ Namespace Classes
     ' When the overlay geometry is Nothing or the relation is rejected for these geometry types,
     ' no search runs and an empty list is returned, never Nothing.
     If pGeometryOverlay IsNot Nothing Then
-     If ValiditateRelationRules(pFeatureClass, pGeometryOverlay, pSpatialRelation) Then
+     If ValidateRelationRules(pFeatureClass, pGeometryOverlay, pSpatialRelation) Then
       Using rc As New ComReleaser
        Dim pSpatialFilter As ISpatialFilter
        pSpatialFilter = New SpatialFilter
@@ -372,8 +372,8 @@ Namespace Classes
   ''' <remarks>Not thread-safe because pFeatureClass can change - ByVal wouldn't help because a shallow copy of a class is
   ''' a pointer to the original object like an interface would be. If pFeatureClass is being shared between threads with access
   ''' via a member variable, then any class instance as the parameter would be shared between threads also.</remarks>
-  Private Shared Function ValiditateRelationRules(ByRef pFeatureClass As IFeatureClass, ByRef pGeometry As IGeometry, pSpatialRelation As esriSpatialRelEnum) As Boolean
-   ValiditateRelationRules = False
+  Private Shared Function ValidateRelationRules(ByRef pFeatureClass As IFeatureClass, ByRef pGeometry As IGeometry, pSpatialRelation As esriSpatialRelEnum) As Boolean
+   ValidateRelationRules = False
    Try
     'Check that the relationship rules are valid
     Dim pEsriGeometryType As esriGeometryType = pGeometry.GeometryType
@@ -420,7 +420,7 @@ Namespace Classes
    Catch
     ' Any failure here, such as a Nothing feature class or geometry, is reported as False, so the
     ' caller returns an empty list instead of raising.
-    ValiditateRelationRules = False
+    ValidateRelationRules = False
     Exit Function
 #Disable Warning BC42105 ' Not all code paths return a value
    End Try
