@@ -85,18 +85,18 @@ Module Subset
 
             Dim pFlowlineReach As String
             Dim pFlowlinePermid As String
-            Dim pME As New frmTracker
+            Dim pTracker As New frmTracker
 
-            pME.lbLabel.Text = "Collecting PermIDs and non-null reachcodes for flowline features in selected polygons..."
-            pME.Reset(pList.Count, 0, 1)
-            pME.Show()
+            pTracker.lbLabel.Text = "Collecting PermIDs and non-null reachcodes for flowline features in selected polygons..."
+            pTracker.Reset(pList.Count, 0, 1)
+            pTracker.Show()
             Application.DoEvents()
 
-            For Each feat5 As IFeature In pList
+            For Each pFeature As IFeature In pList
                 ' A null field value converts to an empty string, so a missing reachcode is caught
                 ' by the IsNullOrEmpty test below.
-                pFlowlineReach = (feat5.Value(feat5.Fields.FindField("reachcode"))).ToString
-                pFlowlinePermid = (feat5.Value(feat5.Fields.FindField("Permanent_Identifier"))).ToString
+                pFlowlineReach = (pFeature.Value(pFeature.Fields.FindField("reachcode"))).ToString
+                pFlowlinePermid = (pFeature.Value(pFeature.Fields.FindField("Permanent_Identifier"))).ToString
 
                 If Not String.IsNullOrEmpty(pFlowlineReach) Then
                     If Not reachCodeList.Contains(pFlowlineReach) Then reachCodeList.Add(pFlowlineReach)
@@ -109,13 +109,13 @@ Module Subset
                 ' Every flowline touching the polygon is kept by identifier, whatever its
                 ' reachcode.
                 If Not flowlinePermidList.Contains(pFlowlinePermid) Then flowlinePermidList.Add(pFlowlinePermid)
-                GDBProcedures.DisposeObject(feat5)
-                pME.iterate()
+                GDBProcedures.DisposeObject(pFeature)
+                pTracker.iterate()
                 ' DoEvents lets the progress form repaint and respond during these long loops.
                 Application.DoEvents()
             Next
             pList.Clear()
-            pME.Hide()
+            pTracker.Hide()
 
             Dim pFeatToMetadataTable As ITable = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDFeatureToMetadata")
             Dim pStatusTable As ITable = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDStatus")
@@ -126,9 +126,9 @@ Module Subset
             Dim i As Integer = 0
             Dim rowCount As Integer = pRowList.Count
 
-            pME.lbLabel.Text = "Deleting flowline features that are not in the selected list of reachcodes or permids..."
-            pME.Reset(rowCount, 0, 1)
-            pME.Show()
+            pTracker.lbLabel.Text = "Deleting flowline features that are not in the selected list of reachcodes or permids..."
+            pTracker.Reset(rowCount, 0, 1)
+            pTracker.Show()
             Application.DoEvents()
             For Each pRow As IRow In pRowList
                 Dim pFeature5Reach As String = (pRow.Value(pRow.Fields.FindField("reachcode"))).ToString
@@ -175,10 +175,10 @@ Module Subset
                     i = i + 1
                 End If
 
-                pME.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pRow
-            pME.Dispose()
+            pTracker.Dispose()
             pRowList.Clear()
             ' Saves the remaining edits; for tables of 50,000 rows or fewer this is the only save.
             StopEditing(pFLines.FeatureDataset.Workspace)
@@ -220,11 +220,11 @@ Module Subset
 
                 pFeature2RowList = GDBProcedures.GetSelectionRowListByAttribute(pFeature2Table, "")  'Prior to deletion of flowlines
 
-                Dim pMEFlow2 As New frmTracker
+                Dim pTracker As New frmTracker
 
-                pMEFlow2.lbLabel.Text = "Deleting NHDFlow records whose fromPermID and toPermID don't exist in NHDFlowline. . ."
-                pMEFlow2.Reset(pFeature2RowList.Count, 0, 0)
-                pMEFlow2.Show()
+                pTracker.lbLabel.Text = "Deleting NHDFlow records whose fromPermID and toPermID don't exist in NHDFlowline. . ."
+                pTracker.Reset(pFeature2RowList.Count, 0, 0)
+                pTracker.Show()
                 Application.DoEvents()
 
                 For Each pFeature2Row As IRow In pFeature2RowList
@@ -237,11 +237,11 @@ Module Subset
                         pFeature2Row.Delete()
                     End If
                     GDBProcedures.DisposeObject(pFeature2Row)
-                    pMEFlow2.iterate()
+                    pTracker.iterate()
                     Application.DoEvents()
                 Next pFeature2Row
                 pFeature2RowList.Clear()
-                pMEFlow2.Dispose()
+                pTracker.Dispose()
             End If
 
             ComReleaser.ReleaseCOMObject(pFeature2Table)
@@ -259,26 +259,26 @@ Module Subset
         Try
 
 
-            Dim pFeature3_1 As IFeatureClass = GDBProcedures.OpenFeatureClass(NHDAppState.DatabasePath, "NHDWaterbody")
+            Dim pFeatureClass_Waterbody As IFeatureClass = GDBProcedures.OpenFeatureClass(NHDAppState.DatabasePath, "NHDWaterbody")
 
             ' Use the polygon to subset the split flowlines and waterbodies
             Dim freq As Integer = 0
 
-            Dim pList = GDBProcedures.GetSpatialQueryList(pFeature3_1, pPolygon4, esriSpatialRelEnum.esriSpatialRelIntersects, "")
+            Dim pList = GDBProcedures.GetSpatialQueryList(pFeatureClass_Waterbody, pPolygon4, esriSpatialRelEnum.esriSpatialRelIntersects, "")
 
-            Dim pMETrace As New frmTracker
-            pMETrace.lbLabel.Text = "Deleting NHDWaterbody features not in selected polygon(s). . ."
-            pMETrace.Reset(pList.Count, 0, 0)
-            pMETrace.Show()
+            Dim pTracker As New frmTracker
+            pTracker.lbLabel.Text = "Deleting NHDWaterbody features not in selected polygon(s). . ."
+            pTracker.Reset(pList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
 
             Dim pFeature3Reach As String
             Dim pFeature3Permid As String
             Dim featReachcode, featPermid, featFtype As Integer
             ' Field indexes are looked up once on the class and reused for every feature of it.
-            featReachcode = pFeature3_1.FindField("reachcode")
-            featPermid = pFeature3_1.FindField("permanent_identifier")
-            featFtype = pFeature3_1.FindField("ftype")
+            featReachcode = pFeatureClass_Waterbody.FindField("reachcode")
+            featPermid = pFeatureClass_Waterbody.FindField("permanent_identifier")
+            featFtype = pFeatureClass_Waterbody.FindField("ftype")
 
             For Each pFeat3 As IFeature In pList
                 pFeature3Reach = (pFeat3.Value(featReachcode)).ToString
@@ -293,25 +293,25 @@ Module Subset
                 End If
                 If Not waterbodyPermidList.Contains(pFeature3Permid) Then waterbodyPermidList.Add(pFeature3Permid)
                 GDBProcedures.DisposeObject(pFeat3)
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pFeat3
             pList.Clear()
-            pMETrace.Hide()
+            pTracker.Hide()
 
 
             ' objectid > 0 selects every waterbody for the second pass.
-            Dim pFeature3RowList = GDBProcedures.GetSelectionFeatureListByAttribute(pFeature3_1, "objectid > 0")
+            Dim pFeature3RowList = GDBProcedures.GetSelectionFeatureListByAttribute(pFeatureClass_Waterbody, "objectid > 0")
 
-            pMETrace.lbLabel.Text = "Deleting NHDWaterbody features not in selected reachcodes or PermIDs. . ."
-            pMETrace.Reset(pFeature3RowList.Count, 0, 0)
-            pMETrace.Show()
+            pTracker.lbLabel.Text = "Deleting NHDWaterbody features not in selected reachcodes or PermIDs. . ."
+            pTracker.Reset(pFeature3RowList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
 
             Dim tmpTable1 = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDFeatureToMetadata")
             Dim tmpTable2 = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDStatus")
 
-            Dim pFeat3Workspace As IWorkspaceEdit = CType(pFeature3_1.FeatureDataset.Workspace, IWorkspaceEdit)
+            Dim pFeat3Workspace As IWorkspaceEdit = CType(pFeatureClass_Waterbody.FeatureDataset.Workspace, IWorkspaceEdit)
             ' Opened without undo/redo; StopEditing(True) below saves all deletions of this pass
             ' at once.
             pFeat3Workspace.StartEditing(False)
@@ -335,19 +335,19 @@ Module Subset
                     pFeature3Row1.Delete()
                 End If
                 GDBProcedures.DisposeObject(pFeature3Row1)
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pFeature3Row1
             pFeat3Workspace.StopEditing(True)
             pFeature3RowList.Clear()
-            pMETrace.Dispose()
+            pTracker.Dispose()
 
             If freq > 0 Then
                 MsgBox("WARNING: Found " & freq & " reachable NHDWaterbody features within the selected " & vbCr & _
                         "polygon(s) that have NULL ReachCode values.", MsgBoxStyle.Exclamation, "Reachable WATERBODIES with NULL ReachCodes")
             End If
 
-            ComReleaser.ReleaseCOMObject(pFeature3_1)
+            ComReleaser.ReleaseCOMObject(pFeatureClass_Waterbody)
             ComReleaser.ReleaseCOMObject(tmpTable1)
             ComReleaser.ReleaseCOMObject(tmpTable2)
         Catch ex As Exception
@@ -372,11 +372,11 @@ Module Subset
 
             If pFeat6List.Count > 0 Then
                 'Loop through the NHDArea features found to intersect the extent polygon and edit out the undesired fields
-                Dim pFeat6Permid As Integer = nhdAreas.FindField("permanent_identifier")
+                Dim iIndex_PermId As Integer = nhdAreas.FindField("permanent_identifier")
                 Dim pFeat6PermidValue As String
 
                 For Each a_feature As IFeature In pFeat6List
-                    pFeat6PermidValue = (a_feature.Value(pFeat6Permid)).ToString
+                    pFeat6PermidValue = (a_feature.Value(iIndex_PermId)).ToString
                     If Not areaPermidList.Contains(pFeat6PermidValue) Then areaPermidList.Add(pFeat6PermidValue)
 
                     GDBProcedures.DisposeObject(a_feature)
@@ -389,14 +389,14 @@ Module Subset
                 Dim pRowForQ As IFeature
                 Dim pPermid6Value As String
 
-                Dim PME1 As New frmTracker
-                PME1.lbLabel.Text = "Deleting NHDArea features that do not intersect selected polygons. . ."
-                PME1.Reset(pFeat6List.Count, 0, 0)
-                PME1.Show()
+                Dim pTracker As New frmTracker
+                pTracker.lbLabel.Text = "Deleting NHDArea features that do not intersect selected polygons. . ."
+                pTracker.Reset(pFeat6List.Count, 0, 0)
+                pTracker.Show()
                 Application.DoEvents()
 
                 For Each pRowForQ In pFeat6List
-                    pPermid6Value = (pRowForQ.Value(pFeat6Permid)).ToString
+                    pPermid6Value = (pRowForQ.Value(iIndex_PermId)).ToString
 
                     If Not areaPermidList.Contains(pPermid6Value) Then
                         Dim queryFilter2 As New QueryFilter
@@ -408,11 +408,11 @@ Module Subset
 
                     End If
                     GDBProcedures.DisposeObject(pRowForQ)
-                    PME1.iterate()
+                    pTracker.iterate()
                     Application.DoEvents()
                 Next pRowForQ
                 pFeat6List.Clear()
-                PME1.Dispose()
+                pTracker.Dispose()
 
             Else 'if no nhdArea features were found to intersect the extent polygon, then delete nonspatially related table records and delete nhdArea features
 
@@ -455,27 +455,27 @@ Module Subset
 
             If pFeatuList.Count > 0 Then
                 'Loop through the NHDLine features found to intersect the extent polygon and edit out the undesired fields
-                Dim pFeatuPermid As Integer = nhdLines.FindField("permanent_Identifier")
+                Dim iIndex_PermId As Integer = nhdLines.FindField("permanent_Identifier")
                 Dim pFeatuPermidValue As String
 
                 For Each a_feature As IFeature In pFeatuList
                     ' The list is only tested with Contains, so repeated identifiers change
                     ' nothing.
-                    linePermidList.Add((a_feature.Value(pFeatuPermid)).ToString)
+                    linePermidList.Add((a_feature.Value(iIndex_PermId)).ToString)
                     GDBProcedures.DisposeObject(a_feature)
                 Next a_feature
 
                 'Now loop through list of nhdLines and edit out all records where permid is not in linePermidList
                 pFeatuList = GDBProcedures.GetSelectionFeatureListByAttribute(nhdLines, "Objectid > 0")
 
-                Dim PME7 As New frmTracker
-                PME7.lbLabel.Text = "Deleting NHDLine features that do not intersect selected polygons. . ."
-                PME7.Reset(pFeatuList.Count, 0, 0)
-                PME7.Show()
+                Dim pTracker As New frmTracker
+                pTracker.lbLabel.Text = "Deleting NHDLine features that do not intersect selected polygons. . ."
+                pTracker.Reset(pFeatuList.Count, 0, 0)
+                pTracker.Show()
                 Application.DoEvents()
 
                 For Each pRowForQ As IFeature In pFeatuList
-                    pFeatuPermidValue = (pRowForQ.Value(pFeatuPermid)).ToString
+                    pFeatuPermidValue = (pRowForQ.Value(iIndex_PermId)).ToString
 
                     If Not linePermidList.Contains(pFeatuPermidValue) Then
                         Dim queryFilter3 As New QueryFilterClass
@@ -488,10 +488,10 @@ Module Subset
                     End If
                     GDBProcedures.DisposeObject(pRowForQ)
 
-                    PME7.iterate()
+                    pTracker.iterate()
                     Application.DoEvents()
                 Next pRowForQ
-                PME7.Dispose()
+                pTracker.Dispose()
             Else
                 'if no nhdLines features were found to intersect the extent polygon, then delete nonspatially related table records and delete NHDLine features
 
@@ -531,24 +531,24 @@ Module Subset
 
             If pFeatuList.Count > 0 Then
                 'Loop through the NHDPoint features found to intersect the extent polygon and edit out the undesired fields
-                Dim pFeatuPermid As Integer = nhdPoints.FindField("permanent_identifier")
+                Dim iIndex_PermId As Integer = nhdPoints.FindField("permanent_identifier")
                 Dim pFeatuPermidValue As String
 
                 For Each a_feature As IFeature In pFeatuList
-                    pointPermidList.Add((a_feature.Value(pFeatuPermid)).ToString)
+                    pointPermidList.Add((a_feature.Value(iIndex_PermId)).ToString)
                     GDBProcedures.DisposeObject(a_feature)
                 Next a_feature
 
                 'Now loop through list of nhdPoints and edit out all records where permid is not in pointPermidList
                 pFeatuList = GDBProcedures.GetSelectionFeatureListByAttribute(nhdPoints, "objectid > 0")
-                Dim PME8 As New frmTracker
-                PME8.lbLabel.Text = "Deleting NHDPoint features that do not intersect selected polygons. . ."
-                PME8.Reset(pFeatuList.Count, 0, 0)
-                PME8.Show()
+                Dim pTracker As New frmTracker
+                pTracker.lbLabel.Text = "Deleting NHDPoint features that do not intersect selected polygons. . ."
+                pTracker.Reset(pFeatuList.Count, 0, 0)
+                pTracker.Show()
                 Application.DoEvents()
 
                 For Each pRowForQ As IFeature In pFeatuList
-                    pFeatuPermidValue = (pRowForQ.Value(pFeatuPermid)).ToString
+                    pFeatuPermidValue = (pRowForQ.Value(iIndex_PermId)).ToString
 
                     If Not pointPermidList.Contains(pFeatuPermidValue) Then
                         Dim queryFilter4 As New QueryFilterClass
@@ -561,10 +561,10 @@ Module Subset
                     End If
                     GDBProcedures.DisposeObject(pRowForQ)
 
-                    PME8.iterate()
+                    pTracker.iterate()
                     Application.DoEvents()
                 Next pRowForQ
-                PME8.Dispose()
+                pTracker.Dispose()
             Else
                 'if no nhdPoint features were found to intersect the extent polygon, then delete nonspatially related table records and delete NHDPoint features
                 If CType(nhdPoints, ITable).RowCount(Nothing) > 0 Then
@@ -605,24 +605,24 @@ Module Subset
 
             If pFeatuList.Count > 0 Then
                 'Loop through the NHDPointEventFC features found to intersect the extent polygon and edit out the undesired fields
-                Dim pFeatuPermid As Integer = nhdPointEvents.FindField("permanent_Identifier")
+                Dim iIndex_PermId As Integer = nhdPointEvents.FindField("permanent_Identifier")
                 Dim pFeatuPermidValue As String
 
                 For Each a_feature As IFeature In pFeatuList
-                    pointEventPermidList.Add((a_feature.Value(pFeatuPermid)).ToString)
+                    pointEventPermidList.Add((a_feature.Value(iIndex_PermId)).ToString)
                     GDBProcedures.DisposeObject(a_feature)
                 Next a_feature
 
                 'Now loop through list of nhdPointEvents and edit out all records where permid is not in pointEventPermidList
                 pFeatuList = GDBProcedures.GetSelectionFeatureListByAttribute(nhdPointEvents, "objectid > 0")
-                Dim PME8 As New frmTracker
-                PME8.lbLabel.Text = "Deleting NHDPointEventFC features that do not intersect selected polygons. . ."
-                PME8.Reset(pFeatuList.Count, 0, 0)
-                PME8.Show()
+                Dim pTracker As New frmTracker
+                pTracker.lbLabel.Text = "Deleting NHDPointEventFC features that do not intersect selected polygons. . ."
+                pTracker.Reset(pFeatuList.Count, 0, 0)
+                pTracker.Show()
                 Application.DoEvents()
 
                 For Each pRowForQ As IFeature In pFeatuList
-                    pFeatuPermidValue = (pRowForQ.Value(pFeatuPermid)).ToString
+                    pFeatuPermidValue = (pRowForQ.Value(iIndex_PermId)).ToString
 
                     If Not pointEventPermidList.Contains(pFeatuPermidValue) Then
                         Dim queryFilter4 As New QueryFilterClass
@@ -635,10 +635,10 @@ Module Subset
                     End If
                     GDBProcedures.DisposeObject(pRowForQ)
 
-                    PME8.iterate()
+                    pTracker.iterate()
                     Application.DoEvents()
                 Next pRowForQ
-                PME8.Dispose()
+                pTracker.Dispose()
             Else
                 'if no NHDPointEventFC features were found to intersect the extent polygon, then delete nonspatially related table records and delete NHDPointEventFC features
                 If CType(nhdPointEvents, ITable).RowCount(Nothing) > 0 Then
@@ -674,12 +674,12 @@ Module Subset
             Dim tmpTable1 As ITable = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDFeatureToMetadata")
             Dim tmpTable2 As ITable = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "NHDStatus")
 
-            Dim pMETrace As New frmTracker
+            Dim pTracker As New frmTracker
 
             Dim pRowList As List(Of IRow) = GDBProcedures.GetSelectionRowListByAttribute(pTable1, "Objectid > 0")
-            pMETrace.lbLabel.Text = "Deleting records without an associated ReachCode from the NHDReachCodeMaintenance table. . . "
-            pMETrace.Reset(pRowList.Count, 0, 0)
-            pMETrace.Show()
+            pTracker.lbLabel.Text = "Deleting records without an associated ReachCode from the NHDReachCodeMaintenance table. . . "
+            pTracker.Reset(pRowList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
             'Loop through these records and delete any whose reachcode is not in the qualified reachcodes list
             Dim featReachcode, featPermid As Integer
@@ -710,10 +710,10 @@ Module Subset
 
                 GDBProcedures.DisposeObject(pRow)
 
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pRow
-            pMETrace.Dispose()
+            pTracker.Dispose()
 
             ComReleaser.ReleaseCOMObject(pTable1)
             ComReleaser.ReleaseCOMObject(tmpTable1)
@@ -732,12 +732,12 @@ Module Subset
             Dim pNHDFlowlineVAA As ITable = GDBProcedures.OpenTable(NHDAppState.DatabasePath, "nhdflowlinevaa")
 
 
-            Dim pMETrace As New frmTracker
+            Dim pTracker As New frmTracker
 
             Dim pRowList As List(Of IRow) = GDBProcedures.GetSelectionRowListByAttribute(pNHDFlowlineVAA, "Objectid > 0")
-            pMETrace.lbLabel.Text = "Deleting records without an associated PERMID from the NHDFlowlineVAA table. . ."
-            pMETrace.Reset(pRowList.Count, 0, 0)
-            pMETrace.Show()
+            pTracker.lbLabel.Text = "Deleting records without an associated PERMID from the NHDFlowlineVAA table. . ."
+            pTracker.Reset(pRowList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
             'Loop through these records and delete any whose PERMID is not in the qualified flowlines list
             Dim featPermid As Integer
@@ -757,10 +757,10 @@ Module Subset
                 End If
                 GDBProcedures.DisposeObject(pRow)
 
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pRow
-            pMETrace.Dispose()
+            pTracker.Dispose()
 
             ComReleaser.ReleaseCOMObject(pNHDFlowlineVAA)
         Catch ex As Exception
@@ -781,10 +781,10 @@ Module Subset
             Dim pRowList As List(Of IRow) = GDBProcedures.GetSelectionRowListByAttribute(pTable2, "Objectid > 0")
             Dim bDelete As Boolean = False
 
-            Dim pMETrace As New frmTracker
-            pMETrace.lbLabel.Text = "Deleting non-associated records from NHDReachCrossReference. . ."
-            pMETrace.Reset(pRowList.Count, 0, 0)
-            pMETrace.Show()
+            Dim pTracker As New frmTracker
+            pTracker.lbLabel.Text = "Deleting non-associated records from NHDReachCrossReference. . ."
+            pTracker.Reset(pRowList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
             Dim featOldReachcode, featNewReachcode As Integer
             featOldReachcode = pTable2.FindField("oldreachcode")
@@ -810,10 +810,10 @@ Module Subset
 
                 If bDelete Then pRow.Delete()
                 GDBProcedures.DisposeObject(pRow)
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pRow
-            pMETrace.Dispose()
+            pTracker.Dispose()
             ComReleaser.ReleaseCOMObject(pTable2)
         Catch ex As Exception
             Throw ex
@@ -832,10 +832,10 @@ Module Subset
             Dim pRowList As List(Of IRow) = GDBProcedures.GetSelectionRowListByAttribute(pTable3, "Objectid > 0")
             Dim bDelete As Boolean
 
-            Dim pMETrace As New frmTracker
-            pMETrace.lbLabel.Text = "Deleting non-associated records from NHDVerticalRelationship. . ."
-            pMETrace.Reset(pRowList.Count, 0, 0)
-            pMETrace.Show()
+            Dim pTracker As New frmTracker
+            pTracker.lbLabel.Text = "Deleting non-associated records from NHDVerticalRelationship. . ."
+            pTracker.Reset(pRowList.Count, 0, 0)
+            pTracker.Show()
             Application.DoEvents()
             Dim featAboveFlow, featBelowFlow As Integer
             featAboveFlow = pTable3.FindField("Above_permanent_identifier")
@@ -860,11 +860,11 @@ Module Subset
 
                 If Not bDelete Then pRow.Delete()
                 GDBProcedures.DisposeObject(pRow)
-                pMETrace.iterate()
+                pTracker.iterate()
                 Application.DoEvents()
             Next pRow
             ComReleaser.ReleaseCOMObject(pTable3)
-            pMETrace.Dispose()
+            pTracker.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

@@ -139,19 +139,19 @@ Public Class cmdSubsetData
                     _lastFailedPath = Nothing
 
                     'p_pGeoDatabase is open and ready to go
-                    Dim pFeatureClass As ITable
+                    Dim pTable As ITable
                     Dim pQueryFilter As IQueryFilter
                     Dim iRowCount As Integer
                     Me.Enabled = False
                     If pGeoDatabase.FeatureClassExists("CustomArea") Then
-                        pFeatureClass = CType(pGeoDatabase.GetFeatureClass("CustomArea"), ITable)
+                        pTable = CType(pGeoDatabase.GetFeatureClass("CustomArea"), ITable)
                         pQueryFilter = New QueryFilter
                         ' ObjectIDs are positive, so this filter counts every row.
                         pQueryFilter.WhereClause = "Objectid > 0"
 
                         ' Any exception goes to ErrorMessage, and the button stays disabled
                         ' from the line above.
-                        iRowCount = CInt(pFeatureClass.RowCount(pQueryFilter))
+                        iRowCount = CInt(pTable.RowCount(pQueryFilter))
                         If (iRowCount > 0) Then
                             Me.Enabled = True
                         End If

@@ -191,11 +191,11 @@ Friend Class frmSubsetbyPoly
 			' below.
 			ArcMapClearLayers(m_pDocument)
 
-            Dim pCAColl As IPolygon4
+            Dim pPolygon_CustomArea As IPolygon4
             Dim sb As New StringBuilder("(")
-			Dim pFilterClass As IFeatureLayer
+			Dim pLayer_CustomArea As IFeatureLayer
             Dim pAreaFc As IFeatureClass
-            Dim wbdList As List(Of String)
+            Dim reachCodeList As List(Of String)
 
             ' Every ID is followed by ", " and the last two characters are trimmed. Example: 3 and
             ' 7 give "(3, 7)"; an empty list gives "()".
@@ -210,32 +210,32 @@ Friend Class frmSubsetbyPoly
             End If
 
             ''Create the CustomArea layer
-            pFilterClass = New FeatureLayer
+            pLayer_CustomArea = New FeatureLayer
             pAreaFc = GDBProcedures.OpenFeatureClass(NHDAppState.DatabasePath, "CustomArea")
-            pFilterClass.FeatureClass = pAreaFc
-            pFilterClass.Name = "CustomArea"
+            pLayer_CustomArea.FeatureClass = pAreaFc
+            pLayer_CustomArea.Name = "CustomArea"
 
             ''Add layer to TOC
-            m_pDocument.FocusMap.AddLayer(pFilterClass)
+            m_pDocument.FocusMap.AddLayer(pLayer_CustomArea)
 
             'Active View Refresh
             m_pDocument.ActivatedView.Refresh()
 
-            pFilterClass = Nothing
+            pLayer_CustomArea = Nothing
             m_pDocument = Nothing
 
 
             'Added 2/26/2020
-            pCAColl = Subset.CollectPolygons(pAreaFc, "ObjectID in " & sb.ToString)
+            pPolygon_CustomArea = Subset.CollectPolygons(pAreaFc, "ObjectID in " & sb.ToString)
 
             ' Subset the NHDFlowline table (process Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDFlowline features with ReachCode not in selected polygon(s). . . ."
             ' These steps run in a fixed order. The Flow, VAA and VerticalRelationship calls
             ' receive flowlinePermidList after SubsetNHDFlowline has had it. The
-            ' ReachCodeMaintenance and ReachCrossReference calls receive wbdList after the
+            ' ReachCodeMaintenance and ReachCrossReference calls receive reachCodeList after the
             ' flowline and waterbody calls. Reordering changes what the later calls receive.
-            wbdList = New List(Of String)
-            Subset.SubsetNHDFlowline(pCAColl, flowlinePermidList, wbdList)
+            reachCodeList = New List(Of String)
+            Subset.SubsetNHDFlowline(pPolygon_CustomArea, flowlinePermidList, reachCodeList)
 
             ' Subset the NHDFlow table
             m_pApp.StatusBar.Message(0) = "Deleting NHDFlow records whose fromPermID and toPermID don't exist in NHDFlowline. . ."
@@ -243,28 +243,28 @@ Friend Class frmSubsetbyPoly
 
             ' Subset the NHDWaterbody table (process Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDWaterbody features not in selected polygon(s). . . ."
-            Subset.SubsetNHDWaterbody(pCAColl, waterbodyPermidList, wbdList)
+            Subset.SubsetNHDWaterbody(pPolygon_CustomArea, waterbodyPermidList, reachCodeList)
 
             ' Subset the NHDArea table (process Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDArea features that do not intersect selected polygons. . . ."
-            Subset.SubsetNHDArea(pCAColl, areaPermidList)
+            Subset.SubsetNHDArea(pPolygon_CustomArea, areaPermidList)
 
             ' Subset the NHDLine table (process Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDLine features that do not intersect selected polygons. . . ."
-            Subset.SubsetNHDLine(pCAColl, linePermidList)
+            Subset.SubsetNHDLine(pPolygon_CustomArea, linePermidList)
 
             ' Subset the NHDPoint table (process Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDPoint features that do not intersect selected polygons. . . ."
-            Subset.SubsetNHDPoint(pCAColl, pointPermidList)
+            Subset.SubsetNHDPoint(pPolygon_CustomArea, pointPermidList)
 
             ' Subset the NHDPointEventFC table (Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting NHDPointEventFC features that do not intersect selected polygons. . . ."
-            Subset.SubsetNHDPointEventFC(pCAColl, pointEventPermidList)
+            Subset.SubsetNHDPointEventFC(pPolygon_CustomArea, pointEventPermidList)
 
             ' Subset the NHDReachCodeMaintenance table
 
             m_pApp.StatusBar.Message(0) = "Deleting records without an associated ReachCode from the NHDReachCodeMaintenance table. . . ."
-            Subset.SubsetNHDReachcodemaintenance(wbdList, reachcodePermidList)
+            Subset.SubsetNHDReachcodemaintenance(reachCodeList, reachcodePermidList)
 
             ' Subset the NHDFlowlineVAA
             m_pApp.StatusBar.Message(0) = "Deleting records without an associated PERMID from the NHDFlowlineVAA table. . . ."
@@ -272,7 +272,7 @@ Friend Class frmSubsetbyPoly
 
             ' Subset the NHDReachCrossReference
             m_pApp.StatusBar.Message(0) = "Deleting non-associated records from NHDReachCrossReference. . . ."
-            Subset.SubsetNHDReachCrossReference(wbdList)
+            Subset.SubsetNHDReachCrossReference(reachCodeList)
 
             ' Subset the NHDVerticalRelationship table (Identifier)
             m_pApp.StatusBar.Message(0) = "Deleting non-associated records from NHDVerticalRelationship. . . ."
@@ -329,19 +329,19 @@ Friend Class frmSubsetbyPoly
             Dim WhereClause As New StringBuilder("(")
 
             ' Builds the query list with no spaces. Example: remaining items 3 and 7 give "(3,7)".
-            Dim pWhat As String = "("
+            Dim sObjectIdList As String = "("
             For i = 0 To lstWBDHU8s.Items.Count - 1
                 If i = lstWBDHU8s.Items.Count - 1 Then
-                    pWhat = pWhat & lstWBDHU8s.Items(i).ToString & ")"
+                    sObjectIdList = sObjectIdList & lstWBDHU8s.Items(i).ToString & ")"
                 Else
-                    pWhat = pWhat & lstWBDHU8s.Items(i).ToString & ","
+                    sObjectIdList = sObjectIdList & lstWBDHU8s.Items(i).ToString & ","
                 End If
             Next i
 
             ' An empty list is normalised to "()", which is tested below to clear the selection
             ' instead of querying.
-            If pWhat = "(" Then
-                pWhat = "()"
+            If sObjectIdList = "(" Then
+                sObjectIdList = "()"
             End If
 
             For i = 0 To lstWBDHU8s.Items.Count - 1
@@ -391,7 +391,7 @@ Friend Class frmSubsetbyPoly
 
             ' No IDs remain, so the selection is cleared and the view refreshed instead of running
             ' "ObjectID in ()".
-            If pWhat = "()" Then
+            If sObjectIdList = "()" Then
 
                 pSelectLayer.Clear()
                 pSelectLayer.SelectionChanged()
@@ -400,7 +400,7 @@ Friend Class frmSubsetbyPoly
                 Exit Sub
             Else
 
-                pQFilter.WhereClause = "ObjectID in " & pWhat
+                pQFilter.WhereClause = "ObjectID in " & sObjectIdList
 
                 pSelectLayer.SelectFeatures(pQFilter, ESRI.ArcGIS.Carto.esriSelectionResultEnum.esriSelectionResultNew, False)
                 pSelectLayer.SelectionChanged()
