@@ -99,8 +99,8 @@ Friend Class frmGdb2Shp
 
     Private Sub btnShowHelp_Click(sender As System.Object, e As System.EventArgs) Handles btnShowHelp.Click
         ' The help book name is the executing assembly's name.
-        Dim hbk As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
-        Utilities.WebHelp.ShowHelp(Me, Utilities.WebHelp.enhdUtility_HelpTopic.FormatConfiguration_PGDB2SHP, False, hbk, Nothing)
+        Dim sApplicationName As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
+        Utilities.WebHelp.ShowHelp(Me, Utilities.WebHelp.enhdUtility_HelpTopic.FormatConfiguration_PGDB2SHP, False, sApplicationName, Nothing)
     End Sub
 
     Private Sub EnableControls(ByVal bEnable As Boolean)

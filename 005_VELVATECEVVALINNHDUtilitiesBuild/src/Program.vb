@@ -80,7 +80,7 @@ Public Class Program
 		Log = SessionHandler.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType, Level.All, FileName_Log)
 
 		Try
-			Dim bVal As Integer
+			Dim iProgressValue As Integer
 			ESRIProgressBar.ShowProgressBar(ApplicationTitle, "Process Build Flow...", 0, 5, False)
 			SessionHandler.LogInfo($"Build Flow {Application.ProductVersion} Stand-Alone Utility: Started", Log)
 			SessionHandler.LogInfo($"Build Flow Settings: Start -----------------------------", Log)
@@ -111,7 +111,7 @@ Public Class Program
 			pHyd.PopulateFlowTable(pFWS, sFCN_Flowline)
 			' Saves the progress position so the bar can be reopened at the same point if a later
 			' step has hidden it.
-			bVal = ProgressBar.Value
+			iProgressValue = ProgressBar.Value
 
 			Dim pNHDFlowTable As ITable = pFWS.OpenTable(sFCN_Flow)
 			Dim qf_WhereFlowLine As IQueryFilter
@@ -128,7 +128,7 @@ Public Class Program
 				' range and the saved position.
 				If Not ProgressBar.Visible Then
 					ESRIProgressBar.ShowProgressBar(ApplicationTitle, "Process Build Flow...", 0, 5, False)
-					ProgressBar.Value = bVal
+					ProgressBar.Value = iProgressValue
 					ProgressBar.Show()
 				End If
 				ProgressBar.Increment("Updating NHDPlus flows using external flowline PermIDs...", True)
@@ -142,7 +142,7 @@ Public Class Program
 			If bUpdateFlows_NhdPlus Then
 				If Not ProgressBar.Visible Then
 					ESRIProgressBar.ShowProgressBar(ApplicationTitle, "Process Build Flow...", 0, 5, False)
-					ProgressBar.Value = bVal
+					ProgressBar.Value = iProgressValue
 					ProgressBar.Show()
 				End If
 				ProgressBar.Increment("Updating NHDPlus flows...", True)

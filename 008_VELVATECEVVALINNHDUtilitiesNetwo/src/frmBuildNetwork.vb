@@ -241,8 +241,8 @@ Public Class frmBuildNetwork
 #End Region
 
     Private Sub btnShowHelp_Click(sender As Object, e As EventArgs) Handles btnShowHelp.Click
-        Dim sHelpFile As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
-        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.NetwokManipulation_NetworkBuilder, False, sHelpFile, Nothing)
+        Dim sApplicationName As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
+        WebHelp.ShowHelp(Me, WebHelp.enhdUtility_HelpTopic.NetwokManipulation_NetworkBuilder, False, sApplicationName, Nothing)
     End Sub
 
 End Class

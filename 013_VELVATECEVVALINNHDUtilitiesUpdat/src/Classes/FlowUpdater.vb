@@ -346,9 +346,9 @@ Namespace Classes
 
                 ' This collects coastline PermIds from the whole flowline table, not only from
                 ' features inside the buffer.
-                Dim dList As List(Of String) = GetCoastlinePermIDs(CType(Me.FeatureClass_Flowline, ITable))
+                Dim pList_CoastlinePermIds As List(Of String) = GetCoastlinePermIDs(CType(Me.FeatureClass_Flowline, ITable))
 
-                UpdateCoastlineToNonCoastline(Me.Table_Flow, dList)
+                UpdateCoastlineToNonCoastline(Me.Table_Flow, pList_CoastlinePermIds)
                 SessionHandler.LogInfo(String.Format("{0}End: update 'coastline to non-coastline features' to network starts", ControlChars.Tab), Me.Log)
 
             Catch ex As Exception
@@ -422,7 +422,7 @@ Namespace Classes
                 If pWbdAoi.Equals(MISC.Enums.enhd_WbdAoi.None) Then Throw New NullReferenceException("undefined Hydrological Unit (HU) AOI...")
 
                 Dim iHu As Integer = Convert.ToInt32(pWbdAoi)
-                Dim dCount As Integer
+                Dim iCount As Integer
                 Dim pFeature As IFeature
                 Dim pFeatureClass_Aoi As IFeatureClass
                 Dim pFeatureCursor As IFeatureCursor
@@ -441,12 +441,12 @@ Namespace Classes
                 ' code, there is no where clause and every feature is counted.
                 If Not String.IsNullOrEmpty(sCode_Hu) Then pQueryFilter.WhereClause = String.Format("{0} = '{1}'", sField_Hu, sCode_Hu.Replace("'", "''"))
 
-                dCount = pFeatureClass_Aoi.FeatureCount(pQueryFilter)
-                If dCount < 1 Then Throw New NullReferenceException(String.Format("No features identified in '{0}' layer...", sLayerName))
+                iCount = pFeatureClass_Aoi.FeatureCount(pQueryFilter)
+                If iCount < 1 Then Throw New NullReferenceException(String.Format("No features identified in '{0}' layer...", sLayerName))
                 ' Exactly one match is returned without any dialog. More than one match, even when
                 ' a code was given, goes on to the dialog, which then lists every code in the
                 ' layer.
-                If dCount.Equals(1) Then
+                If iCount.Equals(1) Then
                     If Not String.IsNullOrEmpty(sCode_Hu) Then
                         pFeatureCursor = DataAccess.QueryFeatureClass(pFeatureClass_Aoi, String.Format("{0} = '{1}'",
                                                                                                        sField_Hu,
@@ -530,11 +530,11 @@ Namespace Classes
                     pComReleaser.ManageLifetime(pCursor)
 
                     Dim pRow As IRow = pCursor.NextRow()
-                    Dim dIndex As Integer = pTable_Flowline.FindField("PERMANENT_IDENTIFIER")
+                    Dim iIndex_PermId As Integer = pTable_Flowline.FindField("PERMANENT_IDENTIFIER")
 
                     Do While Not pRow Is Nothing
 
-                        Dim PermId As String = pRow.Value(dIndex).ToString
+                        Dim PermId As String = pRow.Value(iIndex_PermId).ToString
 
                         ' One empty PermId aborts the whole scan.
                         If String.IsNullOrEmpty(PermId) Then
@@ -799,9 +799,9 @@ Namespace Classes
                                                                          566)
 
                         Dim pTable As ITable = CType(Me.FeatureClass_Flowline, ITable)
-                        Dim dCount As Integer = pTable.RowCount(pQueryFilterExternal)
+                        Dim iCount As Integer = pTable.RowCount(pQueryFilterExternal)
                         ' The coastline is added only when none of its neighbours is a coastline.
-                        If dCount.Equals(0) Then
+                        If iCount.Equals(0) Then
                             pList_EnclosedOID.Add(dict_CoastlinePermId_OID(sPermId_Coastline))
                         End If
 
@@ -912,7 +912,6 @@ Namespace Classes
             Dim sPermID As String
             Dim sPermID_Outside As String
             Dim iFtype As Integer
-            Dim iFlowDirection As Integer
             Dim oDeltaLevel As Object
             Dim oList_PermId_External As List(Of OutsideHUCFlowline)
 
@@ -948,9 +947,6 @@ Namespace Classes
                 ' Results are kept for UpdateCoastlineToNonCoastline, which runs after both loops.
                 Me.List_OutsideHUCFlowline.AddRange(oList_PermId_External)
 
-                ' This holds the FType value. It is compared with the coastline code 566 below.
-                iFlowDirection = Convert.ToInt32(pFeature.Value(Me.Index_Flowline_Ftype))
-
                 iCount = 0
                 For Each oOutsideFlowline As OutsideHUCFlowline In oList_PermId_External
 
@@ -968,7 +964,7 @@ Namespace Classes
                     End If
 
                     pRow_New.Value(Me.Index_Flow_DeltaLevel) = oDeltaLevel
-                    pRow_New.Value(Me.Index_Flow_Direction) = Convert.ToInt32(IIf(iFlowDirection.Equals(566),
+                    pRow_New.Value(Me.Index_Flow_Direction) = Convert.ToInt32(IIf(iFtype.Equals(566),
                                                                                   MISC.Enums.enhd_FlowType.NonFlowling,
                                                                                   MISC.Enums.enhd_FlowType.InNetwork))
 
