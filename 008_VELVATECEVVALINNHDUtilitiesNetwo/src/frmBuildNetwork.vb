@@ -202,7 +202,7 @@ Public Class frmBuildNetwork
         Dim bRslt As Boolean = False
 
         Try
-            pGeomNetwork = CType(pNetworkCollection.GeometricNetwork(iIndex), IGeometricNetwork)
+            pGeomNetwork = pNetworkCollection.GeometricNetwork(iIndex)
         Catch
         End Try
 

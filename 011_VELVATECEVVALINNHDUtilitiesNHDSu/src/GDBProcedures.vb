@@ -158,18 +158,17 @@ Public Class GDBProcedures
     ''' <param name="pFieldEdit">field edit</param>
     ''' <param name="strFieldName">field name</param>
     Public Shared Sub AddFieldToTable(ByVal pTable As ESRI.ArcGIS.Geodatabase.ITable, ByVal pFieldEdit As ESRI.ArcGIS.Geodatabase.IFieldEdit, ByVal strFieldName As String)
-        Dim iField As ESRI.ArcGIS.Geodatabase.IField = CType(pFieldEdit, ESRI.ArcGIS.Geodatabase.IField)
         Dim i As Integer = pTable.FindField(strFieldName)
 
         If i = -1 Then
-            pTable.AddField(iField)
+            pTable.AddField(pFieldEdit)
         Else
             'the field already exists - delete it before adding the new one
             Dim fldTemp As ESRI.ArcGIS.Geodatabase.IField = pTable.Fields.Field(i)
             ' The existing field is dropped together with all of its values before the new
             ' definition is added. The lookup uses strFieldName, not the name held by pFieldEdit.
             pTable.DeleteField(fldTemp)
-            pTable.AddField(iField)
+            pTable.AddField(pFieldEdit)
         End If
     End Sub
     ''' <summary>
@@ -442,7 +441,7 @@ Public Class GDBProcedures
                             pSpatialFilter.WhereClause = whereClause
                         End If
 
-                        pFeatCursor = pFeatureClass.Search(CType(pSpatialFilter, IQueryFilter), False)
+                        pFeatCursor = pFeatureClass.Search(pSpatialFilter, False)
                         If pFeatCursor IsNot Nothing Then
                             comReleaser.ManageLifetime(pFeatCursor)
                             pFeature = pFeatCursor.NextFeature

@@ -249,7 +249,7 @@ Public Class clsGeoDatabase
         '   Database should be open already
         '   It's okay if the table doesn't exist, but it could cause an error
         Try
-            OpenTable = CType(m_pFeatureWorkspace.OpenTable(strTableName), ITable)
+            OpenTable = m_pFeatureWorkspace.OpenTable(strTableName)
         Catch ex As Exception
             Throw ex
         End Try

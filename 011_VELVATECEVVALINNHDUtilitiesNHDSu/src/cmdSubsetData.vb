@@ -151,7 +151,7 @@ Public Class cmdSubsetData
 
                         ' Any exception goes to ErrorMessage, and the button stays disabled
                         ' from the line above.
-                        iRowCount = CInt(pTable.RowCount(pQueryFilter))
+                        iRowCount = pTable.RowCount(pQueryFilter)
                         If (iRowCount > 0) Then
                             Me.Enabled = True
                         End If

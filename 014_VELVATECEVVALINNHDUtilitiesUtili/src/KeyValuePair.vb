@@ -51,6 +51,6 @@ Public Class KeyValuePair
     ''' Key must be set first; a Nothing key makes ToString throw.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return CStr(Key.ToString)
+        Return Key.ToString
     End Function
 End Class

@@ -37,7 +37,7 @@ Namespace Classes
 
        If Not String.IsNullOrEmpty(sWhereClause) Then pSpatialFilter.WhereClause = sWhereClause
 
-       Dim pIFeatureCursor As IFeatureCursor = pFeatureClass.Search(DirectCast(pSpatialFilter, IQueryFilter), False)
+       Dim pIFeatureCursor As IFeatureCursor = pFeatureClass.Search(pSpatialFilter, False)
        If pIFeatureCursor IsNot Nothing Then
         'Tell the releaser to watch over this object (to avoid an extra try/finally that you'd need to explicitly release an IFeatureCursor reference)
         rc.ManageLifetime(pIFeatureCursor)

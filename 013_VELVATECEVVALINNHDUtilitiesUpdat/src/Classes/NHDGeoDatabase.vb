@@ -56,7 +56,7 @@ Public Class NHDGeoDatabase
             If CType(pWorkspace, IWorkspace2).NameExists(esriDatasetType.esriDTFeatureClass, sFeatureClassName) = False Then
                 Throw New Exception
             End If
-            Return DirectCast(CType(pWorkspace, IFeatureWorkspace).OpenFeatureClass(sFeatureClassName), IFeatureClass)
+            Return CType(pWorkspace, IFeatureWorkspace).OpenFeatureClass(sFeatureClassName)
         Catch ex As Exception
             Throw New ApplicationException("Error Opening GDB Feature Class.", ex)
         End Try
