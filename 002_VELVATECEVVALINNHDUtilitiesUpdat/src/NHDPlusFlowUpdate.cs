@@ -6,7 +6,6 @@ using System.Reflection;
 using ADF = ESRI.ArcGIS.ADF;
 using esriGeodatabase = ESRI.ArcGIS.Geodatabase;
 using Util = VELVATEC.EVVALIN.NHDUtilities.Utilities;
-using VelvatecCommon = VELVATEC.EVVALIN.NHDUtilities.Utilities;
 using log4net;
 using log4net.Core;
 
@@ -151,10 +150,8 @@ namespace VELVATEC.EVVALIN.NHDUtilities.UpdateFlowsNHDPlus
         }
         private List<string> GetFlowlineNotInNetworkAndWithDigitize(esriGeodatabase.ITable pTable_NhdFlowline)
         {
-            List<String> oCol = new List<string>();
             string sWhereClause = string.Format("{0} = 0 AND {1} = 1", eusgs_FieldName.InNetwork.ToString(), eusgs_FieldName.FlowDir.ToString());
-            oCol = Util.UtilityHelper.GetPermIDByQuery(pTable_NhdFlowline, sWhereClause);
-            return oCol;
+            return Util.UtilityHelper.GetPermIDByQuery(pTable_NhdFlowline, sWhereClause);
         }
         private bool UpdateFlowRecords(esriGeodatabase.ITable pTable_NhdFlow, 
             string sFieldName_Direction, int iIndex_Direction, string sFieldName_FromOrToPermId, int iIndex_PermId, string sWhereClause )
@@ -280,16 +277,13 @@ namespace VELVATEC.EVVALIN.NHDUtilities.UpdateFlowsNHDPlus
         }
         private bool DeleteFlowRecords(esriGeodatabase.ITable pTable_NhdFlow, string sWhereClause)
         {
-            bool result = false;
-
             esriGeodatabase.IQueryFilter pQueryFilter_Th = new esriGeodatabase.QueryFilterClass();
             pQueryFilter_Th.WhereClause = sWhereClause;
             pQueryFilter_Th.SubFields = pTable_NhdFlow.OIDFieldName;
 
             // Perform the delete
             pTable_NhdFlow.DeleteSearchedRows(pQueryFilter_Th);
-            result = true;
-            return result;
+            return true;
         }
     #endregion " Private Methods "
     }

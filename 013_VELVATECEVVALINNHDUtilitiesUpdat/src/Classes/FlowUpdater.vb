@@ -80,8 +80,7 @@ Namespace Classes
                 Me._pList_OutsideHUCFlowline = New List(Of OutsideHUCFlowline)
                 Me.InitializeFieldIndices()
 
-                Dim oProjConfig As New ProjectConfiguration
-                Me._pProjectConfiguration = oProjConfig
+                Me._pProjectConfiguration = New ProjectConfiguration
 
                 ' The schema is matched to this workspace. Its prefixes decide which HU layer and
                 ' field GetAoiFeature reads.
@@ -845,11 +844,9 @@ Namespace Classes
                 Dim FieldIndex_Direction As Integer = pTable_Flow.FindField(oField_Direction)
                 Dim FieldIndex_FromPermID As Integer = pTable_Flow.FindField(oField_FromPermID)
 
-                Dim ListOutsideHUCFlowline = Me.List_OutsideHUCFlowline
                 ' Only external lines reported with FType 566 join the coastline list. Duplicates
                 ' across the two lists do no harm inside IN.
-                Dim IncludePermID As IEnumerable(Of String) = (From k As OutsideHUCFlowline In ListOutsideHUCFlowline Where k.FType_External = 566 Select k.PermID_External).Distinct()
-                Dim ListOfNewExternalCoastline As List(Of String) = IncludePermID.ToList()
+                Dim ListOfNewExternalCoastline As List(Of String) = (From k As OutsideHUCFlowline In Me.List_OutsideHUCFlowline Where k.FType_External = 566 Select k.PermID_External).Distinct().ToList()
 
                 ' Combine list of  to Coastline PermID
 
