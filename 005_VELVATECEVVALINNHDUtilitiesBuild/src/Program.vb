@@ -119,7 +119,7 @@ Public Class Program
 			' The coastline step runs only when NHDFlow holds rows with DIRECTION 714. The same
 			' code is passed to the step below.
 			If pNHDFlowTable.RowCount(qf_WhereFlowLine) > 0 Then
-				Dim pCoastline As New BuildFlow_CoastlineEnhancement(sPath_Gdb, sFCN_Flowline, sFCN_Flow, 566, 714, "")
+				Dim pCoastline As New BuildFlow_CoastlineEnhancement(sPath_Gdb, sFCN_Flowline, sFCN_Flow, UpdateFlows.MISC.Enums.enhd_FType.Coastline, UpdateFlows.MISC.Enums.enhd_FlowType.NonFlowling, "")
 				pCoastline.ProcessCoastLineEnhancement()
 			End If
 			'Check for conditions to update flows

@@ -846,7 +846,7 @@ Namespace Classes
 
                 ' Only external lines reported with FType 566 join the coastline list. Duplicates
                 ' across the two lists do no harm inside IN.
-                Dim ListOfNewExternalCoastline As List(Of String) = (From k As OutsideHUCFlowline In Me.List_OutsideHUCFlowline Where k.FType_External = 566 Select k.PermID_External).Distinct().ToList()
+                Dim ListOfNewExternalCoastline As List(Of String) = (From k As OutsideHUCFlowline In Me.List_OutsideHUCFlowline Where k.FType_External = MISC.Enums.enhd_FType.Coastline Select k.PermID_External).Distinct().ToList()
 
                 ' Combine list of  to Coastline PermID
 
@@ -875,7 +875,7 @@ Namespace Classes
                     Using pComReleaser As New ComReleaser
 
                         Dim pRowBuffer As IRowBuffer = pTable_Flow.CreateRowBuffer()
-                        pRowBuffer.Value(FieldIndex_Direction) = 712
+                        pRowBuffer.Value(FieldIndex_Direction) = CInt(MISC.Enums.enhd_FlowType.NetworkStart)
                         pRowBuffer.Value(FieldIndex_FromPermID) = "0"
                         pComReleaser.ManageLifetime(pRowBuffer)
 
@@ -961,7 +961,7 @@ Namespace Classes
                     End If
 
                     pRow_New.Value(Me.Index_Flow_DeltaLevel) = oDeltaLevel
-                    pRow_New.Value(Me.Index_Flow_Direction) = Convert.ToInt32(IIf(iFtype.Equals(566),
+                    pRow_New.Value(Me.Index_Flow_Direction) = Convert.ToInt32(IIf(iFtype.Equals(CInt(MISC.Enums.enhd_FType.Coastline)),
                                                                                   MISC.Enums.enhd_FlowType.NonFlowling,
                                                                                   MISC.Enums.enhd_FlowType.InNetwork))
 
