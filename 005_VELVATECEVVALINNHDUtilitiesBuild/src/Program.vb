@@ -150,16 +150,15 @@ Public Class Program
 				pFlowUpdate.UpdateNHDPlusFlow(pWs)
 			End If
 			SessionHandler.LogInfo("Build Flow: Completed on ", Log)
-			ESRIProgressBar.HideProgressBar()
 			Return True
 
 		Catch ex As Exception
 			' Any failure returns False, which Main reports with a pointer to the log file.
 			SessionHandler.Log("Exception during Build Flow operation...", LogLevel.Fatal, Log, ex)
-			ESRIProgressBar.HideProgressBar()
 			Return False
 		Finally
-			' Runs on both success and failure, so every run logs an end line.
+			' Runs on both success and failure, so the progress bar closes and every run logs an end line.
+			ESRIProgressBar.HideProgressBar()
 			SessionHandler.LogInfo($"Build Flow {Application.ProductVersion}: Ended", Log)
 		End Try
 	End Function
