@@ -74,8 +74,6 @@ Friend Class frmGdb2Shp
 
             End If
 
-            Call EnableControls(True)
-
         Catch excep As System.Exception
             ' The message box is owned by this form's window handle.
             MessageBox.Show(New Utilities.Win32Window(Me.Handle), excep.Message, "Form Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)

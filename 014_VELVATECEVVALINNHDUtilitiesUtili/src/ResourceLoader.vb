@@ -247,9 +247,7 @@ Public Class ResourceLoader
                 stream.Read(data, 0, data.Length)
                 Using fstream As New FileStream(sFileName, FileMode.Create)
                     fstream.Write(data, 0, data.Length)
-                    fstream.Close()
                 End Using
-                stream.Close()
             End Using
         Catch
             Return False
