@@ -832,8 +832,8 @@ Partial Public Class LoadMerge
                 pFeatClass_In = GetOutputFeatureClass(sLayerName)
             Else
                 pFeatClass_In = GetSourceFeatureClass(sLayerName)
-                pFeatClass_Out = GetSdeFeatureWorkspace().OpenFeatureClass(frmSdeLoader.tbxSchemaOwner.Text + "." + sLayerName)
             End If
+            pFeatClass_Out = GetSdeFeatureWorkspace().OpenFeatureClass(frmSdeLoader.tbxSchemaOwner.Text + "." + sLayerName)
         End If
 
         If pFeatClass_In Is Nothing Then
@@ -950,10 +950,10 @@ Partial Public Class LoadMerge
                 pTable_In = GetOutputTable(sTableName)
             Else
                 pTable_In = GetSourceTable(sTableName)
-                Dim sOwner As String
-                sOwner = frmSdeLoader.tbxSchemaOwner.Text
-                pTable_Out = pFeatWorkspace_Out_Sde.OpenTable(sOwner + "." + sTableName)
             End If
+            Dim sOwner As String
+            sOwner = frmSdeLoader.tbxSchemaOwner.Text
+            pTable_Out = pFeatWorkspace_Out_Sde.OpenTable(sOwner + "." + sTableName)
         End If
 
 

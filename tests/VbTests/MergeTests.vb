@@ -243,4 +243,22 @@ Public Class MergeTests
         pForm.Close()
     End Sub
 
+    <Fact>
+    Public Sub LoadSde_ForTheMerge_LoadsTheMergedGeodatabaseToTheEnterpriseGeodatabase()
+        Dim pTarget = Input(NewFolder(), "enterprise.gdb")
+        Dim sConnection As String = IO.Path.Combine(NewFolder(), "nhd.sde")
+        File.WriteAllLines(sConnection, {"DATABASE=" & pTarget.PathName, "USER=nhd"})
+        Dim pMerged = Input(NewFolder(), "merged.gdb")
+        Row(pMerged, "NHDFlowline", "Permanent_Identifier", "P1")
+        Row(pMerged, "WBDHU8", "TNMID", "T1")
+        Dim pLoad As New LoadMerge
+        GetType(LoadMerge).GetField("_pFeatureWorkspace_Out", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(pLoad, pMerged)
+        Pick({sConnection}, Sub() pLoad.GetSdeConnectionParams("Merge"))
+        VELVATEC.EVVALIN.NHDUtilities.MergeDatasets.My.MyProject.Forms.frmSdeLoader.tbxSchemaOwner.Text = "nhd"
+        pLoad.LoadSde("Merge")
+        Assert.Equal(1, Count(pTarget, "NHDFlowline"))
+        Assert.Equal(1, Count(pTarget, "WBDHU8"))
+        Assert.Equal(2, Count(pTarget, "NHDProcessingParameters"))
+    End Sub
+
 End Class
