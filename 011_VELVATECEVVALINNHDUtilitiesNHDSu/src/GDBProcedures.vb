@@ -235,10 +235,11 @@ Public Class GDBProcedures
             Dim insertRowBuffer As IRowBuffer = destinationTable.CreateRowBuffer
             Dim cFields As IFields = row.Fields
             For i As Integer = 0 To cFields.FieldCount - 1
-                ' Each value is read and written through CStr, so every destination field must
-                ' accept the string form of its source value. Fields are matched by name, not
+                ' Values, nulls and shapes included, are written as read; the object ID and other
+                ' fields the destination fills itself are skipped. Fields are matched by name, not
                 ' position, so the column order of the two tables may differ.
-                Dim origValue As String = CStr(row.Value(sourceTable.FindField(cFields.Field(i).Name)))
+                If Not cFields.Field(i).Editable Then Continue For
+                Dim origValue As Object = row.Value(sourceTable.FindField(cFields.Field(i).Name))
                 insertRowBuffer.Value(destinationTable.FindField(cFields.Field(i).Name)) = origValue
             Next
             cinsert.InsertRow(insertRowBuffer)

@@ -70,7 +70,7 @@ Public Class cmdSubsetData
                         ' A layer counts as present only when it has the same workspace path and
                         ' the name CustomArea. A renamed copy leads to another layer being added.
                         Do Until pNextLayer Is Nothing Or bFoundFC = True
-                            If pLayer IsNot Nothing Then
+                            If pLayer IsNot Nothing AndAlso pLayer.FeatureClass IsNot Nothing Then
                                 Ds2 = CType(pLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset)
                                 If Ds1.Workspace.PathName = Ds2.Workspace.PathName And pGFeatureLayer.Name = pLayer.Name Then
                                     bFoundFC = True

@@ -99,7 +99,7 @@ Friend Class frmSubsetbyPoly
                 Dim m_pDocument As ESRI.ArcGIS.ArcMapUI.IMxDocument
                 Dim pMap As ESRI.ArcGIS.Carto.IMap
                 Dim pEnumLayer As ESRI.ArcGIS.Carto.IEnumLayer
-                Dim pLayer As ESRI.ArcGIS.Carto.IFeatureLayer
+                Dim pLayer As ESRI.ArcGIS.Carto.ILayer
                 Dim pAreaLayer As ESRI.ArcGIS.Carto.IFeatureLayer = Nothing
                 Dim pAreaFL As ESRI.ArcGIS.Geodatabase.IFeatureClass
                 Dim pFeat As ESRI.ArcGIS.Geodatabase.IFeature
@@ -115,12 +115,13 @@ Friend Class frmSubsetbyPoly
                 pEnumLayer.Reset()
                 pLayer = pEnumLayer.Next
                 bExists = False
-                ' The search stops at the first layer named CustomArea whose workspace path equals
-                ' DatabasePath. Same-named layers from other databases are passed over.
+                ' The search stops at the first feature layer named CustomArea whose workspace path
+                ' equals DatabasePath. Same-named layers from other databases, layers of other kinds
+                ' and layers whose source is missing are passed over.
                 Do While (Not pLayer Is Nothing) And (bExists = False)
-                    If CType(pLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset).Workspace.PathName = NHDAppState.DatabasePath And pLayer.Name = "CustomArea" Then
+                    pAreaLayer = TryCast(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
+                    If pAreaLayer IsNot Nothing AndAlso pAreaLayer.FeatureClass IsNot Nothing AndAlso CType(pAreaLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset).Workspace.PathName = NHDAppState.DatabasePath And pLayer.Name = "CustomArea" Then
                         bExists = True
-                        pAreaLayer = pLayer
                     End If
                     pLayer = pEnumLayer.Next
                 Loop
@@ -358,7 +359,7 @@ Friend Class frmSubsetbyPoly
             Dim m_pDocument As ESRI.ArcGIS.ArcMapUI.IMxDocument
             Dim pMap As ESRI.ArcGIS.Carto.IMap
             Dim pEnumLayer As ESRI.ArcGIS.Carto.IEnumLayer
-            Dim pLayer As ESRI.ArcGIS.Carto.IFeatureLayer
+            Dim pLayer As ESRI.ArcGIS.Carto.ILayer
             Dim pAreaLayer As ESRI.ArcGIS.Carto.IFeatureLayer = Nothing
             Dim pAreaFL As ESRI.ArcGIS.Geodatabase.IFeatureClass
             Dim pFeat As ESRI.ArcGIS.Geodatabase.IFeature
@@ -374,9 +375,9 @@ Friend Class frmSubsetbyPoly
             pLayer = pEnumLayer.Next
             bExists = False
             Do While (Not pLayer Is Nothing) And (bExists = False)
-                If CType(pLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset).Workspace.PathName = NHDAppState.DatabasePath And pLayer.Name = "CustomArea" Then
+                pAreaLayer = TryCast(pLayer, ESRI.ArcGIS.Carto.IFeatureLayer)
+                If pAreaLayer IsNot Nothing AndAlso pAreaLayer.FeatureClass IsNot Nothing AndAlso CType(pAreaLayer.FeatureClass, ESRI.ArcGIS.Geodatabase.IDataset).Workspace.PathName = NHDAppState.DatabasePath And pLayer.Name = "CustomArea" Then
                     bExists = True
-                    pAreaLayer = pLayer
                 End If
                 pLayer = pEnumLayer.Next
             Loop

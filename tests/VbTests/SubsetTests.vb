@@ -206,9 +206,17 @@ Public Class SubsetTests
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso f.Text = "Progress...")
     End Sub
 
+    ''' <summary>A layer that is not a feature layer, as a group or raster layer is.</summary>
+    Private Class OtherLayer
+        Implements ILayer
+        Public Property Name As String Implements ILayer.Name
+    End Class
+
     <Fact>
     Public Sub Subset_DeletesEverythingOutsideTheChosenPolygons()
         Dim pCopy As IWorkspace = Selected()
+        DirectCast(_pHost.App.Document, IMxDocument).AddLayer(New FeatureLayer With {.Name = "Broken"})
+        DirectCast(_pHost.App.Document, IMxDocument).AddLayer(New OtherLayer With {.Name = "Group"})
         Dim sSelected As String = Nothing
         Dim pBoxes = Press("cmdSubsetData",
             Sub(f)
@@ -222,6 +230,8 @@ Public Class SubsetTests
                 Dim pExtent As IEnvelope = DirectCast(_pHost.App.Document, IMxDocument).ActiveView.Extent
                 sSelected = String.Format("{0} {1} {2} {3} {4} {5}", pArea.Name, pArea.SelectionSet.Count, pExtent.XMin, pExtent.YMin, pExtent.XMax, pExtent.YMax)
                 DirectCast(f.Controls.Find("cmdOK", True)(0), Button).PerformClick()
+                ' OK stays disabled when no polygon could be selected.
+                If f.Visible Then f.Close()
             End Sub)
         Assert.Equal("CustomArea 2 -10 -5 30 15", sSelected)
         Assert.Equal({"FLOWLINES with NULL ReachCodes: WARNING: Found 1 NHDFlowline features within the selected " & vbCr & "polygon(s) that have NULL ReachCode values."}, pBoxes)
@@ -239,6 +249,20 @@ Public Class SubsetTests
         Assert.Equal("P1", Values(pCopy, "NHDVerticalRelationship", "Above_Permanent_Identifier"))
         Assert.Equal("CustomArea", Layers())
         Assert.Equal("Successfully completed the Subset process.", _pHost.App.StatusBar.Message(0))
+    End Sub
+
+    <Fact>
+    Public Sub CopyTable_CopiesNullsAndShapes()
+        Dim pFrom As IFeatureWorkspace = NewGdb(), pTo As IFeatureWorkspace = NewGdb()
+        AddRow(pFrom, "NHDFlowline", New Dictionary(Of String, Object) From {{"Permanent_Identifier", "P1"}}, Line(0, 0, 1, 1))
+        ' The stand-in's cursors are no COM objects, so the release that ends the copy throws, once every row is written.
+        Dim ex = Record.Exception(Sub() AppDomain.CurrentDomain.GetAssemblies().Select(Function(a) a.GetType(sAddIn & ".GDBProcedures")).First(Function(t) t IsNot Nothing) _
+            .GetMethod("CopyTable").Invoke(Nothing, {pFrom.OpenTable("NHDFlowline"), pTo.OpenTable("NHDFlowline")}))
+        Assert.Equal("ReleaseComObject", ex.InnerException.TargetSite.Name)
+        Dim pCopy As IFeature = pTo.OpenFeatureClass("NHDFlowline").Search(Nothing, False).NextFeature()
+        Assert.Equal("P1", pCopy.Value(pCopy.Fields.FindField("Permanent_Identifier")))
+        Assert.IsType(Of DBNull)(pCopy.Value(pCopy.Fields.FindField("GNIS_Name")))
+        Assert.Equal(2, DirectCast(pCopy.Shape, IPointCollection).PointCount)
     End Sub
 
     <Fact>
