@@ -648,16 +648,13 @@ End Sub
    End Function
 
    ''' <summary>
-   ''' The only test is reading the folder's access control list. False comes only from
-   ''' UnauthorizedAccessException; where the platform keeps no such list, an existing folder
-   ''' counts as writable; any other failure is rethrown as ApplicationException.
+   ''' The folder's access rules for the current user decide, as IOHelper reads them. False also
+   ''' comes from UnauthorizedAccessException; where the platform keeps no such list, an existing
+   ''' folder counts as writable; any other failure is rethrown as ApplicationException.
    ''' </summary>
    Private Function HasDirectoryWriteAccess(sDirectoryPath As String) As Boolean
        Try
-           ' Attempt to get a list of security permissions from the folder. 
-           ' This will raise an exception if the path is read only or do not have access to view the permissions. 
-           Directory.GetAccessControl(sDirectoryPath)
-           HasDirectoryWriteAccess = True
+           HasDirectoryWriteAccess = IOHelper.HasDirectoryWriteAccess(sDirectoryPath)
        Catch ex As UnauthorizedAccessException
            HasDirectoryWriteAccess = False
        Catch ex As PlatformNotSupportedException

@@ -183,11 +183,14 @@ Public Class IOHelper
         Dim bReturnValue As Boolean = Nothing
 
         Try
-            ' An UnauthorizedAccessException while reading the folder's access control gives
+            ' The folder's rules for the current user and its groups decide, a Deny for writing
+            ' outweighing any Allow. An UnauthorizedAccessException while reading them gives
             ' False; where the platform keeps no such list, an existing folder counts as writable;
             ' any other error is wrapped and thrown.
             Dim pAccess = Directory.GetAccessControl(sDirectoryPath)
-            bReturnValue = True
+            Dim pIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
+            Dim pWriteRules As List(Of FileSystemAccessRule) = (From pRule In pAccess.GetAccessRules(True, True, GetType(SecurityIdentifier)).Cast(Of FileSystemAccessRule)() Where (pRule.IdentityReference.Equals(pIdentity.User) OrElse pIdentity.Groups.Contains(pRule.IdentityReference)) AndAlso pRule.FileSystemRights.HasFlag(FileSystemRights.WriteData)).ToList()
+            bReturnValue = pWriteRules.Any(Function(pRule) pRule.AccessControlType = AccessControlType.Allow) AndAlso Not pWriteRules.Any(Function(pRule) pRule.AccessControlType = AccessControlType.Deny)
         Catch pEx As UnauthorizedAccessException
             bReturnValue = False
         Catch pEx As PlatformNotSupportedException
@@ -207,9 +210,9 @@ Public Class IOHelper
         Try
             Dim pFileSecurity As FileSecurity = File.GetAccessControl(sFilePath)
 
-            ' Explicit and inherited rules for every account are counted, not only the current
-            ' user's.
-            Dim pAccessRules As List(Of FileSystemAccessRule) = (From rule In pFileSecurity.GetAccessRules(True, True, GetType(SecurityIdentifier)) Select DirectCast(rule, FileSystemAccessRule)).ToList()
+            ' Explicit and inherited rules are counted for the current user and its groups.
+            Dim pIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
+            Dim pAccessRules As List(Of FileSystemAccessRule) = (From rule In pFileSecurity.GetAccessRules(True, True, GetType(SecurityIdentifier)) Where rule.IdentityReference.Equals(pIdentity.User) OrElse pIdentity.Groups.Contains(rule.IdentityReference) Select DirectCast(rule, FileSystemAccessRule)).ToList()
 
             For Each pAccessRuleField As FileSystemAccessRule In (From pAccessRule_Test In pAccessRules Where pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.Write) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.FullControl) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData))
 
