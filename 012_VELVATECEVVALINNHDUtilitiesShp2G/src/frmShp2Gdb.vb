@@ -189,12 +189,13 @@ End Sub
    End Sub
    ''' <summary>
    ''' Cancel is not checked here either. Changing the directory fires its TextChanged handler, and
-   ''' an existing name is made unique again for the new directory.
+   ''' an existing name is made unique again for the new directory; the export path follows both.
    ''' </summary>
    Private Sub btnBrowseUpdateTemplate_Click(sender As Object, e As EventArgs) Handles btnBrowseUpdateDir.Click
        FolderBrowserDialog1.ShowDialog()
        txtUpdateTemplateDir.Text = FolderBrowserDialog1.SelectedPath
        If Not String.IsNullOrEmpty(txtUpdateTemplateName.Text) Then txtUpdateTemplateName.Text = GetUniqueFileName(txtUpdateTemplateDir.Text, txtUpdateTemplateName.Text)
+       SetUpdateTemplateDirAndFileName()
        ToolTip1.SetToolTip(txtUpdateTemplateName, txtUpdateTemplateName.Text)
        ToolTip1.SetToolTip(txtUpdateTemplateDir, txtUpdateTemplateDir.Text)
    End Sub

@@ -329,10 +329,10 @@ Friend Module modShp2Gdb
                     Dim pFeatureIn As IFeature = pFeatureCursorIn.NextFeature
                     Dim iCount As Integer = 0
 
-                    ' The catch sits outside the record loop. An exception on any feature ends
-                    ' loading for the rest of this feature class and counts as a single problem.
-                    Try
-                        Do Until pFeatureIn Is Nothing
+                    ' An exception on a feature skips that feature and counts as a problem; loading
+                    ' goes on with the next feature of this class.
+                    Do Until pFeatureIn Is Nothing
+                        Try
                             Dim pFeatureBuffer As IFeatureBuffer = pFeatureClass_Database.CreateFeatureBuffer
                             Dim pGeometry_In As IGeometry = pFeatureIn.ShapeCopy
                             pFeatureBuffer.Shape = pGeometry_In
@@ -411,14 +411,14 @@ Friend Module modShp2Gdb
                             COMHelper.ReleaseObject(pFeatureIn)
                             COMHelper.ReleaseObject(pGeometry_In)
                             COMHelper.ReleaseObject(pFeatureBuffer)
+                        Catch ex As Exception
+                            iCount_Problem += 1
+                            SessionHandler.Log($"WARNING: Failure at Source record with objectid = {pFeatureIn.OID}",
+                                               LogLevel.Warning, Log, ex)
+                        End Try
 
-                            pFeatureIn = pFeatureCursorIn.NextFeature
-                        Loop
-                    Catch ex As Exception
-                        iCount_Problem += 1
-                        SessionHandler.Log($"WARNING: Failure at Source record with objectid = {pFeatureIn.OID}",
-                                           LogLevel.Warning, Log, ex)
-                    End Try
+                        pFeatureIn = pFeatureCursorIn.NextFeature
+                    Loop
 
                     pFeatureCursorOut.Flush()
                     ' Load-only mode is switched back off only when both cursors were created.
@@ -1326,9 +1326,8 @@ Friend Module modShp2Gdb
                     ExtractUntrackedDomainValues(pWorkspace_Shapefile, pWorkspace_Output,
                                                  pList_DomainTracker_Output)
 
-            ' This assignment replaces the True set from bUnsupportedSchema in Shp2Gdb. After a
-            ' template update, the flag reflects only whether new names were found.
-            DomainUpdated = pList_DomainUpdate.Any(Function(x) x.NewNames.Count > 0)
+            ' New names found set the flag; a True set from bUnsupportedSchema in Shp2Gdb stays.
+            DomainUpdated = DomainUpdated OrElse pList_DomainUpdate.Any(Function(x) x.NewNames.Count > 0)
 
             ' Each UpdateDomain call advances the load bar once, whether it succeeds or fails.
             frmShp2Gdb.ResetProgressBar(frmShp2Gdb.prgLoad, 0, pList_DomainUpdate.Count, "Updating Output GDB Domains...")

@@ -121,6 +121,22 @@ Public Class Shp2GdbTests
         Assert.Equal("Very High", pResolution.Name(pResolution.CodeCount - 1))
         Assert.Equal(-1, pResolution.Value(pResolution.CodeCount - 1))
         Assert.Equal(35, CType(pAgain.DomainByName("Status"), ICodedValueDomain).CodeCount)
+
+        ' Browsing to the folder that holds Mine.xml now gives a free name, which the export takes;
+        ' a template answered as unofficial is flagged though no name is new.
+        f.FolderBrowserDialog1.SelectedPath = _sDir
+        Assert.True(Answering(Of Form)(Sub(d) d.DialogResult = DialogResult.Cancel, Sub() f.btnBrowseUpdateDir.PerformClick()))
+        Assert.NotEqual("Mine.xml", f.txtUpdateTemplateName.Text)
+        f.txtInputPath.Text = MakeInput("Plain", "2.2")
+        f.rdoOtherTemplate.Checked = True
+        f.txtTemplatePath.Text = UtilityHelper.GetTemplatePath("2.2")
+        f.chkUpdateDomains.Checked = True
+        f.txtGdbFileName.Text = "Plain.gdb"
+        Answer("No", "OK")
+        f.btnRun_Convert.PerformClick()
+        Assert.StartsWith("Conversion Successful. ALERT! - Data schema flagged as '2.2 - unsupported'", _pSeen.Last())
+        Assert.True(File.Exists(Path.Combine(_sDir, f.txtUpdateTemplateName.Text)))
+        Assert.Equal("2.2 - unsupported", UtilityHelper.GetNhdParameter(Gdb("Plain.gdb"), "SchemaVersion"))
     End Sub
 
     <Fact>
@@ -145,6 +161,20 @@ Public Class Shp2GdbTests
             Assert.True(modShp2Gdb.Shp2Gdb(sIn, UtilityHelper.GetTemplatePath("2.2"), _sDir, sName))
             Assert.Equal({"712"}, Values(Gdb(sName), "NHDFlow", "Direction"))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub Shp2Gdb_FeatureThatFails_IsSkippedAndTheRestLoad()
+        Dim sIn As String = MakeInput("Bad", "2.2")
+        Dim pLines As IFeatureClass = CType(New ShapefileWorkspaceFactory().OpenFromFile(Path.Combine(sIn, "hydrography"), 0), IFeatureWorkspace).OpenFeatureClass("NHDFlowline")
+        pLines.AddField(New FieldClass With {.Name = "LengthKM", .Type = esriFieldType.esriFieldTypeString, .Length = 10})
+        Dim pFirst As IFeature = pLines.Search(Nothing, False).NextFeature()
+        pFirst.Value(pLines.FindField("LengthKM")) = "n/a"
+        pFirst.Store()
+        Answer("OK")
+        Assert.True(modShp2Gdb.Shp2Gdb(sIn, UtilityHelper.GetTemplatePath("2.2"), _sDir, "Bad.gdb"))
+        Assert.StartsWith("There are some records causing either warning or error", _pSeen.Single())
+        Assert.Equal({"558"}, Values(Gdb("Bad.gdb"), "NHDFlowline", "FType"))
     End Sub
 
     <Fact>
