@@ -187,10 +187,7 @@ Public Class IOHelper
             ' outweighing any Allow. An UnauthorizedAccessException while reading them gives
             ' False; where the platform keeps no such list, an existing folder counts as writable;
             ' any other error is wrapped and thrown.
-            Dim pAccess = Directory.GetAccessControl(sDirectoryPath)
-            Dim pIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
-            Dim pWriteRules As List(Of FileSystemAccessRule) = (From pRule In pAccess.GetAccessRules(True, True, GetType(SecurityIdentifier)).Cast(Of FileSystemAccessRule)() Where (pRule.IdentityReference.Equals(pIdentity.User) OrElse pIdentity.Groups.Contains(pRule.IdentityReference)) AndAlso pRule.FileSystemRights.HasFlag(FileSystemRights.WriteData)).ToList()
-            bReturnValue = pWriteRules.Any(Function(pRule) pRule.AccessControlType = AccessControlType.Allow) AndAlso Not pWriteRules.Any(Function(pRule) pRule.AccessControlType = AccessControlType.Deny)
+            bReturnValue = CurrentUserMayWrite(Directory.GetAccessControl(sDirectoryPath))
         Catch pEx As UnauthorizedAccessException
             bReturnValue = False
         Catch pEx As PlatformNotSupportedException
@@ -204,31 +201,37 @@ Public Class IOHelper
 
     Public Shared Function HasFileWritePermission(sFilePath As String) As Boolean
 
-        Dim pAllowAccess As Boolean = False
-        Dim pDenyAccess As Boolean = False
-
         Try
-            Dim pFileSecurity As FileSecurity = File.GetAccessControl(sFilePath)
-
-            ' Explicit and inherited rules are counted for the current user and its groups.
-            Dim pIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
-            Dim pAccessRules As List(Of FileSystemAccessRule) = (From rule In pFileSecurity.GetAccessRules(True, True, GetType(SecurityIdentifier)) Where rule.IdentityReference.Equals(pIdentity.User) OrElse pIdentity.Groups.Contains(rule.IdentityReference) Select DirectCast(rule, FileSystemAccessRule)).ToList()
-
-            For Each pAccessRuleField As FileSystemAccessRule In (From pAccessRule_Test In pAccessRules Where pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.Write) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.FullControl) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData))
-
-                If pAccessRuleField.AccessControlType.Equals(AccessControlType.Allow) Then
-                    pAllowAccess = True
-                ElseIf pAccessRuleField.AccessControlType.Equals(AccessControlType.Deny) Then
-                    pDenyAccess = True
-                End If
-
-            Next
-
+            Return CurrentUserMayWrite(File.GetAccessControl(sFilePath))
         Catch
         End Try
 
-        ' A single matching Deny rule outweighs any Allow rule, and any error while reading
-        ' the rules gives False.
+        ' Any error while reading the rules gives False.
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Explicit and inherited rules are counted for the current user and its groups. A single
+    ''' matching Deny rule for writing outweighs any Allow rule.
+    ''' </summary>
+    Private Shared Function CurrentUserMayWrite(pSecurity As FileSystemSecurity) As Boolean
+
+        Dim pAllowAccess As Boolean = False
+        Dim pDenyAccess As Boolean = False
+
+        Dim pIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
+        Dim pAccessRules As List(Of FileSystemAccessRule) = (From rule In pSecurity.GetAccessRules(True, True, GetType(SecurityIdentifier)) Where rule.IdentityReference.Equals(pIdentity.User) OrElse pIdentity.Groups.Contains(rule.IdentityReference) Select DirectCast(rule, FileSystemAccessRule)).ToList()
+
+        For Each pAccessRuleField As FileSystemAccessRule In (From pAccessRule_Test In pAccessRules Where pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.Write) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.FullControl) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData) OrElse pAccessRule_Test.FileSystemRights.HasFlag(FileSystemRights.WriteData))
+
+            If pAccessRuleField.AccessControlType.Equals(AccessControlType.Allow) Then
+                pAllowAccess = True
+            ElseIf pAccessRuleField.AccessControlType.Equals(AccessControlType.Deny) Then
+                pDenyAccess = True
+            End If
+
+        Next
+
         Return pAllowAccess AndAlso Not pDenyAccess
     End Function
 
