@@ -314,7 +314,7 @@ End Sub
                    Directory.CreateDirectory(sTemplateDirPath)
                End If
                '-- confirm current user account has directory access to folder
-               If Not HasDirectoryWriteAccess(sTemplateDirPath) = True Then
+               If Not IOHelper.HasDirectoryWriteAccess(sTemplateDirPath) = True Then
                    Throw New IOException(String.Format("Unable to acquire write access to user application" & _
                                                  " directory path '{0}'", sTemplateDirPath))
                End If
@@ -648,22 +648,6 @@ End Sub
        Return sFileName
    End Function
 
-   ''' <summary>
-   ''' The folder's access rules for the current user decide, as IOHelper reads them. False also
-   ''' comes from UnauthorizedAccessException; where the platform keeps no such list, an existing
-   ''' folder counts as writable; any other failure is rethrown as ApplicationException.
-   ''' </summary>
-   Private Function HasDirectoryWriteAccess(sDirectoryPath As String) As Boolean
-       Try
-           HasDirectoryWriteAccess = IOHelper.HasDirectoryWriteAccess(sDirectoryPath)
-       Catch ex As UnauthorizedAccessException
-           HasDirectoryWriteAccess = False
-       Catch ex As PlatformNotSupportedException
-           HasDirectoryWriteAccess = Directory.Exists(sDirectoryPath)
-       Catch ex As Exception
-           Throw New ApplicationException($"Unable to determine whether the application has write access to the system folder '{sDirectoryPath}'", ex)
-       End Try
-   End Function
    ''' <summary>
    ''' Arguments are: 0 input shapefile folder, 1 resolution, 2 workspace type (left out when only
    ''' three are given, the template then being 2), 3 passed to Shp2Gdb
